@@ -1,0 +1,33 @@
+using System;
+using System.IO;
+using System.Windows;
+using System.Windows.Controls;
+using DFR_Configuration_Editor.Model;
+using DFR_Configuration_Editor.ViewModel;
+
+namespace DFR_Configuration_Editor.View {
+    /// <summary>
+    /// Interaction logic for SyncClockView.xaml
+    /// </summary>
+    public partial class SyncClockView : UserControl {
+        /// <summary>
+        /// Shows the sync clock help text. This page has no editable fields.
+        /// </summary>
+        public SyncClockView() {
+            InitializeComponent();
+
+            using (StreamReader reader = new StreamReader(Application.GetResourceStream(new Uri(@"Resources/helpSyncClock.md", UriKind.Relative)).Stream))
+            {
+                string text = reader.ReadToEnd();
+                HelpPanel.Markdown = MarkdownRegex.StripSlash(text);
+            }
+        }
+
+        /// <summary>
+        /// Turns on dirty tracking once the page has loaded.
+        /// </summary>
+        private void UserControl_Loaded(object sender, RoutedEventArgs e) {
+            Dirty.Flag.Enable();
+        }
+    }
+}

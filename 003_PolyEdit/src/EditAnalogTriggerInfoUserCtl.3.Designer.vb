@@ -1,0 +1,4 @@
+Partial Class EditAnalogTriggerInfoUserCtl
+    Inherits System.Windows.Forms.UserControl
+
+End Class

@@ -1,0 +1,55 @@
+Partial Class EditDigitalTriggerInfoUserCtl
+    Inherits System.Windows.Forms.UserControl
+
+    Friend WithEvents ToEditIndividualDigitalTabCtl As System.Windows.Forms.TabControl
+    Friend WithEvents DigTrigInfoTab As System.Windows.Forms.TabPage
+    Friend WithEvents EditDigitalTriggerInfoPanel As System.Windows.Forms.Panel
+    Friend WithEvents ToEditGroupTriggerSettingBtn As System.Windows.Forms.Button
+    Friend WithEvents DigitalNextDpmBtn As System.Windows.Forms.Button
+    Friend WithEvents DigitalPrevDpmBtn As System.Windows.Forms.Button
+    Friend WithEvents DigitalGroupBox As System.Windows.Forms.GroupBox
+    Friend WithEvents TriggerOffLoseRadioBtn As System.Windows.Forms.RadioButton
+    Friend WithEvents TriggerOffRadioBtn As System.Windows.Forms.RadioButton
+    Friend WithEvents ZDigitalRadioBtn As System.Windows.Forms.RadioButton
+    Friend WithEvents XDigitalRadioBtn As System.Windows.Forms.RadioButton
+    Friend WithEvents DigitalRadioBtn As System.Windows.Forms.RadioButton
+    Friend WithEvents DigitalLV1 As System.Windows.Forms.ListView
+    Friend WithEvents GraphLBL As System.Windows.Forms.ColumnHeader
+    Friend WithEvents CHAN As System.Windows.Forms.ColumnHeader
+    Friend WithEvents TriAction As System.Windows.Forms.ColumnHeader
+    Friend WithEvents Normalstate As System.Windows.Forms.ColumnHeader
+    Friend WithEvents changetoAbn As System.Windows.Forms.ColumnHeader
+    Friend WithEvents AnyChg As System.Windows.Forms.ColumnHeader
+    Friend WithEvents Whileabn As System.Windows.Forms.ColumnHeader
+    Friend WithEvents DigitalLV As System.Windows.Forms.ListView
+    Friend WithEvents gLabel As System.Windows.Forms.ColumnHeader
+    Friend WithEvents TrigAction As System.Windows.Forms.ColumnHeader
+    Friend WithEvents Blockingdig1 As System.Windows.Forms.ColumnHeader
+    Friend WithEvents OperLimiter As System.Windows.Forms.ColumnHeader
+    Friend WithEvents WhileAbnormaltimer As System.Windows.Forms.ColumnHeader
+    Friend WithEvents DSPcycTxt As System.Windows.Forms.TextBox
+    Friend WithEvents Boardtxtbox As System.Windows.Forms.TextBox
+    Friend WithEvents EdGroupTriginfoTab As System.Windows.Forms.TabPage
+    Friend WithEvents EdIndividualDigTrigInfoTab As System.Windows.Forms.TabPage
+    Friend WithEvents EditGroupTriggerSettingsPanel As System.Windows.Forms.Panel
+    Friend WithEvents OperationLimiterLabel As System.Windows.Forms.Label
+    Friend WithEvents WhileAbnormalTimerlabel As System.Windows.Forms.Label
+    Friend WithEvents ToEditBlockingBtn As System.Windows.Forms.Button
+    Friend WithEvents EditGroupTriggerCancelBtn As System.Windows.Forms.Button
+    Friend WithEvents OpLimitTextBox As System.Windows.Forms.TextBox
+    Friend WithEvents WhileAbnormalTextBox As System.Windows.Forms.TextBox
+    Friend WithEvents SelectedDigitalLVTxtBox As System.Windows.Forms.TextBox
+    Friend WithEvents EditIndividualDigitalTriggerPanel As System.Windows.Forms.Panel
+    Friend WithEvents IndividualDigitalOkBtn As System.Windows.Forms.Button
+    Friend WithEvents IndividualDigitalCancelBtn As System.Windows.Forms.Button
+    Friend WithEvents IndividualNextChBtn As System.Windows.Forms.Button
+    Friend WithEvents IndividualPrevChBtn As System.Windows.Forms.Button
+    Friend WithEvents WhileAbnormalComboBox As System.Windows.Forms.ComboBox
+    Friend WithEvents AnyChangeComboBox As System.Windows.Forms.ComboBox
+    Friend WithEvents ChangeAbnormalComboBox As System.Windows.Forms.ComboBox
+    Friend WithEvents Whileabnormal As System.Windows.Forms.Label
+    Friend WithEvents AnychangeLbl As System.Windows.Forms.Label
+    Friend WithEvents Changetoabnormal As System.Windows.Forms.Label
+    Friend WithEvents NormalStateLabel As System.Windows.Forms.Label
+    Friend WithEvents DigitalChnlDescTxtBox As System.Windows.Forms.TextBox
+End Class

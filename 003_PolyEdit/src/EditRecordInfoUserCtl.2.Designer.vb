@@ -1,0 +1,54 @@
+Partial Class EditRecordInfoUserCtl
+    Inherits System.Windows.Forms.UserControl
+
+    Friend WithEvents PackingFactorTextBox As System.Windows.Forms.TextBox
+    Friend WithEvents PostFaultTextBox As System.Windows.Forms.TextBox
+    Friend WithEvents MaxFaultTextBox As System.Windows.Forms.TextBox
+    Friend WithEvents MinFaultTextBox As System.Windows.Forms.TextBox
+    Friend WithEvents Packingfactor As System.Windows.Forms.Label
+    Friend WithEvents Postfaultbuffers As System.Windows.Forms.Label
+    Friend WithEvents Maxfaultbuffers As System.Windows.Forms.Label
+    Friend WithEvents Minfaultbuffers As System.Windows.Forms.Label
+    Friend WithEvents PrefaultTextBox As System.Windows.Forms.TextBox
+    Friend WithEvents Prefaultbuffers As System.Windows.Forms.Label
+    Friend WithEvents TripMaskTextBox As System.Windows.Forms.TextBox
+    Friend WithEvents ToIRIGSettingsBtn As System.Windows.Forms.Button
+    Friend WithEvents RatesSpeedCancelBtn As System.Windows.Forms.Button
+    Friend WithEvents SearchForTripmask As System.Windows.Forms.Label
+    Friend WithEvents RecalcBtn As System.Windows.Forms.Button
+    Friend WithEvents ScanRateTextBox As System.Windows.Forms.TextBox
+    Friend WithEvents HardWareComboBox As System.Windows.Forms.ComboBox
+    Friend WithEvents SoftWareTextBox As System.Windows.Forms.TextBox
+    Friend WithEvents HostSpeedTextBox As System.Windows.Forms.TextBox
+    Friend WithEvents Scanrate As System.Windows.Forms.Label
+    Friend WithEvents HardWare As System.Windows.Forms.Label
+    Friend WithEvents SoftWare As System.Windows.Forms.Label
+    Friend WithEvents ScanRatedivisor As System.Windows.Forms.Label
+    Friend WithEvents HostProcessorspeed As System.Windows.Forms.Label
+    Friend WithEvents DspSpeedTextBox As System.Windows.Forms.TextBox
+    Friend WithEvents DSPspeed As System.Windows.Forms.Label
+    Friend WithEvents Sysfrequency As System.Windows.Forms.Label
+    Friend WithEvents IRIGMaskTextBox As System.Windows.Forms.TextBox
+    Friend WithEvents IRIGOffsetTextBox As System.Windows.Forms.TextBox
+    Friend WithEvents IRIGSettingCancelBtn As System.Windows.Forms.Button
+    Friend WithEvents IRIGStateComboBox As System.Windows.Forms.ComboBox
+    Friend WithEvents IRIGBstate As System.Windows.Forms.Label
+    Friend WithEvents IRIGBmask As System.Windows.Forms.Label
+    Friend WithEvents IRIGBOffSet As System.Windows.Forms.Label
+    Friend WithEvents ToDpmInfoBtn As System.Windows.Forms.Button
+    Friend WithEvents COM1CmbBox As System.Windows.Forms.ComboBox
+    Friend WithEvents Label1 As System.Windows.Forms.Label
+    Friend WithEvents RecorderAppBtn As System.Windows.Forms.Button
+    Friend WithEvents ModemApplyBtn As System.Windows.Forms.Button
+    Friend WithEvents MemoryAppButton As System.Windows.Forms.Button
+    Friend WithEvents RatesandSpeedApplyBtn As System.Windows.Forms.Button
+    Friend WithEvents IrigBApplyBtn As System.Windows.Forms.Button
+    Friend WithEvents SystemFreqCmbBox As System.Windows.Forms.ComboBox
+    Friend WithEvents RTCsamplerateLbl As System.Windows.Forms.Label
+    Friend WithEvents SCFTimeValLbl As System.Windows.Forms.Label
+    Friend WithEvents IRIGBindDigLbl As System.Windows.Forms.Label
+    Friend WithEvents IrigbIndDigLvItem As System.Windows.Forms.ListView
+    Friend WithEvents ScfTime As System.Windows.Forms.TextBox
+    Friend WithEvents RTCirigbOutShiftLbl As System.Windows.Forms.Label
+    Friend WithEvents RTCglitchcounterLbl As System.Windows.Forms.Label
+End Class
