@@ -215,6 +215,17 @@ namespace System_Configuration_File {
                 this.channels[this.index].secondary_calibration = BitConverter.ToSingle(b, 0);
             }
         }
+        // A calculation channel's id carries the collection order index of its source channel in
+        // its low 7 bits; bit 7 marks the second channel of a pair (imaginary part, Q or time).
+        public int dmaOrder() { return channel_id & 0x7F; }
+        public bool isAssociatedChannel() { return (channel_id & 0x80) != 0; }
+        // The top two bits of calc_and_ivpair give a calculation output's kind: 0x40 phasor, 0x80
+        // frequency, 0xC0 power, neither a direct (DC) value.
+        public bool doPhasor() { return (calc_and_ivpair & 0xC0) == 0x40; }
+        public bool doFrequency() { return (calc_and_ivpair & 0xC0) == 0x80; }
+        public bool doPower() { return (calc_and_ivpair & 0xC0) == 0xC0; }
+        public bool doDC() { return (calc_and_ivpair & 0xC0) == 0; }
+        public bool doMagnitude() { return is_magnitude; }
         public int program_index {
             // The upper 11 bits of the channel id select the program.
             get { return channel_id >> 5; }
@@ -240,6 +251,8 @@ namespace System_Configuration_File {
             channels = new channel_t[1];
             index = 0;
             IntPtr ptr = Marshal.AllocHGlobal(Marshal.SizeOf(source.channel));
+            // Zeroed first: Mono's marshaller writes a char array only up to its first NUL.
+            Marshal.Copy(new byte[Marshal.SizeOf(source.channel)], 0, ptr, Marshal.SizeOf(source.channel));
             // Marshalling round-trip copies the fixed-size char arrays inside the struct as well
             // as the plain fields.
             Marshal.StructureToPtr(source.channel, ptr, true);

@@ -1,10 +1,10 @@
 namespace System_Configuration_File {
     /// <summary>
-    /// Holds its own copy of the struct, so setters change only this copy; the collection order
-    /// array is still shared.
+    /// Works on the file's own record, so what is set here is what SCF_File.Save writes.
     /// </summary>
     internal class SCF_CollectionInfo {
-        private collection_info_t collection_info;
+        private SCF_File scf;
+        private ref collection_info_t collection_info => ref scf.scf_binary.collection_info;
         public collection_info_t CollectionInfo { get { return collection_info; } }
         public ushort channel_count {
             get { return collection_info.channel_count; }
@@ -25,8 +25,8 @@ namespace System_Configuration_File {
         }
 
         public ushort[] collection_order { get { return collection_info.collection_order; } }
-        public SCF_CollectionInfo(collection_info_t scf_collection_info) {
-            collection_info = scf_collection_info;
+        public SCF_CollectionInfo(SCF_File scf_file) {
+            scf = scf_file;
         }
     }
 }

@@ -2,11 +2,11 @@ using System.Windows.Controls;
 
 namespace System_Configuration_File {
     /// <summary>
-    /// Wraps its own copy of the header struct, so changes are not seen by the file until that copy
-    /// is written back.
+    /// Works on the file's own header record, so what is set here is what SCF_File.Save writes.
     /// </summary>
     internal class SCF_ConfigurationInfo {
-        private configuration_info_t configuration_info;
+        private SCF_File scf;
+        private ref configuration_info_t configuration_info => ref scf.scf_binary.configuration_info;
         public ushort irigb_offset {
             get { return configuration_info.irigb_offset; }
             set { configuration_info.irigb_offset = value; }
@@ -63,8 +63,8 @@ namespace System_Configuration_File {
             get { return configuration_info.flags; }
             set { configuration_info.flags = value; }
         }
-        public SCF_ConfigurationInfo(configuration_info_t scf_config_info) {
-            configuration_info = scf_config_info;
+        public SCF_ConfigurationInfo(SCF_File scf_file) {
+            scf = scf_file;
         }
         private string GetSCF_Type() {
             string[] types = new[] { "DFR", "undefined", "IED 01", "IED 02", "COM MTI", "Continuous" };

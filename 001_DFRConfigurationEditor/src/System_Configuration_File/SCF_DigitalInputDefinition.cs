@@ -71,6 +71,8 @@ namespace System_Configuration_File {
         public SCF_DigitalInputDefinition(SCF_DigitalInputDefinition digital_input) {
             // Copies by marshalling so the clone has its own char arrays.
             IntPtr ptr = Marshal.AllocHGlobal(Marshal.SizeOf(digital_input.digital));
+            // Zeroed first: Mono's marshaller writes a char array only up to its first NUL.
+            Marshal.Copy(new byte[Marshal.SizeOf(digital_input.digital)], 0, ptr, Marshal.SizeOf(digital_input.digital));
             Marshal.StructureToPtr(digital_input.digital, ptr, true);
             discrete_digital = Marshal.PtrToStructure<discrete_digital_t>(ptr);
             Marshal.FreeHGlobal(ptr);

@@ -74,4 +74,34 @@ namespace Trigger_Configuration_File
             return str;
         }
     }
+
+    /// <summary>
+    /// Input dispatch actions, one per collected channel, by their PSEG entries. CDC_Program
+    /// reads the list up to FREQ_no_data_out and takes FREQ_no_digital_code_out as the IRIG-B
+    /// word.
+    /// </summary>
+    internal enum cdc_completion_t : ushort
+    {
+        FREQ_todo_5s = PSEG.dummy_in,
+        FREQ_no_data_out = PSEG.endthis,
+        FREQ_sSum = PSEG.direct,
+        FREQ_sPositive_60 = PSEG.phasors,
+        FREQ_no_error_code_out = PSEG.do_digitals,
+        FREQ_no_digital_code_out = PSEG.tcdigits
+    }
+
+    /// <summary>
+    /// Output dispatch actions by their PSEG entries. CDC_Program reads the list up to
+    /// return_to_main; sSplitTimeStamp carries a tick count, not an address.
+    /// </summary>
+    internal enum cdc_subroutine_t : ushort
+    {
+        sSplitTimeStamp = PSEG.dispatchn,
+        sSum = PSEG.send_rounded,
+        sPositive_Magnitude = PSEG.send_squared_rounded,
+        sPositive_Phasor = PSEG.send_2words,
+        sPositive_Frequency = PSEG.frequency,
+        DIGITAL_FILTER = PSEG.send_dgtl,
+        return_to_main = PSEG.send_time
+    }
 }

@@ -30,7 +30,7 @@ namespace Trigger_Configuration_File
         public bool valid { get; }
         public int index => tcf_prog.index;
 
-        private program_t program => tcf_prog.program;
+        private ref program_t program => ref tcf_prog.program;
 
         public byte[] uart_program => tcf_prog.dcm_program;
         
@@ -272,7 +272,7 @@ namespace Trigger_Configuration_File
             IntPtr p = Marshal.AllocHGlobal( nb );
             Marshal.StructureToPtr( cdc_dseg, p, false );
             // Writes the CDC settings back into the dseg object in place, replacing its fields.
-            Marshal.PtrToStructure( p, tcf_prog.program.dseg );
+            tcf_prog.program.dseg = Marshal.PtrToStructure<dseg_t>( p );
             Marshal.FreeHGlobal( p );
         }
 

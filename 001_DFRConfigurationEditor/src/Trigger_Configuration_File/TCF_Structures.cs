@@ -1,3 +1,4 @@
+using System;
 using System.Runtime;
 using System.Runtime.InteropServices;
 
@@ -157,6 +158,13 @@ namespace Trigger_Configuration_File
     [StructLayout(LayoutKind.Sequential, Pack = 1)]
     internal struct cdc_action_t
     {
+        // Output actions of the three-phase and power calculations, by their PSEG entries.
+        public const ushort PMU_PROCESS_PQ = PSEG.powers;
+        public const ushort PMU_PROCESS_M3 = PSEG.pos_send_sqr;
+        public const ushort PMU_PROCESS_P3 = PSEG.pos_send;
+        public const ushort PMU_PROCESS_Freq3 = PSEG.frequency3;
+        public const ushort PMU_PROCESS_P33 = PSEG.powers33;
+
         public ushort action;
         public ushort data_ptr;
     }
@@ -550,4 +558,244 @@ namespace Trigger_Configuration_File
         public short hi_volt;
     }
 
+
+    /// <summary>
+    /// A fault program's 32 data-segment words in the order PolyEdit's FltDsegStr gives them,
+    /// SIGN at word 0 to PhB at word 29, then two spare words: 64 bytes.
+    /// </summary>
+    [StructLayout(LayoutKind.Sequential, Pack = 1)]
+    internal struct dseg_t
+    {
+        public ushort SIGN;
+        public ushort ZERO;
+        public ushort FFF0;
+        public ushort ALL_ONES;
+        public ushort Crr;
+        public ushort Cri;
+        public ushort Crd;
+        public ushort Cir;
+        public ushort Cii;
+        public ushort Cid;
+        public ushort seq0;
+        public ushort seq1;
+        public ushort seq2;
+        public ushort seq3;
+        public ushort seq4;
+        public ushort seq5;
+        public ushort THIRD;
+        public ushort COSLIM;
+        public ushort Fshift;
+        public ushort Freq1;
+        public ushort Freq2;
+        public ushort Ffact;
+        public ushort VUP;
+        public ushort VDN;
+        public ushort VOLTS;
+        public ushort FAULT0;
+        public ushort INDATA;
+        public ushort COS;
+        public ushort BIAS;
+        public ushort PhB;
+        ushort spare30;
+        ushort spare31;
+    }
+
+
+    /// <summary>
+    /// The same 64 bytes as dseg_t, read as a continuous (CDC) program's settings. The fourteen
+    /// named words come first; the rest are spare.
+    /// </summary>
+    [StructLayout(LayoutKind.Sequential, Pack = 1)]
+    internal struct cdc_dseg_t
+    {
+        public short TIME_SPACING;
+        public short TIME_SHIFT;
+        public short uFreq;
+        public short uPower;
+        public short uDirect;
+        public ushort FREQSHIFT;
+        public ushort POWERSCALE;
+        public ushort FREQSCALE;
+        public ushort FREQ_HOLD_OFF;
+        public short ADC_OFFSET;
+        public short DIGITAL_ADDRESS;
+        public short NO_TO_CLEAR;
+        public short NO_TO_XFER;
+        public short SEQUESTER_ADDRESS;
+        [MarshalAs(UnmanagedType.ByValArray, SizeConst = 18)]
+        ushort[] spare;
+    }
+
+
+    /// <summary>
+    /// The same 64 bytes as dseg_t, read as a PMU program's settings: the filter and scaling
+    /// words in cdc_dseg_t's places, the rest spare.
+    /// </summary>
+    [StructLayout(LayoutKind.Sequential, Pack = 1)]
+    internal struct pmu_dseg_t
+    {
+        public short TIME_SPACING;
+        public short TIME_SHIFT;
+        public short uFreq;
+        public short uPower;
+        public short uDirect;
+        public ushort FREQSHIFT;
+        public ushort POWERSCALE;
+        public ushort FREQSCALE;
+        public ushort FREQ_HOLD_OFF;
+        public short ADC_OFFSET;
+        [MarshalAs(UnmanagedType.ByValArray, SizeConst = 22)]
+        public ushort[] spare;
+    }
+
+
+    /// <summary>
+    /// 16 words, 32 bytes. Word 3 holds the entry the DSP dispatches to and word 4 the start of
+    /// the output dispatch list, as a DSP address (xseg index + 1536).
+    /// </summary>
+    [StructLayout(LayoutKind.Sequential, Pack = 1)]
+    internal struct gseg_t
+    {
+        ushort gseg0;
+        ushort gseg1;
+        ushort gseg2;
+        public ushort dispatch;
+        public ushort disp_start;
+        [MarshalAs(UnmanagedType.ByValArray, SizeConst = 11)]
+        ushort[] gseg5;
+    }
+
+
+    /// <summary>
+    /// The recorder block, 382 bytes, in the order PolyEdit reads it (RecorderStruct). Text is
+    /// kept as raw bytes, so a byte above 127 reads back unchanged.
+    /// </summary>
+    [StructLayout(LayoutKind.Sequential, Pack = 1)]
+    internal struct recorder_t
+    {
+        [MarshalAs(UnmanagedType.ByValArray, SizeConst = 256)]
+        byte[] dummy1;
+        public uint timestamp;                  // SCF_Time
+        public ushort scm_sample_clock_rate;    // RTC_Sample_rate
+        public ushort scm_cable_delay;          // RTC_Cable_delay
+        public ushort scm_glitch_filter;        // RTC_Glitch_cntr
+        public int scm_irigb_out_shift;         // RTC_Irigb_out_shift
+        [MarshalAs(UnmanagedType.ByValArray, SizeConst = 10)]
+        byte[] dummy2;
+        /// <summary>
+        /// PolyEdit leaves this byte alone: bit 0 inhibits the IRIG-B alarm, bit 1 the mass
+        /// storage alarm, bit 2 selects odd IRIG-B input parity.
+        /// </summary>
+        byte options;
+        /// <summary>
+        /// Bit 1 selects the fast IRIG-B state; bits 4 and 5 the dial-out option.
+        /// </summary>
+        byte call_and_time;
+        /// <summary>
+        /// COM1 speed code in the low nibble, COM2 in the high; a code is 115200 / bps, 0 read
+        /// as 6 (19200).
+        /// </summary>
+        byte portspeeds;
+        byte floppy;
+        public ushort memory_limit;
+        public ushort overwrite_mask;
+        [MarshalAs(UnmanagedType.ByValArray, SizeConst = 32)]
+        byte[] station;
+        [MarshalAs(UnmanagedType.ByValArray, SizeConst = 4)]
+        byte[] label;
+        [MarshalAs(UnmanagedType.ByValArray, SizeConst = 50)]
+        byte[] phone;
+        /// <summary>
+        /// Modem type in bits 5-7, modem port in bits 3-4, modem port speed in bits 0-2.
+        /// </summary>
+        public byte modem;
+        byte overview_compression;
+        short overview_set;
+        public byte irigb_offset;
+        public byte irigb_mask;
+        /// <summary>
+        /// The IRIG-B rate; PolyEdit shows a negative value as non-inverted.
+        /// </summary>
+        short irigb_rate;
+
+        public string station_name { get { return GetText(station); } set { SetText(station, value); } }
+        public string record_label { get { return GetText(label); } set { SetText(label, value); } }
+        public string dial_string { get { return GetText(phone); } set { SetText(phone, value); } }
+
+        public bool irigb_inverted {
+            get { return irigb_rate >= 0; }
+            set { if(value != irigb_inverted) irigb_rate = (short)-irigb_rate; }
+        }
+        public bool irigb_alarm_inhibit {
+            get { return (options & 0x01) != 0; }
+            set { options = (byte)(value ? options | 0x01 : options & ~0x01); }
+        }
+        public bool mass_storage_alarm_inhibit {
+            get { return (options & 0x02) != 0; }
+            set { options = (byte)(value ? options | 0x02 : options & ~0x02); }
+        }
+        public bool scm_odd_parity {
+            get { return (options & 0x04) != 0; }
+            set { options = (byte)(value ? options | 0x04 : options & ~0x04); }
+        }
+
+        public int com1_port_speed {
+            get { return PortSpeed(portspeeds & 0x0F); }
+            set { portspeeds = (byte)((portspeeds & 0xF0) | PortCode(value)); }
+        }
+        public int com2_port_speed {
+            get { return PortSpeed(portspeeds >> 4); }
+            set { portspeeds = (byte)((portspeeds & 0x0F) | (PortCode(value) << 4)); }
+        }
+        private static int PortSpeed(int code) { return 115200 / (code == 0 ? 6 : code); }
+        private static int PortCode(int speed) { return speed > 0 ? (115200 / speed) & 0x0F : 6; }
+
+        // The texts PolyEdit shows for the modem byte's fields.
+        public string modem_type {
+            get {
+                switch(modem & 0xE0) {
+                    case 0x00: return "Telebit Trailblazer";
+                    case 0x40: return "Telebit Worldblazer";
+                    case 0x80: return "Hayes Ultra";
+                    case 0x20: return "US Robotics Compatible";
+                    default: return "No default initialization";
+                }
+            }
+        }
+        public string modem_port {
+            get { return new[] { "Host Port (COM 0)", "Recorder COM1 (AUX COM)", "Recorder COM2", "Recorder COM3 (Internal)" }[(modem >> 3) & 0x03]; }
+        }
+        public int modem_port_speed {
+            get {
+                switch(modem & 0x07) {
+                    case 0: return 19200;
+                    case 5: return 38400;
+                    case 4: return 57600;
+                    default: return 9600;
+                }
+            }
+        }
+        public string dial_out_until {
+            get { return new[] { "Anybody is reached", "A Master is reached", "Master1 is reached", "Disabled" }[(call_and_time >> 4) & 0x03]; }
+        }
+        /// <summary>
+        /// Takes the dial-out bits (0x00, 0x10, 0x20 or 0x30) and keeps the IRIG-B state bit.
+        /// </summary>
+        public void SetDialOutUntil(byte value)
+        {
+            call_and_time = (byte)((call_and_time & ~0x30) | (value & 0x30));
+        }
+
+        private static string GetText(byte[] bytes)
+        {
+            string text = new string(Array.ConvertAll(bytes, b => (char)b));
+            return text.Split('\0')[0];
+        }
+        private static void SetText(byte[] bytes, string text)
+        {
+            // Cut to the field and padded with NULs.
+            for(int i = 0; i < bytes.Length; i++)
+                bytes[i] = i < text.Length ? (byte)text[i] : (byte)0;
+        }
+    }
 }
