@@ -17,7 +17,10 @@ namespace DFR_Configuration_Editor.Model
             AC_Current = 0,
             AC_Voltage_pn = 4,
             AC_Voltage_pp = 12,
-            DC = 8
+            DC = 8,
+            // Other names of the AC current code.
+            AC = AC_Current,
+            CURRENT = AC_Current
         };
 
         /// <summary>

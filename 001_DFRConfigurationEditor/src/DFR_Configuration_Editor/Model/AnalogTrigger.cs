@@ -1,6 +1,6 @@
 namespace DFR_Configuration_Editor.Model
 {
-    using Memory;
+    using static Memory;
     using System;
     using System.Collections.Generic;
     using System.Linq;
@@ -82,7 +82,7 @@ namespace DFR_Configuration_Editor.Model
         /// <summary>
         /// Maximum analog record length. [ms]
         /// </summary>
-        public double Tmax = Math.Round((UInt16.MaxValue * 1000) / Properties.sample_clock, 1);
+        public double Tmax = Math.Round((UInt16.MaxValue * 1000.0) / Properties.sample_clock, 1);
         #region new trigger properties <v2.0.24>
         /// <summary>
         /// Trigger Type, see Analog.TriggerType
@@ -1014,7 +1014,7 @@ namespace DFR_Configuration_Editor.Model
         {
             // Same formula as the field initializer. Values limited by Tmax are revalidated
             // against the new bound below.
-            Tmax = Math.Round((UInt16.MaxValue * 1000) / Properties.sample_clock, 1);
+            Tmax = Math.Round((UInt16.MaxValue * 1000.0) / Properties.sample_clock, 1);
             if (op_limit > Tmax)
             {
                 // Goes through the setter, which at or above Tmax sets force_max instead of

@@ -7,7 +7,7 @@ using System.Windows.Input;
 using DFR_Configuration_Editor.Model;
 using DFR_Configuration_Editor.Model.Extensions;
 using DFR_Configuration_Editor.ViewModel;
-using DFR_Configuration_Editor.ViewModel.Metrics;
+using static DFR_Configuration_Editor.ViewModel.Metrics;
 
 namespace DFR_Configuration_Editor.View {
     /// <summary>

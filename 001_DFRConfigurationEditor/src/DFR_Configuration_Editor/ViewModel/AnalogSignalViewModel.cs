@@ -8,12 +8,15 @@ using System.Text.RegularExpressions;
 using System.Windows;
 using System.Linq;
 using DFR_Configuration_Editor.Model;
-using DFR_Configuration_Editor.Model.Analog;
+using static DFR_Configuration_Editor.Model.Analog;
 using DFR_Configuration_Editor.Dialogs;
 using System.Windows.Controls;
-using DFR_Configuration_Editor.Model.Information;
+using static DFR_Configuration_Editor.Model.Information;
 using System_Configuration_File;
 using Trigger_Configuration_File;
+// SignalType and TriggerType here are the Analog enums, not the dialogs of the same names.
+using SignalType = DFR_Configuration_Editor.Model.Analog.SignalType;
+using TriggerType = DFR_Configuration_Editor.Model.Analog.TriggerType;
 
 namespace DFR_Configuration_Editor.ViewModel
 {

@@ -1,0 +1,95 @@
+using System;
+using System.Collections.Generic;
+using System.Runtime.CompilerServices;
+
+namespace DFR_Configuration_Editor.Model
+{
+    /// <summary>
+    /// Singleton model of the CDC (DDR) processor board's settings.
+    /// </summary>
+    class CDCProcessor : UndoableBaseModel
+    {
+        /// <summary>
+        /// Serial speeds of the board; the value is the baud rate.
+        /// </summary>
+        public enum ComPortSpeed
+        {
+            bps57600 = 57600,
+            bps115200 = 115200,
+            bps230400 = 230400
+        };
+
+        /// <summary>
+        /// An unknown baud rate gives the default, 230400.
+        /// </summary>
+        public static ComPortSpeed GetComPortSpeed(int baud_rate)
+        {
+            return Enum.IsDefined(typeof(ComPortSpeed), baud_rate) ? (ComPortSpeed)baud_rate : ComPortSpeed.bps230400;
+        }
+
+        int fBoardNumber;
+        ComPortSpeed fComPortSpeed;
+        int fIrigbOffset;
+        int fIrigbMask;
+        short fTimeSpacing;
+        double fDirectCurrentTc;
+        double fPowerTc;
+        UInt16 fPowerScale;
+        double fFrequencyTc;
+        UInt16 fFrequencyScale;
+        UInt16 fFrequencyShift;
+        double fFrequencyHoldOff;
+        short fAdcOffset;
+
+        /// <summary>
+        /// Records the old value for undo, stores the new one and announces it.
+        /// </summary>
+        void Set<T>(ref T field, T value, [CallerMemberName] string propertyName = null)
+        {
+            if (EqualityComparer<T>.Default.Equals(field, value)) return;
+            PushUndoRedo(this, field, propertyName);
+            field = value;
+            OnPropertyChanged(propertyName);
+        }
+
+        public int board_number { get => fBoardNumber; set => Set(ref fBoardNumber, value); }
+
+        public ComPortSpeed comPortSpeed
+        {
+            get => fComPortSpeed;
+            set { Set(ref fComPortSpeed, value); OnPropertyChanged(nameof(baud_rate)); }
+        }
+
+        public int baud_rate => (int)fComPortSpeed;
+
+        public int irigb_offset { get => fIrigbOffset; set => Set(ref fIrigbOffset, value); }
+        public int irigb_mask { get => fIrigbMask; set => Set(ref fIrigbMask, value); }
+        public short time_spacing { get => fTimeSpacing; set => Set(ref fTimeSpacing, value); }
+        public double direct_current_tc { get => fDirectCurrentTc; set => Set(ref fDirectCurrentTc, value); }
+        public double power_tc { get => fPowerTc; set => Set(ref fPowerTc, value); }
+        public UInt16 power_scale { get => fPowerScale; set => Set(ref fPowerScale, value); }
+        public double frequency_tc { get => fFrequencyTc; set => Set(ref fFrequencyTc, value); }
+        public UInt16 frequency_scale { get => fFrequencyScale; set => Set(ref fFrequencyScale, value); }
+        public UInt16 frequency_shift { get => fFrequencyShift; set => Set(ref fFrequencyShift, value); }
+        public double frequency_hold_off { get => fFrequencyHoldOff; set => Set(ref fFrequencyHoldOff, value); }
+        public short adc_offset { get => fAdcOffset; set => Set(ref fAdcOffset, value); }
+
+        static CDCProcessor instance = null;
+        static object sync_lock = new object();
+
+        CDCProcessor() { }
+
+        public static CDCProcessor Properties
+        {
+            get
+            {
+                lock (sync_lock)
+                {
+                    if (instance == null)
+                        instance = new CDCProcessor();
+                }
+                return instance;
+            }
+        }
+    }
+}
