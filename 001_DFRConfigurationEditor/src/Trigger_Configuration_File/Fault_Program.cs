@@ -17,15 +17,15 @@ namespace Trigger_Configuration_File
         private readonly double scan_rate;
 
         /// <summary>
-        /// One entry per scanned word, in list order from the list head.
+        /// One entry per scanned word, in list order from the list head; the end of scan entry
+        /// is the last.
         /// </summary>
         private List<Entry> entries = new List<Entry>();
 
         /// <summary>
         /// A channel's dispatch_list_index (its line among the board's collected channels) and
         /// its entry differ by PolyEdit's ScreenLineToTriggerLine: the entry is 3 further on, 2
-        /// when the list's second entry is a digital one, wrapping at the end of the list. A list
-        /// built from nothing has no offset.
+        /// when the list's second entry is a digital one, wrapping at the end of scan entry.
         /// </summary>
         private int rotation;
 
@@ -35,11 +35,11 @@ namespace Trigger_Configuration_File
         /// </summary>
         private Entry head = new Entry { action = 64181 };
         private ushort[] freq_data = new ushort[12];
-        private int freq_entry = -1;
+        private Entry freq_source;
         private int freq_offset;
 
         // entry the DSP starts its scan with (gseg.disp_start)
-        private int start_entry;
+        private Entry start;
 
         public int index => tcf_prog.index;
 
@@ -72,7 +72,7 @@ namespace Trigger_Configuration_File
             public ushort oplim0;
             public ushort oplim;
             public ushort[] block = new ushort[0];
-            public int phase_c = -1;    // LINE: the entry whose three phase block it reads
+            public Entry phase_c;       // LINE: the entry whose three phase block it reads
             public int phase_offset;
             public int code => action - 64000;
             public int words => sizes.TryGetValue(code, out int[] s) ? s[0] : 2;
@@ -89,9 +89,9 @@ namespace Trigger_Configuration_File
 
             // Walk from the scan start to the end of scan entry; its data word points at the
             // last word of the list, which holds the address of the list head.
-            int start = g[4] - 1536;
-            if (start < 0 || start > 510) return;
-            int n = start;
+            int first = g[4] - 1536;
+            if (first < 0 || first > 510) return;
+            int n = first;
             while (n < 511 && x[n + 1] != 64000)
                 n += new Entry { action = x[n + 1] }.words;
             if (n >= 511) return;
@@ -100,7 +100,7 @@ namespace Trigger_Configuration_File
             int list = x[restart] - 1536;
             if (list < 0 || list > 505) return;
 
-            head = ReadEntry(x, list);
+            head = ReadEntry(x, list, 6);
             int fd = head.data_ptr - 1536;
             if (fd >= 0 && fd + 12 <= 512)
                 Array.Copy(x, fd, freq_data, 0, 12);
@@ -108,8 +108,8 @@ namespace Trigger_Configuration_File
             n = list + 6;
             while (n < 511)
             {
-                if (n == start) start_entry = entries.Count;
-                Entry e = ReadEntry(x, n);
+                Entry e = ReadEntry(x, n, 0);
+                if (n == first) start = e;
                 e.block = new ushort[BlockWords(e.code)];
                 int b = e.data_ptr - 1536;
                 if (e.block.Length > 0 && b >= 0 && b + e.block.Length <= 512)
@@ -118,23 +118,20 @@ namespace Trigger_Configuration_File
                 n += e.words;
                 if (e.action == 64000) break;
             }
-
-            if (entries.Count > 1)
-                rotation = (IsDigital(entries[1]) ? 2 : 3) % entries.Count;
+            if (Lines > 1)
+                rotation = (IsDigital(entries[1]) ? 2 : 3) % Lines;
 
             // Line entries read a phase of another entry's three phase block; the frequency
             // trigger reads a value in a volts block.
-            for (int i = 0; i < entries.Count; ++i)
+            foreach (Entry e in entries)
             {
-                Entry e = entries[i];
                 if (e.code == 496)
                 {
-                    for (int j = 0; j < entries.Count; ++j)
+                    foreach (Entry c in entries)
                     {
-                        Entry c = entries[j];
                         if (c.block.Length > 0 && e.data_ptr > c.data_ptr && e.data_ptr < c.data_ptr + c.block.Length)
                         {
-                            e.phase_c = j;
+                            e.phase_c = c;
                             e.phase_offset = e.data_ptr - c.data_ptr;
                         }
                     }
@@ -143,16 +140,17 @@ namespace Trigger_Configuration_File
                 if (((e.code == 87 || e.code == 203) && d == 1)
                     || ((e.code == 500 || e.code == 508) && (d == 1 || d == 3 || d == 5 || d == 13)))
                 {
-                    freq_entry = i;
+                    freq_source = e;
                     freq_offset = d;
                 }
             }
         }
 
-        private static Entry ReadEntry(ushort[] x, int n)
+        // words: 6 for the list head, else by the action
+        private static Entry ReadEntry(ushort[] x, int n, int words)
         {
             Entry e = new Entry { data_ptr = x[n], action = x[n + 1] };
-            if (e.words == 6 && n + 5 < 512)
+            if ((words == 6 || e.words == 6) && n + 5 < 512)
             {
                 e.blockX = x[n + 2];
                 e.blockY = x[n + 3];
@@ -166,22 +164,25 @@ namespace Trigger_Configuration_File
 
         private static bool IsDigital(Entry e) => e.code == 297 || e.code == 329 || e.code == 68;
 
-        // dispatch list index -> entry, and back
-        private int RowOf(int line) => (rotation == 0 || line >= entries.Count) ? line : (line + rotation) % entries.Count;
+        // entries other than the end of scan
+        private int Lines => (entries.Count > 0 && entries[entries.Count - 1].action == 64000) ? entries.Count - 1 : entries.Count;
 
-        private int LineOf(int row) => (rotation == 0 || row < 0) ? row : (row - rotation + entries.Count) % entries.Count;
+        // dispatch list index -> entry, and back
+        private int RowOf(int line) => (rotation == 0 || line >= Lines) ? line : (line + rotation) % Lines;
+
+        private int LineOf(int row) => (rotation == 0 || row < 0 || row >= Lines) ? row : (row - rotation + Lines) % Lines;
 
         /// <summary>
         /// The entry at a dispatch list index; the list grows with off entries to reach it.
         /// </summary>
         private Entry Row(int ndx)
         {
-            while (entries.Count <= ndx)
-                entries.Add(new Entry { action = 64000 + 272 });
+            while (Lines <= ndx)
+                entries.Insert(Lines, new Entry { action = 64000 + 272 });
             return entries[RowOf(ndx)];
         }
 
-        private Entry Find(int ndx) => (ndx >= 0 && ndx < entries.Count) ? entries[RowOf(ndx)] : null;
+        private Entry Find(int ndx) => (ndx >= 0 && ndx < Lines) ? entries[RowOf(ndx)] : null;
 
         private ushort Word(int ndx, int word)
         {
@@ -197,30 +198,41 @@ namespace Trigger_Configuration_File
 
         /// <summary>
         /// Lays out the xseg as PolyEdit does: the data blocks from word 0, the freq_data record,
-        /// the list head, the dispatch entries, and a last word holding the list head's address.
-        /// The frequency trigger reads the volts of the entry at freq_index (-1 keeps its source).
+        /// the list head, the dispatch entries with the end of scan last, and a last word
+        /// holding the list head's address. The frequency trigger reads the volts of the entry
+        /// at freq_index (-1 keeps its source).
         /// </summary>
         public void CompileXSEG(int freq_index)
         {
-            if (entries.Count == 0 || entries[entries.Count - 1].action != 64000)
-                entries.Add(new Entry { action = 64000 });
-
-            if (freq_index >= 0 && freq_index < entries.Count)
+            Entry f = Find(freq_index);
+            if (f != null && (f.code == 87 || f.code == 203))
             {
-                Entry f = Find(freq_index);
-                if (f.code == 87 || f.code == 203)
-                {
-                    freq_entry = RowOf(freq_index);
-                    freq_offset = 1;
-                    freq_data[0] = (ushort)(f.block[0] - 3);
-                }
-                else if (f.code == 500 || f.code == 508)
-                {
-                    freq_entry = RowOf(freq_index);
-                    freq_offset = 13;
-                    freq_data[0] = (ushort)(f.block[0] - 4);
-                }
+                freq_source = f;
+                freq_offset = 1;
+                freq_data[0] = (ushort)(f.block[0] - 3);
             }
+            else if (f != null && (f.code == 500 || f.code == 508))
+            {
+                freq_source = f;
+                freq_offset = 13;
+                freq_data[0] = (ushort)(f.block[0] - 4);
+            }
+
+            // Entries in line order, then placed so that the entry of line 0 comes 3 (or 2,
+            // when the second entry is digital) into the list, the way PolyEdit reads it.
+            int lines = Lines;
+            List<Entry> by_line = new List<Entry>();
+            for (int l = 0; l < lines; ++l) by_line.Add(entries[RowOf(l)]);
+            Entry end = lines < entries.Count ? entries[lines] : new Entry { action = 64000 };
+            rotation = 0;
+            if (lines > 1)
+            {
+                rotation = 3 % lines;
+                if (IsDigital(by_line[(1 - rotation + lines) % lines])) rotation = 2 % lines;
+            }
+            entries = new List<Entry>();
+            for (int r = 0; r < lines; ++r) entries.Add(by_line[(r - rotation + lines) % lines]);
+            entries.Add(end);
 
             ushort[] x = tcf_prog.program.xseg;
             Array.Clear(x, 0, x.Length);
@@ -237,11 +249,11 @@ namespace Trigger_Configuration_File
             }
             foreach (Entry e in entries)
             {
-                if (e.code == 496 && e.phase_c >= 0 && e.phase_c < entries.Count && entries[e.phase_c].block.Length > 0)
-                    e.data_ptr = (ushort)(entries[e.phase_c].data_ptr + e.phase_offset);
+                if (e.code == 496 && e.phase_c != null && e.phase_c.block.Length > 0 && entries.Contains(e.phase_c))
+                    e.data_ptr = (ushort)(e.phase_c.data_ptr + e.phase_offset);
             }
-            if (freq_entry >= 0 && freq_entry < entries.Count && entries[freq_entry].block.Length > freq_offset)
-                freq_data[1] = (ushort)(entries[freq_entry].data_ptr + freq_offset);
+            if (freq_source != null && entries.Contains(freq_source) && freq_source.block.Length > freq_offset)
+                freq_data[1] = (ushort)(freq_source.data_ptr + freq_offset);
 
             int list = n + 12;
             int last = list + 6;
@@ -255,13 +267,12 @@ namespace Trigger_Configuration_File
             n += 6;
 
             ushort[] g = Words(tcf_prog.program.gseg);
-            g[4] = (ushort)(1536 + list + 6);
+            if (start == null || !entries.Contains(start)) start = entries[RowOf(0)];
             g[6] = 0x61;
             g[8] = 0x61;
-            for (int i = 0; i < entries.Count; ++i)
+            foreach (Entry e in entries)
             {
-                Entry e = entries[i];
-                if (i == start_entry) g[4] = (ushort)(1536 + n);
+                if (e == start) g[4] = (ushort)(1536 + n);
                 if (e.action == 64000) e.data_ptr = (ushort)(1536 + last);
                 WriteEntry(x, n, e, e.words);
                 n += e.words;
@@ -320,8 +331,6 @@ namespace Trigger_Configuration_File
                 Marshal.FreeHGlobal(p);
             }
         }
-
-        private ref dseg_t dseg => ref tcf_prog.program.dseg;
 
         #endregion
 
@@ -470,7 +479,7 @@ namespace Trigger_Configuration_File
             {
                 e.action = (ushort)(64000 + type);
                 e.block = new ushort[BlockWords(type)];
-                e.phase_c = -1;
+                e.phase_c = null;
             }
             if (e.block.Length > 0)
                 e.block[0] = FltCode(channel_id, !(type == 297 || type == 329 || type == 68));
@@ -493,15 +502,17 @@ namespace Trigger_Configuration_File
         /// </summary>
         public void SetPhaseC(int ndx, int phase, int phase_c_ndx)
         {
+            Row(Math.Max(ndx, phase_c_ndx));
             Entry e = Row(ndx);
-            Row(phase_c_ndx);
-            e.phase_c = RowOf(phase_c_ndx);
+            e.phase_c = phase_c_ndx < 0 ? null : Row(phase_c_ndx);
             e.phase_offset = phase == 1 ? 5 : phase == 2 ? 3 : 1;
         }
 
         #endregion
 
         #region fault processor (dseg)
+
+        private ref dseg_t dseg => ref tcf_prog.program.dseg;
 
         public short adc_offset
         {
@@ -585,7 +596,8 @@ namespace Trigger_Configuration_File
             set
             {
                 if (!(value > 0 && value < 1)) return;
-                // cycle frequency: the base frequency, 60 Hz when there is none
+                // PolyEdit's Bp works at the line frequency; the program's own is its base
+                // frequency, 60 Hz when there is none
                 double fpsf = base_frequency > 0 ? base_frequency : 60.0;
                 double del2 = value;
                 double del = 2 * Math.PI / (scan_rate / fpsf);
@@ -620,7 +632,7 @@ namespace Trigger_Configuration_File
         /// The dispatch list index of the entry whose volts the frequency trigger reads; -1 when
         /// it is off or reads none.
         /// </summary>
-        public int GetFreqTrigger_DispatchListIndex() => head.action == 64181 ? -1 : LineOf(freq_entry);
+        public int GetFreqTrigger_DispatchListIndex() => (head.action == 64181 || freq_source == null) ? -1 : LineOf(entries.IndexOf(freq_source));
 
         public void SetFreqTrigger_Type(byte type, int channel_id)
         {
