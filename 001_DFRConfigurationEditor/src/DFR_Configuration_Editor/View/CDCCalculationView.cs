@@ -426,7 +426,7 @@ namespace DFR_Configuration_Editor.View
                     foreach (CDCCalculation calc in lvCDCCalcs.SelectedItems)
                     {
                         // Any signal type other than current gets "V".
-                        calc.description = ch + (calc.signal.signalType == Signal.SignalType.current ? "I" : "V") + calc.phase;
+                        calc.description = ch + (calc.signal.signalType == Analog.SignalType.AC_Current ? "I" : "V") + calc.phase;
                     }
                 }
                 else

@@ -251,11 +251,11 @@ namespace DFR_Configuration_Editor.ViewModel
         {
             get
             {
-                // Without a valid current cell the text is a placeholder; otherwise DC current
+                // Without a valid current cell the text is a placeholder; otherwise current
                 // channels show Amps and all others Volts.
                 return !(current_cell.IsValid)
                     ? "horses"
-                    : ((SignalType)(current_cell.Item as AnalogSignal).signalType == SignalType.DC_Current)
+                    : ((SignalType)(current_cell.Item as AnalogSignal).signalType == SignalType.AC_Current)
                       ? "Amps"
                       : "Volts";
             }
