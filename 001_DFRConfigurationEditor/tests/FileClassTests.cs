@@ -178,7 +178,7 @@ namespace DFR_Configuration_Editor.Tests
             Assert.Equal(new[] { event_id, (ushort)(event_id | 128) }, read.digital_inputs.Select(d => d.channel_id).Distinct());
         }
 
-        private static ushort Crc(byte[] b)
+        internal static ushort Crc(byte[] b)
         {
             ushort disk = 0;
             for (int i = 0; i < 8190; i++)

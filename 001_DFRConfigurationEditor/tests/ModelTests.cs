@@ -16,10 +16,10 @@ namespace DFR_Configuration_Editor.Tests
         public void Dispose() { Directory.Delete(dir, true); }
 
         /// <summary>
-        /// Writes an SCF, TCF and CCF made from scratch for 16 analogs and builds the
-        /// configuration from the files read back, as Import does.
+        /// Writes an SCF, TCF and CCF made from scratch for 16 analogs into dir, with what edit
+        /// sets besides, and builds the configuration from the files read back, as Import does.
         /// </summary>
-        DFRconfig ImportFromScratch()
+        internal static DFRconfig ImportFromScratch(string dir, Action<SCF_File, TCF_File> edit = null)
         {
             SCF_File scf = new SCF_File(16);
             scf.analog_signals[2].identifier = "Bus 1 Volts A";
@@ -27,11 +27,12 @@ namespace DFR_Configuration_Editor.Tests
             scf.digital_inputs[5].identifier = "Breaker 52A";
             scf.digital_inputs[5].normal_state = 5; // level 1, Open/Closed naming inverted
             scf.configuration_info.timestamp = 1700000000u;
-            scf.Save(Path.Combine(dir, "REC.SCF"));
 
             TCF_File tcf = new TCF_File(16);
             tcf.recorder_info.station_name = "North Yard";
             tcf.recorder_info.record_label = "NY01";
+            edit?.Invoke(scf, tcf);
+            scf.Save(Path.Combine(dir, "REC.SCF"));
             tcf.Save(Path.Combine(dir, "REC.TCF"));
 
             new CCF_File(16, 0, 0, scf.collection_info.input_rate, 60).Save(Path.Combine(dir, "REC.CCF"));
@@ -43,7 +44,7 @@ namespace DFR_Configuration_Editor.Tests
         [Fact]
         public void ConfigurationBuiltFromLegacyFilesHoldsTheirValues()
         {
-            DFRconfig config = ImportFromScratch();
+            DFRconfig config = ImportFromScratch(dir);
 
             Assert.Equal("Tuesday, November 14, 2023 10:13:20 PM", config.timestamp);
             Assert.Equal("North Yard", config.information.station_name);
@@ -68,7 +69,7 @@ namespace DFR_Configuration_Editor.Tests
         [Fact]
         public void ConfigurationSavedAsYamlLoadsBackEqual()
         {
-            DFRconfig config = ImportFromScratch();
+            DFRconfig config = ImportFromScratch(dir);
             string yaml = new SerializerBuilder().Build().Serialize(config);
 
             DFRconfig loaded = new DeserializerBuilder().Build().Deserialize<DFRconfig>(yaml);

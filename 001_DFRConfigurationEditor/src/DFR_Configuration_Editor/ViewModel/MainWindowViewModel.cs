@@ -1709,8 +1709,10 @@ namespace DFR_Configuration_Editor.ViewModel
                 s1 = file.ReadToEnd();
             }
             // The file on disk is read back without its checksum check. Both sides go through the
-            // same JSON-compatible serializer, so formatting differences do not count as changes.
+            // same JSON-compatible serializer, so formatting differences do not count as changes,
+            // and both leave file_check empty, as the editor's side does.
             DFRconfig dfr_config1 = new DeserializerBuilder().Build().Deserialize<DFRconfig>(s1);
+            dfr_config1.file_check = null;
             ISerializer serializer = new SerializerBuilder().JsonCompatible().Build();
             string s2 = serializer.Serialize(dfr_config1);
             // StreamWriter.Null builds the editor's configuration without touching the file.
