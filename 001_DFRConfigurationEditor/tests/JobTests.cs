@@ -156,5 +156,22 @@ namespace DFR_Configuration_Editor.Tests
             Assert.Equal(7, memory.memory.prefault_buffers);
             Assert.True(Dirty.Flag.IsDirty);
         }
+
+        [Fact]
+        public void FindAndReplaceChangesTheNamedColumnOnly()
+        {
+            AnalogSignalViewModel analogs = new AnalogSignalViewModel();
+            AnalogSignal a = analogs.AnalogSignals[0];
+            a.identifier = a.graph_label = a.graph_units = "VA";
+            analogs.FindAndReplace(1, "V", "CH#");
+            Assert.Equal(new[] { "VA", string.Format("CH{0:00}A", a.channel_number), "VA" }, new[] { a.identifier, a.graph_label, a.graph_units });
+
+            DigitalSignalViewModel digitals = new DigitalSignalViewModel();
+            DigitalSignal d = digitals.DigitalSignals[0];
+            DigitalGroup g = digitals.DigitalGroups[0];
+            d.identifier = d.graph_label = g.graph_label = g.identifier = "IN";
+            digitals.FindAndReplace(3, "IN", "BRK");
+            Assert.Equal(new[] { "IN", "IN", "IN", "BRK" }, new[] { d.identifier, d.graph_label, g.graph_label, g.identifier });
+        }
     }
 }
