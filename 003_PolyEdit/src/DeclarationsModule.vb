@@ -1138,6 +1138,17 @@ Module DeclarationsModule
     End Structure
     Public hardware As TcfBoardInfo
 
+    ''' <summary>
+    ''' Board program types as held in hardware.BoardProgramType.
+    ''' </summary>
+    Public Enum BoardProgrammingEnumeration As Byte
+        TCF = FAULT_DPM
+        TCF1 = FREQUENCY_DPM
+    End Enum
+    Public Enum ProgramMode As Byte
+        scanner = FAULT_DPM
+    End Enum
+
     Public Irig_temp_speed As UInt16
     Public Irig_temp_cable As UInt16
     Public Irig_temp_glitch As UInt16
@@ -1934,9 +1945,9 @@ Module DeclarationsModule
         Public digitalchannel() As IND_DIG_CHANNELS
 
         ''' <summary>
-        ''' Long is 64 bits in VB.
+        ''' The SCF's 4-byte trailing check.
         ''' </summary>
-        Public AppCRC As Long
+        Public AppCRC As Integer
 
     End Structure
 

@@ -108,9 +108,9 @@ Public Class EditChannelInfoUserCtl
             Dim i As Integer
 
             For i = 0 To Boundary - 1
-                ' PosnInTypeOrder is 1-based and row numbers are 0-based, so row 0 matches the
-                ' channel whose position is 1.
-                If Mdpm(iCurrentDPM).PosnInTypeOrder(i) = (this_index + 1) Then
+                ' PosnInTypeOrder is 1-based and counted per channel type, and row numbers are
+                ' 0-based, so row 0 matches the ChannelType 1 channel whose position is 1.
+                If Mdpm(iCurrentDPM).ChannelType(i) = 1 AndAlso Mdpm(iCurrentDPM).PosnInTypeOrder(i) = (this_index + 1) Then
                     dpm_index = i
                     Exit For
                 End If

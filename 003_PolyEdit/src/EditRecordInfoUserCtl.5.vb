@@ -18,7 +18,7 @@ Partial Public Class EditRecordInfoUserCtl
             ' At most 16 entries, indexes 0 to 15, are read. A zero is skipped only in the first
             ' entry, not at later positions.
             For loop_index = 0 To (TCF.recorder.phone.Length - 1)
-                If TCF.recorder.phone(loop_index) = 0 Then
+                If AscW(TCF.recorder.phone(loop_index)) = 0 Then
                     If loop_index = 0 Then loop_index += 1
                 End If
                 temp_string = TCF.recorder.phone(loop_index)
@@ -525,14 +525,14 @@ skip_individual:
         Dim temp As Double
 
         Try
-            ' Determinant of the 2x2 register matrix [Crr Cri; Cir Cii], each entry scaled by
-            ' 1/f32k. Only Cri goes through UShort2Short.
-            rl = FltDegLocs.Crr / f32k
+            ' Determinant of the 2x2 register matrix [Crr Cri; Cir Cii], each entry a signed word
+            ' scaled by 1/f32k.
+            rl = UShort2Short(FltDegLocs.Crr) / f32k
             ii = UShort2Short(FltDegLocs.Cri)
             ii = ii / f32k
-            ir = FltDegLocs.Cir
+            ir = UShort2Short(FltDegLocs.Cir)
             ir = ir / f32k
-            temp = FltDegLocs.Cii
+            temp = UShort2Short(FltDegLocs.Cii)
             temp = temp / f32k
             Return ((rl * temp) - (ii * ir))
         Catch ex As Exception

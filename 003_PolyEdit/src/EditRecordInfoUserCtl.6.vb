@@ -103,7 +103,7 @@ Partial Public Class EditRecordInfoUserCtl
                 ' Only the four boards 0 to 3 are checked, and only boards in scanner mode are
                 ' rescaled.
                 For i As Int16 = 0 To 3 Step 1
-                    If hardware.BoardProgramType(i) = ProgramMode.scanner Then
+                    If DeclarationsModule.hardware.BoardProgramType(i) = ProgramMode.scanner Then
 
 
                         TCFReaderModule.SetDSegMemory(3, CUInt(i))
@@ -114,7 +114,7 @@ Partial Public Class EditRecordInfoUserCtl
                         TCFReaderModule.UndoDspStruct()
                         Dim adx, ndx, fndx, qndx As Int16
                         Dim temp_q_value As Double
-                        temp_q_value = q_value
+                        temp_q_value = get_q_value()
                         ' A q_value outside the open range 0 to 1 is replaced by 0.8 when the
                         ' band-pass is rebuilt.
                         If temp_q_value > 0 And temp_q_value < 1.0 Then

@@ -74,7 +74,7 @@ Partial Public Class EditRecordInfoUserCtl
             GetGlobalValues()
             ' Only when the current DPM is programmed as TCF is the channel display refreshed and
             ' the configuration marked for saving.
-            If hardware.BoardProgramType(iCurrentDPM) = BoardProgrammingEnumeration.TCF Then
+            If DeclarationsModule.hardware.BoardProgramType(iCurrentDPM) = BoardProgrammingEnumeration.TCF Then
                 PolyEditMainFrm.DisplayAllChannelsPerDPM()
                 saveflag = True
             End If
@@ -219,7 +219,7 @@ Partial Public Class EditRecordInfoUserCtl
             set_dsp_instruction_speed()
             SetClkSpeed()
             GetGlobalValues()
-            If hardware.BoardProgramType(iCurrentDPM) = BoardProgrammingEnumeration.TCF Then
+            If DeclarationsModule.hardware.BoardProgramType(iCurrentDPM) = BoardProgrammingEnumeration.TCF Then
                 PolyEditMainFrm.DisplayAllChannelsPerDPM()
                 saveflag = True
             End If
@@ -246,7 +246,7 @@ Partial Public Class EditRecordInfoUserCtl
             set_dsp_instruction_speed()
             SetClkSpeed()
             GetGlobalValues()
-            If hardware.BoardProgramType(iCurrentDPM) = BoardProgrammingEnumeration.TCF Then
+            If DeclarationsModule.hardware.BoardProgramType(iCurrentDPM) = BoardProgrammingEnumeration.TCF Then
                 PolyEditMainFrm.DisplayAllChannelsPerDPM()
                 saveflag = True
             End If
@@ -285,7 +285,7 @@ Partial Public Class EditRecordInfoUserCtl
             ' Every TCF or TCF1 board from first_ForF_board on gets the same slowdown. The
             ' software speed text has to fit in a byte.
             For iDSPCount = first_ForF_board To ToatalBoardCount - 1
-                If hardware.BoardProgramType(iDSPCount) = BoardProgrammingEnumeration.TCF Or hardware.BoardProgramType(iDSPCount) = BoardProgrammingEnumeration.TCF1 Then
+                If DeclarationsModule.hardware.BoardProgramType(iDSPCount) = BoardProgrammingEnumeration.TCF Or DeclarationsModule.hardware.BoardProgramType(iDSPCount) = BoardProgrammingEnumeration.TCF1 Then
                     TCF.dsp(iDSPCount).Slowdown = RotateNum(CByte(SoftWareTextBox.Text))
 
                 End If
@@ -325,7 +325,7 @@ Partial Public Class EditRecordInfoUserCtl
             set_dsp_instruction_speed()
             SetClkSpeed()
             GetGlobalValues()
-            If hardware.BoardProgramType(iCurrentDPM) = BoardProgrammingEnumeration.TCF Then
+            If DeclarationsModule.hardware.BoardProgramType(iCurrentDPM) = BoardProgrammingEnumeration.TCF Then
                 PolyEditMainFrm.DisplayAllChannelsPerDPM()
                 saveflag = True
             End If
@@ -342,7 +342,7 @@ Partial Public Class EditRecordInfoUserCtl
             set_dsp_instruction_speed()
             SetClkSpeed()
             GetGlobalValues()
-            If hardware.BoardProgramType(iCurrentDPM) = BoardProgrammingEnumeration.TCF Then
+            If DeclarationsModule.hardware.BoardProgramType(iCurrentDPM) = BoardProgrammingEnumeration.TCF Then
                 PolyEditMainFrm.DisplayAllChannelsPerDPM()
                 saveflag = True
             End If

@@ -386,7 +386,7 @@ Public Class PolyEditMainFrm
             End If
 
             'save tcf
-            If WriteTcf(Path.ChangeExtension(scfFileName, ".Tcf")) = False Then
+            If WriteTcf(Path.ChangeExtension(scfFileName, ".tcf")) = False Then
                 MsgBox("Error in Writting TCF: Please try again.")
                 Exit Function
             End If
@@ -957,6 +957,7 @@ Public Class PolyEditMainFrm
                     Me.Dispose()
                 ElseIf MsgValue = DialogResult.Yes Then
                     SaveSCF(False)
+                    saveflag = False
                     Me.Close()
                     Me.Dispose()
                 End If

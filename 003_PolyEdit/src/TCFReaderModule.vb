@@ -18,6 +18,7 @@ Module TCFReaderModule
     ''' Written into prog_index when a board is made an impedance board.
     ''' </summary>
     Public Const IMPEDANCEDPM As Integer = 3
+    Public Const pi_over_180 As Double = Math.PI / 180
 
     Dim myfile As String = Nothing
     ''' <summary>
@@ -2577,7 +2578,7 @@ Module TCFReaderModule
         Try
             If TCF.dsp Is Nothing Then Exit Function
             Dim pqr As UInteger
-            pqr = CType(TCF.dsp(1).info.two.SpeedMSB << 16, UInteger)
+            pqr = CType(TCF.dsp(1).info.two.SpeedMSB, UInteger) << 16
             Return (pqr + TCF.dsp(1).info.two.SpeedLSW)
         Catch ex As Exception
             sw.WriteLine(Now.ToString & " GetClockSpeed exception: : " & ex.Message)

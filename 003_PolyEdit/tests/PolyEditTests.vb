@@ -1,0 +1,393 @@
+Imports PolyEdit
+
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+Public Class PolyEditTests
+    Private Const StationAt As Integer = 5760 + 2048 + 256 + 32
+
+    ''' <summary>Shows the main form and runs File > Open SCF, choosing scf in the file dialog.</summary>
+    Private Shared Function Open(scf As String) As List(Of String)
+        Dim f = MainForm()
+        If Not f.Visible Then f.Show() : Pump()
+        Return Answering(Sub(d) If d.GetType().Name = "DialogForm" Then ChooseFile(d, scf) Else d.Close(),
+                         Sub() f.OpenSCFToolStripMenuItem.PerformClick())
+    End Function
+
+    Private Shared Function Rows(lv As ListView) As List(Of String)
+        Return lv.Items.Cast(Of ListViewItem).Select(Function(i) String.Join("|", i.SubItems.Cast(Of ListViewItem.ListViewSubItem).Select(Function(s) s.Text.Trim(" "c, ChrW(0))))).ToList()
+    End Function
+
+    Private Shared Function Ascii(b() As Byte, at As Integer, n As Integer) As String
+        Return System.Text.Encoding.ASCII.GetString(b, at, n).TrimEnd(ChrW(0))
+    End Function
+
+    <Fact>
+    Public Sub MainFormStartsAndLoads()
+        Run(Sub()
+                Dim f = MainForm()
+                f.Show()
+                Pump()
+                Assert.True(f.Visible)
+                Assert.NotNull(DeclarationsModule.sw)
+                Assert.Equal({"Input Description", "Graph Label", "Trigger Type"}, f.HomeListView.Columns.Cast(Of ColumnHeader).Take(3).Select(Function(c) c.Text).ToArray())
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub OpenFillsHomeListAndStepsThroughDpms()
+        Run(Sub()
+                Dim scf = WriteFiles()
+                Assert.Empty(Open(scf).Skip(1))
+                Dim f = MainForm()
+                Assert.EndsWith("(site.scf)", f.Text)
+                Assert.Equal("SUBSTATION ONE 1 - FAULT DPM", f.StationNameTxt.Text.Replace(ChrW(0), ""))
+                Dim r = Rows(f.HomeListView)
+                Assert.Equal(35, r.Count)
+                Assert.Equal({"Counter|CNT|DISABLED", "Bus A volts|VA|VOLTS1", "Breakers|DIG1|DIGITAL", "Line A amps|IA|AMPS1", "|Not available"}, r.Take(5).ToArray())
+                Assert.Equal("Input 15|D15|DIGITAL", r(34))
+                ' double-click opens the channel's trigger dialog
+                f.HomeListView.Items(3).Selected = True
+                Dim seen = Answering(Sub(d) d.Close(), Sub() DoubleClick(f.HomeListView))
+                Assert.Equal("AMPS1", Assert.Single(seen).Split(":"c)(0))
+                f.NextDPMBtn.PerformClick()
+                Assert.Equal("SUBSTATION ONE 2 - CDC DPM", f.StationNameTxt.Text.Replace(ChrW(0), ""))
+                Assert.Empty(f.HomeListView.Items)
+                f.PrevDPMBtn.PerformClick()
+                Assert.Equal(35, f.HomeListView.Items.Count)
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub OpenWithoutTcfSaysSoAndLoadsNothing()
+        Run(Sub()
+                Dim seen = Open(WriteFiles(withTcf:=False))
+                Assert.Contains(seen, Function(s) s.Contains("Could not find site.tcf"))
+                Dim f = MainForm()
+                Assert.DoesNotContain("site.scf", f.Text)
+                Assert.Empty(f.HomeListView.Items)
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub SaveAndSaveAsWriteBothFilesUnchanged()
+        Run(Sub()
+                Dim scf = WriteFiles()
+                Open(scf)
+                Dim f = MainForm()
+                f.SaveSCFToolStripMenuItem.PerformClick()
+                Assert.Equal(MakeScf(), File.ReadAllBytes(scf))
+                Assert.Equal(MakeTcf(), File.ReadAllBytes(Path.ChangeExtension(scf, ".tcf")))
+                Dim other = Path.Combine(Path.GetDirectoryName(scf), "copy.scf")
+                Answering(Sub(d) ChooseFile(d, other), Sub() f.SaveAsToolStripMenuItem.PerformClick())
+                Assert.Equal({"copy.scf", "copy.tcf", "site.scf", "site.tcf"}, Directory.GetFiles(Path.GetDirectoryName(scf)).Select(Function(p) Path.GetFileName(p)).OrderBy(Function(n) n, StringComparer.Ordinal).ToArray())
+                Assert.Equal(MakeTcf(), File.ReadAllBytes(Path.ChangeExtension(other, ".tcf")))
+                Assert.EndsWith("(copy.scf)", f.Text)
+                Assert.Equal(35, f.HomeListView.Items.Count)
+            End Sub)
+    End Sub
+
+    ''' <summary>Opens site.scf, runs edit, saves, opens it again and returns the SCF path.</summary>
+    Private Shared Function EditSaveReopen(edit As Action(Of PolyEditMainFrm)) As String
+        Dim scf = WriteFiles()
+        Open(scf)
+        edit(MainForm())
+        MainForm().SaveSCFToolStripMenuItem.PerformClick()
+        Open(scf)
+        Return scf
+    End Function
+
+    <Fact>
+    Public Sub RatesRecalculateRescalesTheFaultBoard()
+        Run(Sub()
+                Dim scf = EditSaveReopen(Sub(f)
+                                             f.EditRecorderInfoBtn.PerformClick()
+                                             Dim rec = f.EditRecordInfoUserCtl1
+                                             rec.RecordInfoTabCtl.SelectedIndex = 3
+                                             Assert.Equal("6000", rec.ScanRateTextBox.Text)
+                                             rec.SoftWareTextBox.Text = "8"
+                                             rec.RecalcBtn.PerformClick()
+                                             Assert.Equal("3000", rec.ScanRateTextBox.Text)
+                                             rec.RatesandSpeedApplyBtn.PerformClick()
+                                         End Sub)
+                Dim tcf = File.ReadAllBytes(Path.ChangeExtension(scf, ".tcf"))
+                Assert.Equal(&H10, tcf(24))                                   ' slowdown of divisor 8
+                Assert.Equal(30, BitConverter.ToUInt16(tcf, 32 + 2 * 55))     ' VOLTS1 operation limit, counts
+                Assert.Equal(15, BitConverter.ToUInt16(tcf, 32 + 2 * 16))     ' under trigger duration, counts
+                Assert.Equal(2000, BitConverter.ToUInt16(tcf, 32 + 2 * 3))    ' smoothing time constant
+                Assert.Equal(2000, BitConverter.ToUInt16(tcf, 1056 + 2 * 21)) ' band-pass time constant
+                Assert.Equal(3000, BitConverter.ToUInt16(tcf, 8188))          ' IRIG-B rate
+                Assert.Equal(750, BitConverter.ToUInt16(File.ReadAllBytes(scf), 128 * 66 + 2))
+                Dim rec2 = MainForm().EditRecordInfoUserCtl1
+                MainForm().EditRecorderInfoBtn.PerformClick()
+                Assert.Equal("3000", rec2.ScanRateTextBox.Text)
+                Assert.Equal("8", rec2.SoftWareTextBox.Text)
+                ' the dialog shows the same times as before: counts were rescaled, not the times
+                MainForm().HomeBtn.PerformClick()
+                MainForm().HomeListView.Items(1).Selected = True
+                Dim shown As String = Nothing
+                Answering(Sub(d)
+                              shown = CType(d, Volts1Dialog).Volts1OperationLimiterTxtBox.Text
+                              d.Close()
+                          End Sub, Sub() DoubleClick(MainForm().HomeListView))
+                Assert.Equal("10.00", shown)
+            End Sub)
+    End Sub
+
+    ''' <summary>Q is the determinant of four signed coefficient words over 2^15, in both views.</summary>
+    <Fact>
+    Public Sub BandPassQReadsTheSameInBothViews()
+        Run(Sub()
+                Open(WriteFiles())
+                ' -0.5, 0.125, -0.125, -0.5: 0.25 + 0.015625
+                DeclarationsModule.FltDegLocs.Crr = &HC000US : DeclarationsModule.FltDegLocs.Cri = &H1000US
+                DeclarationsModule.FltDegLocs.Cir = &HF000US : DeclarationsModule.FltDegLocs.Cii = &HC000US
+                Assert.Equal(0.266, MainForm().EditDpmInfoUserCtl1.get_q_value(), 3)
+                Assert.Equal(0.266, MainForm().EditRecordInfoUserCtl1.get_q_value(), 3)
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub DpmInformationAppliesAndSaves()
+        Run(Sub()
+                EditSaveReopen(Sub(f)
+                                   f.EditDpmInfoBtn.PerformClick()
+                                   Dim dpm = f.EditDpmInfoUserCtl1
+                                   dpm.BandPassFilterTextBox.Text = "0.6"
+                                   dpm.VUPTextBox.Text = "1A"
+                                   dpm.VDNTextBox.Text = "C"
+                                   dpm.ADOffsetTextBox.Text = "12"
+                                   dpm.FreqLeftShiftTextBox.Text = "3"
+                                   DeclarationsModule.DpmFlag = True          ' as a keystroke in a box sets it
+                                   dpm.EditDpmApplyBtn.PerformClick()
+                               End Sub)
+                Dim f2 = MainForm()
+                f2.EditDpmInfoBtn.PerformClick()
+                Dim d2 = f2.EditDpmInfoUserCtl1
+                Assert.Equal({"0.600", "1A", "C", "12", "3"}, {d2.BandPassFilterTextBox.Text, d2.VUPTextBox.Text, d2.VDNTextBox.Text, d2.ADOffsetTextBox.Text, d2.FreqLeftShiftTextBox.Text})
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub ChannelNamesAndCalibrationApplyAndSave()
+        Run(Sub()
+                Dim scf = EditSaveReopen(Sub(f)
+                                             f.EditChannelInfoBtn.PerformClick()
+                                             Dim ch = f.EditChannelInfoUserCtl1
+                                             For Each row In {1, 20}
+                                                 ch.ChannelInfoLV.SelectedIndices.Clear()
+                                                 ch.ChannelInfoLV.Items(row).Selected = True
+                                                 ch.ToEditChNameBtn.PerformClick()
+                                                 ch.InputDescriptionTextBox.Text = "Renamed " & row
+                                                 ch.GraphLabelTextBox.Text = "R" & row
+                                                 If row = 1 Then ch.GUnitsTxtBox.Text = "kV"
+                                                 ch.ApplyBtn.PerformClick()
+                                             Next
+                                             ch.ChannelInfoTabCtl.SelectedIndex = 0
+                                             ch.ChannelInfoLV1.Items(0).Selected = True
+                                             ch.ToCalibrationDataBtn.PerformClick()
+                                             ch.CTPTPrimaryTextBox.Text = "2000"
+                                             ch.CTPTSecondaryTextBox.Text = "1"
+                                             ch.MoveDecimalTextBox.Text = "15"
+                                             ch.ApplyCalibBtn.PerformClick()
+                                         End Sub)
+                Dim b = File.ReadAllBytes(scf)
+                Assert.Equal("Renamed 1", Ascii(b, 66 + 36, 30))
+                Assert.Equal("R1", Ascii(b, 66 + 4, 9))
+                Assert.Equal("kV", Ascii(b, 66 + 26, 10))
+                Assert.Equal(2000, BitConverter.ToUInt16(b, 66 + 20))
+                Assert.Equal(&HC01, BitConverter.ToUInt16(b, 66 + 18))        ' winding 1, decimal shift held at 12
+                Dim d = 128 * 66 + 264 + 10608 + 33 + 50
+                Assert.Equal("Renamed 20", Ascii(b, d + 20, 30))
+                Assert.Equal("R20", Ascii(b, d + 10, 9))
+                Assert.Equal("Renamed 1|R1|VOLTS1", Rows(MainForm().HomeListView)(1))
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub AnalogTriggerDialogAppliesAndViewSwitchesUnits()
+        Run(Sub()
+                EditSaveReopen(Sub(f)
+                                   f.HomeListView.Items(1).Selected = True
+                                   Dim blocking = Answering(Sub(d)
+                                                                If TypeOf d Is EditTriggerBlockingDialog Then d.Close() : Return
+                                                                Dim v = CType(d, Volts1Dialog)
+                                                                v.Volts1Edit.PerformClick()
+                                                                Enter(v.Volts1OperationLimiterTxtBox, "20")
+                                                                Enter(v.Volts1UnderTriggerMinDurTxtBox, "8")
+                                                                v.Volts1ApplyBtn.PerformClick()
+                                                            End Sub, Sub() DoubleClick(f.HomeListView))
+                                   Assert.Equal({"VOLTS1", "EditTriggerBlockingDialog"}, blocking.Select(Function(t) t.Split(":"c)(0)).ToArray())
+                               End Sub)
+                Dim shown As New List(Of String)
+                Dim look = Sub()
+                               MainForm().HomeListView.Items(1).Selected = True
+                               Answering(Sub(d)
+                                             Dim v = CType(d, Volts1Dialog)
+                                             shown.Add(v.Volts1OperationLimiterTxtBox.Text & " " & v.Volts1UnderTriggerMinDurTxtBox.Text & " " & v.Volts1MaxCalibrTextBox.Text)
+                                             d.Close()
+                                         End Sub, Sub() DoubleClick(MainForm().HomeListView))
+                           End Sub
+                look()
+                MainForm().CalibMenuItem.PerformClick()
+                look()
+                MainForm().CalibMenuItem.PerformClick()
+                ' full scale 5 over the secondary calibration (120), then over the primary one (1)
+                Assert.Equal({"20.00 8.0 0.042", "20.00 8.0 5.000"}, shown.ToArray())
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub AnalogTriggerTypeChangesByRadioButton()
+        Run(Sub()
+                Dim seen As New List(Of String)
+                EditSaveReopen(Sub(f)
+                                   f.EditAnalogInfoBtn.PerformClick()
+                                   Dim a = f.EditAnalogTriggerInfoUserCtl1
+                                   a.AnalogTriggerLV.Items(0).Selected = True
+                                   seen.AddRange(Answering(Sub(d) If TypeOf d Is DcVoltsx Then Press(d, "Apply") Else d.Close(),
+                                                           Sub()
+                                                               a.DCVOLTSXRadioBtn.PerformClick()
+                                                               a.EditAnalog.PerformClick()
+                                                               a.AnalogTriggerInfoTabCtl.SelectedIndex = 1
+                                                               a.EditFreqBlockingButton.PerformClick()
+                                                           End Sub))
+                               End Sub)
+                Assert.Equal(2, seen.Count)
+                Assert.StartsWith("DCVOLTSX: ", seen(0))
+                Assert.Contains("Over Trigger Min Duration (ms)", seen(0))
+                Assert.Equal("PolyEdit: You need to set the board frequency trigger to a channel", seen(1))   ' none is set
+                Assert.Equal("Bus A volts|VA|DCVOLTSX", Rows(MainForm().HomeListView)(1))
+                MainForm().HomeListView.Items(1).Selected = True
+                Dim dialog As String = Nothing
+                Answering(Sub(d)
+                              dialog = d.GetType().Name
+                              d.Close()
+                          End Sub, Sub() DoubleClick(MainForm().HomeListView))
+                Assert.Equal("DcVoltsx", dialog)
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub DigitalGroupAndInputTriggersApplyAndSave()
+        Run(Sub()
+                Dim scf = EditSaveReopen(Sub(f)
+                                             f.HomeListView.Items(2).Selected = True
+                                             DoubleClick(f.HomeListView)
+                                             Dim dg = f.EditDigitalTriggerInfoUserCtl1
+                                             Enter(dg.WhileAbnormalTextBox, "20")
+                                             Enter(dg.OpLimitTextBox, "30")
+                                             dg.EditGroupTriggerApplyBtn.PerformClick()
+                                             f.HomeListView.SelectedIndices.Clear()
+                                             f.HomeListView.Items(20).Selected = True       ' Input 1: normal state 1
+                                             DoubleClick(f.HomeListView)
+                                             Assert.Equal("Input 1", dg.DigitalChnlDescTxtBox.Text.Trim(ChrW(0)))
+                                             dg.NormalComboBox.SelectedIndex = 1
+                                             dg.EditIndividualApplyBtn.PerformClick()
+                                         End Sub)
+                Dim tcf = File.ReadAllBytes(Path.ChangeExtension(scf, ".tcf"))
+                Assert.Equal(120, BitConverter.ToUInt16(tcf, 32 + 2 * 25))    ' while abnormal, counts at 6000/s
+                Assert.Equal(180, BitConverter.ToUInt16(tcf, 32 + 2 * 61))    ' operation limit, counts
+                Assert.Equal(&H4000, BitConverter.ToUInt16(tcf, 32 + 2 * 20)) ' group's normal states: input 1
+                Assert.Equal(1, File.ReadAllBytes(scf)(128 * 66 + 264 + 10608 + 33 + 50 + 4))
+                MainForm().HomeListView.Items(2).Selected = True
+                DoubleClick(MainForm().HomeListView)
+                Assert.Equal("20.0", MainForm().EditDigitalTriggerInfoUserCtl1.WhileAbnormalTextBox.Text)
+                Dim blocking = Answering(Sub(d) d.Close(), Sub() MainForm().EditDigitalTriggerInfoUserCtl1.EditDigitalBlockingButton.PerformClick())
+                Assert.Equal("DigitalBlockingDialog", Assert.Single(blocking).Split(":"c)(0))
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub AboutHelpAndCloseAsking()
+        Run(Sub()
+                Dim f = MainForm()
+                If Not f.Visible Then f.Show() : Pump()
+                Dim seen = Answering(Sub(d) d.Close(), Sub()
+                                                           f.AboutPolyEditToolStripMenuItem.PerformClick()
+                                                           f.HelpPolyEditToolStripMenuItem.PerformClick()   ' no .chm beside the program: nothing opens
+                                                       End Sub)
+                Assert.Equal("About PolyEdit: PolyEdit Version " & GetType(PolyEditMainFrm).Assembly.GetName().Version.ToString() & " OK", Assert.Single(seen))
+                Open(WriteFiles())
+                f.EditRecorderInfoBtn.PerformClick()
+                f.EditRecordInfoUserCtl1.RecorderAppBtn.PerformClick()
+                seen = Answering(Sub(d) Press(d, "No"), Sub() f.HomeCancelBtn.PerformClick())
+                Assert.Equal("Save changes before exiting?", Assert.Single(seen).Split({": "}, StringSplitOptions.None)(1))
+                Assert.True(f.IsDisposed)
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub RecorderNameAppliesAndSavesAndCancelRestores()
+        Run(Sub()
+                Dim scf = WriteFiles()
+                Open(scf)
+                Dim f = MainForm()
+                Dim rec = f.EditRecordInfoUserCtl1
+                f.EditRecorderInfoBtn.PerformClick()
+                Assert.True(rec.Visible)
+                rec.StationNameTxtBox.Text = "NORTH YARD"
+                rec.RecordLabelTextBox.Text = "NY2"
+                rec.RecorderAppBtn.PerformClick()
+                Assert.True(DeclarationsModule.saveflag)
+                f.SaveSCFToolStripMenuItem.PerformClick()
+                Dim tcf = File.ReadAllBytes(Path.ChangeExtension(scf, ".tcf"))
+                Assert.Equal("NORTH YARD", Ascii(tcf, StationAt, 32))
+                Assert.Equal("NY2", Ascii(tcf, StationAt + 32, 4))
+                Assert.Equal(Crc(tcf), BitConverter.ToUInt16(tcf, 8190))
+                Assert.Equal(MakeTcf().Take(5760), tcf.Take(5760))
+
+                ' Cancel on Rates and Speeds puts the old divisor back
+                f.EditRecorderInfoBtn.PerformClick()
+                rec.RecordInfoTabCtl.SelectedIndex = 3
+                rec.SoftWareTextBox.Text = "8"
+                rec.RecalcBtn.PerformClick()
+                rec.RatesSpeedCancelBtn.PerformClick()
+                f.SaveSCFToolStripMenuItem.PerformClick()
+                Assert.Equal(&H20, File.ReadAllBytes(Path.ChangeExtension(scf, ".tcf"))(24))
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub ModemMemoryAndIrigTabsApplyAndSave()
+        Run(Sub()
+                Dim scf = EditSaveReopen(Sub(f)
+                                             f.EditRecorderInfoBtn.PerformClick()
+                                             Dim rec = f.EditRecordInfoUserCtl1
+                                             rec.RecordInfoTabCtl.SelectedIndex = 1
+                                             rec.PhoneNumberTextBox.Text = "5559999"
+                                             rec.ModemApplyBtn.PerformClick()
+                                             rec.RecordInfoTabCtl.SelectedIndex = 2
+                                             rec.PrefaultTextBox.Text = "15"
+                                             rec.MemoryAppButton.PerformClick()
+                                             rec.RecordInfoTabCtl.SelectedIndex = 4
+                                             rec.IRIGOffsetTextBox.Text = "4"
+                                             rec.IrigBApplyBtn.PerformClick()
+                                         End Sub)
+                Dim tcf = File.ReadAllBytes(Path.ChangeExtension(scf, ".tcf"))
+                Assert.Equal("5559999", Ascii(tcf, StationAt + 36, 50))
+                Assert.Equal(&H63, tcf(StationAt - 6))                       ' port speeds as they were
+                Assert.Equal(16, tcf(0))                                     ' prefault, stored one higher
+                Assert.Equal(MakeTcf().Skip(1).Take(5759), tcf.Skip(1).Take(5759))
+                Assert.Equal(4, tcf(8186))                                   ' IRIG-B offset, also in the SCF
+                Assert.Equal(4, BitConverter.ToUInt16(File.ReadAllBytes(scf), 128 * 66 + 264 + 10608))
+                MainForm().EditRecorderInfoBtn.PerformClick()
+                Assert.Equal("15", MainForm().EditRecordInfoUserCtl1.PrefaultTextBox.Text)
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub ExitAsksOnceAndSavesOnce()
+        Run(Sub()
+                Dim scf = WriteFiles()
+                Open(scf)
+                Dim f = MainForm()
+                f.EditRecorderInfoBtn.PerformClick()
+                f.EditRecordInfoUserCtl1.RecorderAppBtn.PerformClick()
+                Dim seen = Answering(Sub(d) Press(d, "Yes"), Sub() f.ExitToolStripMenuItem.PerformClick())
+                Assert.Single(seen)
+                Assert.True(f.IsDisposed)
+                Dim tcf = File.ReadAllBytes(Path.ChangeExtension(scf, ".tcf"))
+                Assert.Equal(MakeTcf().Take(4), tcf.Take(4))
+            End Sub)
+    End Sub
+End Class
