@@ -32,7 +32,7 @@ Module CalibrateChannelsModule
                         ' Divided by 16 because the samples keep only the bits above the low four.
                         Temptrms(j) = CC.Trms / 16
                         Temphd(j) = CC.Distortion
-                        Tempdcb(i) = CC.Dcbias / 16
+                        Tempdcb(j) = CC.Dcbias / 16
                     End If
                 Next
             End If
@@ -312,7 +312,7 @@ Module CalibrateChannelsModule
             ' Skips Numheaderscans + time_scan - 1 scans, so a time_scan of 1 starts right after
             ' the header.
             For scan = 0 To Numheaderscans + time_scan - 1 - 1
-                For j = 0 To CC.Scan_width - 1
+                For j = 0 To CC.Scan_width \ 2 - 1
                     If j <= 75 Then
                         buff(j) = InFile.ReadInt16()
                 Else
@@ -326,7 +326,7 @@ Module CalibrateChannelsModule
             Next
 
             For i = 0 To CC.Num_data_points - 1
-                For j = 0 To CC.Scan_width - 1
+                For j = 0 To CC.Scan_width \ 2 - 1
                     If FaultStream.Position >= InFile.BaseStream.Length Then
                         Exit For
                     Else
@@ -337,11 +337,11 @@ Module CalibrateChannelsModule
                 Next
 
                 InFile.BaseStream.Seek(CC.Scan_width * scan_no, SeekOrigin.Begin)
-                ' A For loop that runs to the end leaves j at Scan_width. Only the end-of-file
-                ' exit leaves it lower, which is how a short scan is caught.
+                ' A For loop that runs to the end leaves j at Scan_width \ 2, the words in a scan.
+                ' Only the end-of-file exit leaves it lower, which is how a short scan is caught.
                 k_word = j
 
-                If k_word <> CC.Scan_width Then
+                If k_word <> CC.Scan_width \ 2 Then
                     MessageBox.Show(("Insufficient data scans following starting time in " & X01Rec & "."), _
                                     "Calib Windows Application", _
                                     MessageBoxButtons.OK, _

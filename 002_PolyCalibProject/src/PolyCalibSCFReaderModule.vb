@@ -169,7 +169,7 @@ Module PolyCalibSCFReaderModule
             '-------------------------------------------------oddcrap  
             dataDescriptor.oddcrap.time_trace = reader.ReadUInt16
             dataDescriptor.oddcrap.time_mask = reader.ReadUInt16
-            dataDescriptor.oddcrap.time_high_mark = CSByte(reader.ReadByte)
+            dataDescriptor.oddcrap.time_high_mark = reader.ReadSByte
             dataDescriptor.oddcrap.trip_mask = reader.ReadUInt16
 
             xin(0) = reader.ReadByte
@@ -198,10 +198,10 @@ Module PolyCalibSCFReaderModule
 
             dataDescriptor.oddcrap.upper_info_mode = reader.ReadByte
             dataDescriptor.oddcrap.scf_type = reader.ReadByte
-            dataDescriptor.oddcrap.active_digitals = CUShort(reader.ReadInt16)
+            dataDescriptor.oddcrap.active_digitals = reader.ReadUInt16
             dataDescriptor.oddcrap.hrd_pnl = reader.ReadUInt16
-            dataDescriptor.oddcrap.hrd_mag = CUShort(reader.ReadInt16)
-            dataDescriptor.oddcrap.hard_graph = CUShort(reader.ReadInt16)
+            dataDescriptor.oddcrap.hrd_mag = reader.ReadUInt16
+            dataDescriptor.oddcrap.hard_graph = reader.ReadUInt16
             dataDescriptor.oddcrap.i_from_end = reader.ReadByte
             dataDescriptor.oddcrap.saved_gnum = reader.ReadByte
             dataDescriptor.oddcrap.init_qtrs = reader.ReadByte

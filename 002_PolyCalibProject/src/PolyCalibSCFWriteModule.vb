@@ -106,8 +106,8 @@ Module PolyCalibScfWriteModule
             writer.Write(dataDescriptor.oddcrap.hard_graph)
             writer.Write(dataDescriptor.oddcrap.i_from_end)             ' cinching yoking to be changed to saved_num_scfs, goes with next int 32
             writer.Write(dataDescriptor.oddcrap.saved_gnum)             ' this is what is surrounded by black scissors for saving scf numbers (33)
-            writer.Write(WriteData.oddcrap.init_qtrs)                   'starting quarters for stretch or compress modes (34)
-            writer.Write(WriteData.oddcrap.last_qtrs)                   'ending quarters for stretch or compress mode 35
+            writer.Write(dataDescriptor.oddcrap.init_qtrs)              'starting quarters for stretch or compress modes (34)
+            writer.Write(dataDescriptor.oddcrap.last_qtrs)              'ending quarters for stretch or compress mode 35
             writer.Write(dataDescriptor.oddcrap.flags)                  'sci/eng 100%Yes/No 0line/0box (36)
             writer.Write(dataDescriptor.oddcrap.reservedbits)           'do not change useful for hysteresis as well as isometric in the future
             writer.Write(dataDescriptor.oddcrap.saved_mag_factor)       'dito

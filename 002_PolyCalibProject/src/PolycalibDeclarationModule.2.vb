@@ -9,69 +9,16 @@ Imports System.Drawing.Drawing2D
 ''' Holds the in-memory copy of an SCF file and the shared state around it. sw must be open before
 ''' ReadScf, WriteScf or SaveSCF runs, because every one of their catch blocks writes to it.
 ''' </summary>
-Module PolycalibDeclarationModule
+Partial Module PolycalibDeclarationModule
 
-    ' streamwriter object to protocol model class processing information
-    Public sw As System.IO.StreamWriter
     Public TMonitorName As String   'this is for using SCF configuration file to setup polycalib
-
-    ''' <summary>IND_DIG_CHANNELS structure
-    ''' type found in SCF files
-    ''' </summary>
-    ''' <remarks>
-    ''' </remarks>
-    Public Structure IND_DIG_CHANNELS
-
-        ''' <summary>
-        ''' One record on file is 50 bytes: chan, mask, packed, nomenclature and filter_time as five
-        ''' UInt16, then 9 label bytes, 1 extension byte and 30 ident bytes. On file, filter_time
-        ''' comes before the label even though it is declared after it here.
-        ''' </summary>
-        Dim chan As UInt16
-        Dim mask As UInt16
-        Dim packedBits As _pbits
-        Dim nomenclature As UInt16
-        Dim glabel() As Char     '9
-        Dim glabel_extension As Char
-        Dim filter_time As UInt16
-        Dim ident() As Char      '30
-    End Structure
-
-    Public CRC_Flag As Boolean
 
     '=============================== packed bits structure to hold the packed bits
     Structure _pbits
         Dim packed As UInt16
     End Structure
 
-    '=============================== graph structure 
-    Structure GRAPH
-        ''' <summary>
-        ''' On file a graph is 4 header bytes plus 80 traces of 11 bytes, so 884 bytes. The 12
-        ''' graphs take 10608 bytes.
-        ''' </summary>
-        Dim count As UInt16          ' Traces/Graph
-        Dim stretch As UInt16        ' Mode/Stretch
-        Dim gtrace() As GRAPH_TRACE '(79)
-    End Structure
-
-    ''' <summary>
-    ''' A trace is 11 bytes on file: color 1, chan 2, width 4, one byte for n_a, one byte for
-    ''' flags_2_16, and spare 2. In this structure n_a and flags_2_16 hold values decoded from those
-    ''' two bytes. The raw bytes sit in GRAPH_TRACEW.
-    ''' </summary>
-    Structure GRAPH_TRACE
-        Dim color As Char            ' Trace color  
-        Dim chan As UInt16           ' Data channel  Chan_n(column)
-        Dim width As Single         ' Trace width 
-        Dim n_a As UInt16            ' Not used (only low byte of color is used): formerly chan_lookup_idx
-        Dim flags_2_16 As UInt16     ' byte1: bit7- show invalid data; rest are spare, 
-        Dim spare As UInt16          ' byte2: spare lower byte:
-    End Structure
-
-
     '========================================= Polycalib data descriptor and structures 
-    Public dataDescriptor As _Datadescriptor
     Public defaultSetup As Boolean
     ''' <summary>
     ''' Decoded view of the file. The fixed part is 8448 sigrec bytes + 264 channel table bytes +
@@ -105,21 +52,6 @@ Module PolycalibDeclarationModule
         Dim graphzerospare2 As UInt16           '2
     End Structure
 
-
-    '======================================== sig_rec structure
-    Public Structure _sigrec        ':  (64*2)*256  
-        ''' <summary>
-        ''' One file record is 66 bytes, and 128 records give 8448 bytes. flags, pwr_flags and
-        ''' IV_pair take one byte each on file even though they are held here as UInt16.
-        ''' </summary>
-        Dim chanl As UInt16      '    Channel number(64 data channels + 38 digital channels)
-        Dim flags As UInt16     'includes following UInt16   'Flags + 3 spare bits
-        Dim pwr_flags As UInt16     'Power flags''
-        Dim glable() As Char    'm    Label  '    Engineering unit abbreviation label
-        Dim IV_pair As UInt16   '      IV_pair CoordField:   Choices: STD_NONE(0) STD_VOLT(1) STD_CURR(2) 
-        Dim vdata As calstruc   ' includes fm, im, gunits Calibration polynomial for Channel 1 - 64 : Engineering Units: Bit informations
-        Dim ident() As Char     '30
-    End Structure
     Public Structure _ODdatadesc
         ''' <summary>
         ''' On file this is four UInt16 followed by 128 channel words, always, whatever ccnt holds.
@@ -173,7 +105,6 @@ Module PolycalibDeclarationModule
     Public Const NUM_GRAPHS As Integer = 12
     Public Const MAX_SIG As Integer = 3840
 
-
     '################################################################################
     '#End of SCF structures***************************************************************
 
@@ -215,7 +146,6 @@ Module PolycalibDeclarationModule
     Public LocMem(Math_max + 1) As Single        'holds for each entry the associated signal type
     Public Math_max As Double   'number of defined calc steps
 
-
     Public conversion As Single
     Public user1 As UInt16
 
@@ -242,22 +172,7 @@ Module PolycalibDeclarationModule
 
     Public arrayHeader() As Byte
 
-
     '====================SCF RE-Write
-    Structure _sigrecW        ':  (64*2)*256  
-        ''' <summary>
-        ''' Byte copies of the single-byte fields, exactly as read. WriteScf writes them back so
-        ''' each stays one byte wide. BinaryWriter.Write(Char) encodes with UTF-8, and a char above
-        ''' 127 would take two bytes and shift every later field.
-        ''' </summary>
-        Dim chanl As UInt16 ' Channel number(64 data channels + 38 digital channels)
-        Dim flags As Byte
-        Dim pwr_flags As Byte
-        Dim glable() As Byte   '9'm    Label  '    Engineering unit abbreviation label
-        Dim IV_pair As Byte
-        Dim vdata As calstrucW
-        Dim ident() As Byte    '30
-    End Structure
 
     Public Structure calstrucW
         Dim asets As adc_settingsW
@@ -271,37 +186,9 @@ Module PolycalibDeclarationModule
         Dim gunits() As Byte '10 'm(10)
     End Structure
 
-    Public Structure IND_DIG_CHANNELSW
-        Dim chan As UInt16
-        Dim mask As UInt16
-        Dim packedBits As _pbitsW
-        Dim nomenclature As UInt16
-        Dim glabel() As Byte     '9
-        Dim glabel_extension As UInt16
-        Dim filter_time As UInt16
-        Dim ident() As Byte      '30
-    End Structure
-
     Public Structure _pbitsW
         Dim packed As Byte
     End Structure
-
-    '=============================== graph structure 
-    Structure GRAPHW
-        Dim count As UInt16
-        Dim stretch As UInt16
-        Dim gtrace() As GRAPH_TRACEW
-    End Structure
-
-    Structure GRAPH_TRACEW
-        Dim color As Byte
-        Dim chan As UInt16
-        Dim width As Single
-        Dim n_a As Byte
-        Dim flags_2_16 As Byte
-        Dim spare As UInt16
-    End Structure
-
 
     Public Structure _GraphNameW
         Dim gname() As Byte '10
@@ -323,18 +210,9 @@ Module PolycalibDeclarationModule
         Dim sigrec() As _sigrecW
         Dim o_data As _ODdatadescW
         Dim tdata() As GRAPHW
-        Dim oddcrap As OddcrapWrite
+        Dim oddcrap As odd_crapW
         Dim digitalchannel() As IND_DIG_CHANNELSW
     End Structure
-
-    ''' <summary>
-    ''' ReadScf fills this alongside dataDescriptor. WriteScf takes labels, idents, units, the flag
-    ''' bytes and the trace color/n_a/flags bytes from here. Edits made only to the Char arrays in
-    ''' dataDescriptor are therefore not saved.
-    ''' </summary>
-    Public WriteData As _datadescW
-
-
 
     '==================================================
 End Module

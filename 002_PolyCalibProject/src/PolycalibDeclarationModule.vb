@@ -1,4 +1,4 @@
-Module PolycalibDeclarationModule
+Partial Module PolycalibDeclarationModule
 
     Public HeadTime, selItem, X01Rec, ActualRecName As String
     Public stxt, ctxt, gtxt As String
@@ -12,10 +12,22 @@ Module PolycalibDeclarationModule
     Public volt1x As volts_1x
     Public volt3x As volts_3x
     Public header_size As UShort
+    ''' <summary>
+    ''' ReadScf fills this alongside dataDescriptor. WriteScf takes labels, idents, units, the flag
+    ''' bytes and the trace color/n_a/flags bytes from here. Edits made only to the Char arrays in
+    ''' dataDescriptor are therefore not saved.
+    ''' </summary>
     Public WriteData As _Data_DescriptorW
 
     Public Const MAXSIG As Integer = 127
     Public Const MAXDIG As Integer = 256
+
+    ''' <summary>
+    ''' Values of sigrec.flags. SIGF_ACTIVE is the flags value of an active analog channel.
+    ''' </summary>
+    Public Enum SIGREC_FLAG
+        SIGF_ACTIVE = 1
+    End Enum
 
     Public Check_Flag, CRC_SUM_Flag As Boolean
     Public CRC_Flag As Boolean = False
@@ -123,6 +135,11 @@ Module PolycalibDeclarationModule
     Public Const DEGPERRAD As Double = 57.2958279
     Public Const SQRT2 As Double = 1.414213562
 
+    ''' <summary>
+    ''' A trace is 11 bytes on file: color 1, chan 2, width 4, one byte for n_a, one byte for
+    ''' flags_2_16, and spare 2. In this structure n_a and flags_2_16 hold values decoded from those
+    ''' two bytes. The raw bytes sit in GRAPH_TRACEW.
+    ''' </summary>
     Public Structure GRAPH_TRACE ' controls the processing of the next graph
         Public color As Char ' color and style
         Public chan As UShort ' number of graph channel
@@ -159,6 +176,10 @@ Module PolycalibDeclarationModule
         Public graphzerospare2 As UShort
     End Structure
 
+    ''' <summary>
+    ''' On file a graph is 4 header bytes plus 80 traces of 11 bytes, so 884 bytes. The 12
+    ''' graphs take 10608 bytes.
+    ''' </summary>
     Public Structure GRAPH ' control the configuration of the entire graph
         Public count As UShort ' keep track of the number of the graph
         Public stretch As UShort
@@ -265,6 +286,10 @@ Module PolycalibDeclarationModule
         Public AppCRC As Long
     End Structure
 
+    ''' <summary>
+    ''' One record on file is 50 bytes: chan, mask, packed, nomenclature and filter_time as five
+    ''' UInt16, then 9 label bytes, 1 extension byte and 30 ident bytes.
+    ''' </summary>
     Public Structure IND_DIG_CHANNELS
         Public chan As UShort
         Public mask As UShort
@@ -290,6 +315,10 @@ Module PolycalibDeclarationModule
         Public ident() As Byte
     End Structure
 
+    ''' <summary>
+    ''' One file record is 66 bytes, and 128 records give 8448 bytes. flags, pwr_flags and
+    ''' IV_pair take one byte each on file even though they are held here as UInt16.
+    ''' </summary>
     Public Structure _sigrec
         Public chanl As UShort
         Public flags As UShort

@@ -1,0 +1,197 @@
+Imports PolyCalib_Project
+
+''' <summary>
+''' The jobs of PolyCalib run from its main window on files built by TestFiles. Expected values are
+''' the code's formulas worked by hand for that input: a sine of peak 1024 * 16 counts and a DC of
+''' 500 * 16 counts, with secondary 0.25, primary 1000 and second 4 (gauge factor 250).
+''' </summary>
+Public Class PolyCalibTests
+    Private Const Flags As Reflection.BindingFlags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
+
+    Private Shared ReadOnly Property Main As PolyCalibMainFrm
+        Get
+            Return PolyCalib_Project.My.MyProject.Forms.PolyCalibMainFrm
+        End Get
+    End Property
+
+    Shared Sub New()
+        Dim logDir = Path.Combine(Path.GetTempPath(), "polycalib-log-" & Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(logDir)
+        Environment.SetEnvironmentVariable("tmp", logDir)
+    End Sub
+
+    ''' <summary>Open command: Search Folders on folder, a click on its first SCF, then OK.
+    ''' more answers the message boxes on the way.</summary>
+    Private Shared Sub Open(ByVal folder As String, ByVal ParamArray more As Action(Of Form)())
+        Dim answers As New List(Of Action(Of Form)) From {
+            Sub(f)
+                Dim o = DirectCast(f, OpenFileForm)
+                o.FolderBrowser.SelectedPath = folder
+                o.SearchFolderButton.PerformClick()
+                If o.AllFileListbox.Items.Count > 0 Then
+                    o.AllFileListbox.SelectedIndex = 0
+                    GetType(OpenFileForm).GetMethod("AllFileListbox_MouseClick", Flags).Invoke(o, {o.AllFileListbox, New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0)})
+                End If
+                o.FileOKButton.PerformClick()
+                If o.Visible Then o.Close()
+            End Sub,
+            Sub(f) f.Close()}
+        answers.AddRange(more)
+        Ui.Expect(answers.ToArray())
+        Main.Show()
+        Main.OpenToolStripMenuItem.PerformClick()
+    End Sub
+
+    ''' <summary>Calibrate command on list row with ACDCDialog filled in and OK or Cancel.</summary>
+    Private Shared Sub Calibrate(ByVal row As Integer, ByVal ac As Boolean, ByVal input As String, ByVal units As String, ByVal ok As Boolean, ByVal ParamArray more As Action(Of Form)())
+        Dim answers As New List(Of Action(Of Form)) From {
+            Sub(f)
+                Dim d = DirectCast(f, ACDCDialog)
+                d.ACRadiobtn.Checked = ac
+                d.DCRadioBtn.Checked = Not ac
+                d.SignalInputTxtBox.Text = input
+                d.GraphUnitsTxtBox.Text = units
+                If ok Then d.ACDCOKBtn.PerformClick()
+                If d.Visible Then d.ACDCCancelBtn.PerformClick()
+            End Sub}
+        answers.AddRange(more)
+        Ui.Expect(answers.ToArray())
+        Main.CalibrateChannelsListview.Items(row).Selected = True
+        Main.CalibrateChannelToolStripMenuItem.PerformClick()
+    End Sub
+
+    Private Shared Function Rows(ByVal list As ListView) As String()
+        Return list.Items.Cast(Of ListViewItem).Select(Function(i) String.Join(";", i.SubItems.Cast(Of ListViewItem.ListViewSubItem).Select(Function(s) s.Text.TrimEnd(ChrW(0), " "c)))).ToArray()
+    End Function
+
+    <Fact>
+    Public Sub ProgramStartsAndLoadsItsMainForm()
+        Dim logDir = Path.Combine(Path.GetTempPath(), "polycalib-start-" & Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(logDir)
+        ' Under Mono the exe runs through the runtime that runs the tests.
+        Dim exe = GetType(PolyCalibMainFrm).Assembly.Location
+        Dim start = If(Type.GetType("Mono.Runtime") Is Nothing, New ProcessStartInfo(exe),
+                       New ProcessStartInfo(Process.GetCurrentProcess().MainModule.FileName, """" & exe & """"))
+        start.UseShellExecute = False
+        start.EnvironmentVariables("tmp") = logDir
+        start.EnvironmentVariables("MONO_IOMAP") = "all"
+        Using program = Process.Start(start)
+            Try
+                ' Load opens the log; the program is still running after it.
+                Dim waited = Stopwatch.StartNew()
+                While Not File.Exists(Path.Combine(logDir, "Polycalb_Net.log")) AndAlso waited.Elapsed.TotalSeconds < 60
+                    Threading.Thread.Sleep(200)
+                End While
+                Assert.True(File.Exists(Path.Combine(logDir, "Polycalb_Net.log")), "main form not loaded")
+                Assert.False(program.HasExited)
+            Finally
+                If Not program.HasExited Then program.Kill()
+            End Try
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub OpenListsActiveChannelsWithReadingsAndTitle()
+        Dim dir = TestFiles.Make()
+        Ui.Run(Sub() Open(dir))
+        Ui.Run(Sub()
+                   ' AC: 5 / 0.25 / 2048 * (1024 * 16 / 16 / sqrt 2) * sqrt 2 = 10; DC: 5 / 0.25 / 2048 * (8000 / 2 / 16) = 2.44
+                   Assert.Equal({"VA;10.0", "DC1;2.4"}, Rows(Main.CalibrateChannelsListview))
+                   Assert.Equal("POLYCALIB (test.scf   test.x01   14-Feb-2011  13:14:15)", Main.Text)
+                   Assert.Empty(Ui.Messages)
+                   ' bytes of 128 and more and words of &H8000 and more are read, not refused
+                   Assert.Equal(CSByte(-112), dataDescriptor.oddcrap.time_high_mark)
+                   Assert.Equal({&H8001US, &HFFFFUS, &H8000US}, {dataDescriptor.oddcrap.active_digitals, dataDescriptor.oddcrap.hrd_mag, dataDescriptor.oddcrap.hard_graph})
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub OpenWithNothingChosenGivesItsMessage()
+        Dim empty = Path.Combine(Path.GetTempPath(), "polycalib-" & Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(empty)
+        Ui.Run(Sub()
+                   selItem = Nothing
+                   Open(empty, Ui.CloseMessage, Ui.CloseMessage)
+                   Assert.Equal({"Calib Windows Application: Please select the correct path, where files exist",
+                                 "Calib Windows Application: Please Select Scf,Recorder  file"}, Ui.Messages)
+                   Assert.False(Check_Flag)
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub RecordShorterThanTheWindowGivesInsufficientScans()
+        Dim dir = TestFiles.Make(39)
+        Ui.Run(Sub() Open(dir, Ui.CloseMessage, Ui.CloseMessage))
+        Ui.Run(Sub()
+                   Assert.Equal(2, Ui.Messages.Count)
+                   Assert.StartsWith("Calib Windows Application: Insufficient data scans following starting time in", Ui.Messages(0))
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub CalibrateListsTheFactorAndCancelTakesTheChannelOff()
+        Dim dir = TestFiles.Make()
+        Ui.Run(Sub() Open(dir))
+        Ui.Run(Sub()
+                   ' AC: Secondarycalib = rms * 10 * sqrt 2 / (input * 65536) = 16384 * 10 / (120 * 65536)
+                   Calibrate(0, True, "120", "V", True)
+                   Assert.Equal(16384.0 * 10 / (120 * 65536), CC.Secondarycalib, 6)
+                   Assert.Equal(CC.Secondarycalib / 250, CC.Calib, 8)
+                   ' DC: Secondarycalib = mean * 10 / (input * 65536); the DC listed is Dcbias (mean / 2) scaled
+                   Calibrate(1, False, "50", "A", True)
+                   Assert.Equal(8000.0 * 10 / (50 * 65536), CC.Secondarycalib, 8)
+                   Assert.Equal({"VA;0.0;0.0;120.0;240.0;V", "DC1;25.0;0.0;50.0;204.8;A"}, Rows(Main.CalibratedChannelsListView))
+                   Assert.True(Main.Enabled)
+                   Calibrate(0, True, "120", "V", False)
+                   Assert.Equal({"DC1;25.0;0.0;50.0;204.8;A"}, Rows(Main.CalibratedChannelsListView))
+               End Sub)
+    End Sub
+
+    <Theory>
+    <InlineData("", "5", "Enter an ENGINEERING UNITS lable")>
+    <InlineData("V", "0", "Enter a SIGNAL INPUT")>
+    Public Sub CalibrateRefusesEmptyUnitsAndZeroInput(ByVal units As String, ByVal input As String, ByVal message As String)
+        Dim dir = TestFiles.Make()
+        Ui.Run(Sub() Open(dir))
+        Ui.Run(Sub()
+                   Calibrate(0, True, input, units, True, Ui.CloseMessage)
+                   Assert.Equal({"Calib Windows Application: " & message}, Ui.Messages)
+                   Assert.Empty(Main.CalibratedChannelsListView.Items)
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub SaveAndSaveAsWriteTheNewFactorsAndUnitsAndNothingElse()
+        Dim dir = TestFiles.Make()
+        Dim scf = Path.Combine(dir, "test.scf")
+        Dim before = File.ReadAllBytes(scf)
+        Ui.Run(Sub() Open(dir))
+        Ui.Run(Sub()
+                   Calibrate(0, True, "120", "V", True)
+                   Calibrate(1, False, "50", "A", True)
+                   Main.SaveToolStripMenuItem.PerformClick()
+                   Main.SaveSCFFile.FileName = Path.Combine(dir, "copy.scf")
+                   Ui.Expect(Sub(f) f.Controls.OfType(Of Button).First(Function(b) b.Text = "Save").PerformClick())
+                   Main.SaveAsToolStripMenuItem.PerformClick()
+               End Sub)
+        Dim after = File.ReadAllBytes(scf)
+        Assert.Equal(after, File.ReadAllBytes(Path.Combine(dir, "copy.scf")))
+        Assert.Equal(before.Length, after.Length)
+        For k = 0 To before.Length - 1
+            ' records 1 and 2: secondary at 14 to 17, calib at 22 to 25, units at 26 to 35
+            Dim r = k \ 66, f = k Mod 66
+            If (r = 1 OrElse r = 2) AndAlso ((f >= 14 AndAlso f < 18) OrElse (f >= 22 AndAlso f < 36)) Then Continue For
+            Assert.True(before(k) = after(k), "byte " & k & " changed")
+        Next
+        Ui.Run(Sub()
+                   Assert.True(ReadScf(scf))
+                   Dim va = dataDescriptor.sigrec(1).vdata.asets, dc = dataDescriptor.sigrec(2).vdata.asets
+                   Assert.Equal(CSng(16384.0 * 10 / (120 * 65536)), va.secondary, 5)
+                   Assert.Equal(CSng(16384.0 * 10 / (120 * 65536) / 250), va.calib, 7)
+                   Assert.Equal(CSng(8000.0 * 10 / (50 * 65536)), dc.secondary)
+                   Assert.Equal(CSng(8000.0 * 10 / (50 * 65536) / 250), dc.calib)
+                   Assert.Equal("V", New String(va.gunits).TrimEnd(ChrW(0)))
+                   Assert.Equal("A", New String(dc.gunits).TrimEnd(ChrW(0)))
+               End Sub)
+    End Sub
+End Class
