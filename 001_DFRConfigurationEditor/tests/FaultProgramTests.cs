@@ -154,6 +154,11 @@ namespace DFR_Configuration_Editor.Tests
             fp.SetVolts1X_OverTrigger(6, Cal, 70);
             fp.SetTriggerType(7, 508, 7);
             fp.SetVolts3X_ZeroSeqOverTrigger(7, Cal, 5);
+            // line entries that no three phase block takes (0xFAF0, read as 240): phase B of a VOLTS1, phase C
+            fp.SetTriggerType(8, 496, 8);
+            fp.SetPhaseC(8, 2, 1);
+            fp.SetTriggerType(9, 496, 9);
+            fp.SetPhaseC(9, 3, 2);
             fp.SetFreqTrigger_Type(13, 1);
             fp.SetFreqTrigger_OperationLimit(1000);
             fp.SetFreqTrigger_Deviation(0.25);
@@ -161,7 +166,7 @@ namespace DFR_Configuration_Editor.Tests
             fp.CompileXSEG(1);
 
             Fault_Program back = new Fault_Program(tcf.programs[0], Rate);
-            Assert.Equal(new[] { 297, 87, 500, 496, 362, 504, 203, 508 }, Enumerable.Range(0, 8).Select(back.GetTriggerType));
+            Assert.Equal(new[] { 297, 87, 500, 496, 362, 504, 203, 508, 240, 240 }, Enumerable.Range(0, 10).Select(back.GetTriggerType));
             Assert.Equal(new double[] { 500, 50, 2000, 0.05, 30, 50, 10, 100, 50, 80, 100, 12.5, 40, 90, -20, 30, 3.5, 50, 70, 5 },
                 new double[] {
                     back.GetOperationLimiter(0), back.GetDigital_WhileAbnormalTimer(0), back.GetOperationLimiter(1),

@@ -247,10 +247,16 @@ namespace Trigger_Configuration_File
                 Array.Copy(e.block, 0, x, n, e.block.Length);
                 n += e.block.Length;
             }
+            // As PolyEdit's RedoDspStruct: only an AMPS3, VOLTS3 or VOLTS3X block gives a line
+            // entry its phase A or B; a line entry none takes is written as 0xFAF0.
             foreach (Entry e in entries)
             {
-                if (e.code == 496 && e.phase_c != null && e.phase_c.block.Length > 0 && entries.Contains(e.phase_c))
-                    e.data_ptr = (ushort)(e.phase_c.data_ptr + e.phase_offset);
+                if (e.code != 496) continue;
+                Entry c = e.phase_c;
+                if (c != null && (c.code == 504 || c.code == 500 || c.code == 508) && (e.phase_offset == 5 || e.phase_offset == 3) && entries.Contains(c))
+                    e.data_ptr = (ushort)(c.data_ptr + e.phase_offset);
+                else
+                    e.action = 0xFAF0;
             }
             if (freq_source != null && entries.Contains(freq_source) && freq_source.block.Length > freq_offset)
                 freq_data[1] = (ushort)(freq_source.data_ptr + freq_offset);
