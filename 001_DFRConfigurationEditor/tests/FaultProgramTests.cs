@@ -1,4 +1,5 @@
 using System;
+using System.IO;
 using System.Linq;
 using System.Runtime.InteropServices;
 using System_Configuration_File;
@@ -26,9 +27,8 @@ namespace DFR_Configuration_Editor.Tests
 
         /// <summary>
         /// Program 0 laid out as PolyEdit writes it: blocks from word 0, freq_data at 74, the list
-        /// head at 86, entries from 92 (VOLTS1, VOLTS3, AMPS1, DIGITAL, DC VOLTS, end of scan)
-        /// and at 124 the head's address. Entry r is dispatch line (r + 2) % 5, PolyEdit's
-        /// ScreenLineToTriggerLine (+3) backwards.
+        /// head at 86, entries 0-5 from 92 (VOLTS1, VOLTS3, AMPS1, DIGITAL, DC VOLTS, end of
+        /// scan) and at 124 the head's address.
         /// </summary>
         private static TCF_File MakeFaultTcf()
         {
@@ -57,45 +57,83 @@ namespace DFR_Configuration_Editor.Tests
         {
             Fault_Program fp = new Fault_Program(MakeFaultTcf().programs[0], Rate);
 
-            Assert.Equal(new[] { 297, 362, 87, 500, 347 }, Enumerable.Range(0, 5).Select(fp.GetTriggerType));
-            // VOLTS1, line 2
-            Assert.Equal(2000, fp.GetOperationLimiter(2), 6);
-            Assert.Equal(0.005, fp.GetVolts1_VoltageSmoothingTimeConstant(2), 4);
-            Assert.Equal(62.5, fp.GetVolts1_DeadBandUpperLimit(2, Cal), 6);
-            Assert.Equal(39.53, fp.GetVolts1_RateOfChangeTrigger(2, 60), 2);
-            Assert.Equal(50, fp.GetVolts1_RecloseHoldOff(2), 6);
-            Assert.Equal(100, fp.GetVolts1_RateOfChangeTriggerDelay(2), 6);
-            Assert.Equal(100, fp.GetVolts1_Hysteresis(2), 6);
-            Assert.Equal(31.25, fp.GetVolts1_UnderTrigger(2, Cal), 6);
-            Assert.Equal(100, fp.GetVolts1_UnderTriggerDelay(2), 6);
-            Assert.Equal(62.5, fp.GetVolts1_OverTrigger(2, Cal), 6);
-            // VOLTS3, line 3: floating levels
-            Assert.Equal(62.5, fp.GetVolts3_ZeroSeqOverTrigger(3, Cal), 6);
-            Assert.Equal(10, fp.GetVolts3_ZeroSeqOverTriggerDelay(3), 6);
-            Assert.Equal(12.497, fp.GetVolts3_NegSeqOverTrigger(3, Cal), 3);
-            Assert.Equal(20, fp.GetVolts3_NegSeqOverTriggerDelay(3), 6);
-            // AMPS1, line 4
-            Assert.Equal(62.5, fp.GetAmps1_OverTrigger(4, Cal), 6);
-            Assert.Equal(20, fp.GetAmps1_OverTriggerDelay(4), 6);
-            Assert.True(fp.GetOperationLimiterMaximized(1));
-            // DIGITAL, line 0
+            Assert.Equal(new[] { 87, 500, 347, 297, 362, 0 }, Enumerable.Range(0, 6).Select(fp.GetTriggerType));
+            // VOLTS1, entry 0
+            Assert.Equal(2000, fp.GetOperationLimiter(0), 6);
+            Assert.Equal(0.005, fp.GetVolts1_VoltageSmoothingTimeConstant(0), 4);
+            Assert.Equal(62.5, fp.GetVolts1_DeadBandUpperLimit(0, Cal), 6);
+            Assert.Equal(39.53, fp.GetVolts1_RateOfChangeTrigger(0, 60), 2);
+            Assert.Equal(50, fp.GetVolts1_RecloseHoldOff(0), 6);
+            Assert.Equal(100, fp.GetVolts1_RateOfChangeTriggerDelay(0), 6);
+            Assert.Equal(100, fp.GetVolts1_Hysteresis(0), 6);
+            Assert.Equal(31.25, fp.GetVolts1_UnderTrigger(0, Cal), 6);
+            Assert.Equal(100, fp.GetVolts1_UnderTriggerDelay(0), 6);
+            Assert.Equal(62.5, fp.GetVolts1_OverTrigger(0, Cal), 6);
+            // VOLTS3, entry 1: floating levels
+            Assert.Equal(62.5, fp.GetVolts3_ZeroSeqOverTrigger(1, Cal), 6);
+            Assert.Equal(10, fp.GetVolts3_ZeroSeqOverTriggerDelay(1), 6);
+            Assert.Equal(12.497, fp.GetVolts3_NegSeqOverTrigger(1, Cal), 3);
+            Assert.Equal(20, fp.GetVolts3_NegSeqOverTriggerDelay(1), 6);
+            // AMPS1, entry 2
+            Assert.Equal(62.5, fp.GetAmps1_OverTrigger(2, Cal), 6);
+            Assert.Equal(20, fp.GetAmps1_OverTriggerDelay(2), 6);
+            Assert.True(fp.GetOperationLimiterMaximized(4));
+            // DIGITAL, entry 3
             Assert.Equal(new[] { "ON", "ON", "ON", "OFF" }, new[] {
-                fp.GetDigital_ToAbnormal(0, 0x8000), fp.GetDigital_AnyChange(0, 0x4000),
-                fp.GetDigital_WhileAbnormal(0, 0x2000), fp.GetDigital_AnyChange(0, 0x8000) });
-            Assert.Equal(100, fp.GetDigital_WhileAbnormalTimer(0), 6);
-            // DC VOLTS, line 1: linear, the over level above the under one
-            Assert.Equal(12.501, fp.GetVoltsDC_UnderTrigger(1, Cal), 3);
-            Assert.Equal(25.002, fp.GetVoltsDC_OverTrigger(1, Cal), 3);
+                fp.GetDigital_ToAbnormal(3, 0x8000), fp.GetDigital_AnyChange(3, 0x4000),
+                fp.GetDigital_WhileAbnormal(3, 0x2000), fp.GetDigital_AnyChange(3, 0x8000) });
+            Assert.Equal(100, fp.GetDigital_WhileAbnormalTimer(3), 6);
+            // DC VOLTS, entry 4: linear, the over level above the under one
+            Assert.Equal(12.501, fp.GetVoltsDC_UnderTrigger(4, Cal), 3);
+            Assert.Equal(25.002, fp.GetVoltsDC_OverTrigger(4, Cal), 3);
             // fault processor (dseg)
             Assert.Equal(new double[] { 1, 2, 50, 60, 0.05, -5, 2, 0.8 }, new double[] {
                 fp.v_up, fp.v_down, fp.cos_limit, Math.Round(fp.base_frequency, 3), fp.frequency_smoothing,
                 fp.adc_offset, fp.frequency_left_shift, fp.bandpass_q });
             // frequency trigger: on, reading the VOLTS1 channel
             Assert.True(fp.frequency_trigger_enabled);
-            Assert.Equal(2, fp.GetFreqTrigger_DispatchListIndex());
+            Assert.Equal(0, fp.GetFreqTrigger_DispatchListIndex());
             Assert.Equal(new double[] { 2000, 100, 2.5, 100, 0.25 }, new double[] {
                 fp.GetFreqTrigger_OperationLimit(), fp.GetFreqTrigger_RecloseHoldOff(), fp.GetFreqTrigger_DeadBandLimit(1.0),
                 fp.GetFreqTrigger_Delay(), Math.Round(fp.GetFreqTrigger_Deviation(), 3) });
+        }
+
+        /// <summary>
+        /// PolyEdit's test files (003 tests/TestFiles.vb): the fault board collects VC (word 3),
+        /// the counter (19), VA (1), a digital group (18) and IA (2); its list holds VOLTS1,
+        /// DIGITAL, AMPS1, OFF-LOSE and the end of scan. The scan turned after word 19 puts the
+        /// digital group at position 1, so ScreenLineToTriggerLine adds 3 and wraps by 5.
+        /// </summary>
+        [Fact]
+        public void ChannelsReadTheEntriesPolyEditShowsForThem()
+        {
+            byte[] b = new byte[128 * 66 + 264 + 12 * 884 + 33];
+            int[] ids = { 3, 19, 1, 18, 2 }, flags = { 1, 2, 1, 0, 1 };
+            for (int i = 0; i < 128; i++)
+            {
+                BitConverter.GetBytes((ushort)(i < 5 ? ids[i] : 0xFFFF)).CopyTo(b, i * 66);
+                BitConverter.GetBytes((ushort)(i < 5 ? ids[i] : 0xFFFF)).CopyTo(b, 128 * 66 + 8 + 2 * i);
+                if (i < 5) b[i * 66 + 2] = (byte)flags[i];
+            }
+            b[128 * 66] = 5;
+            SCF_File scf = new SCF_File(new MemoryStream(b));
+
+            TCF_File tcf = new TCF_File(16);
+            ushort[] x = tcf.programs[0].program.xseg;
+            Put(x, 0, 0xC087, 0, 0, 1000, 0, 0, 0, 0, 0, 0, 60, 60, 0, 0, 0, 1000, 30, 30, 2000);     // VOLTS1
+            Put(x, 19, 0xC048, 0, 0, 0, 0, 0, 60, 60, 0xC08F, 0, 0, 3000, 60, 60);               // DIGITAL, AMPS1
+            Put(x, 33, 0xC084, 1536 + 1);                                                      // freq_data on VOLTS1
+            Put(x, 45, 1536 + 33, 0xFA0D, 0, 0, 60, 60, 1536, 0xFA57, 0, 0, 60, 60, 1536 + 19, 0xFB29, 0, 0, 60, 60,
+                1536 + 27, 0xFB5B, 0, 0, 60, 60, 1536 + 33, 0xFB10, 1536 + 73, 0xFA00, 1536 + 45);
+            tcf.programs[0].program.gseg.disp_start = 1536 + 51;
+            Fault_Program fp = new Fault_Program(tcf.programs[0], Rate);
+
+            Func<int, SCF_ChannelDefinition> channel = id => scf.GetSignalByChannelID(id);
+            // VC OFF-LOSE, the counter the end of scan, VA VOLTS1, the group DIGITAL, IA AMPS1
+            Assert.Equal(new[] { 272, 0, 87, 297, 347 }, ids.Select(id => fp.GetTriggerType(channel(id).dispatch_list_index)));
+            Assert.Equal(new double[] { 5, 10, 10 }, new double[] { fp.GetVolts1_UnderTriggerDelay(channel(1).dispatch_list_index),
+                fp.GetDigital_WhileAbnormalTimer(channel(18).dispatch_list_index), fp.GetAmps1_OverTriggerDelay(channel(2).dispatch_list_index) });
+            Assert.Equal(channel(1).dispatch_list_index, fp.GetFreqTrigger_DispatchListIndex());
         }
 
         [Fact]
@@ -103,17 +141,17 @@ namespace DFR_Configuration_Editor.Tests
         {
             TCF_File tcf = MakeFaultTcf();
             Fault_Program before = new Fault_Program(tcf.programs[0], Rate);
-            before.SetVolts1_OverTrigger(2, Cal, 100.0);
+            before.SetVolts1_OverTrigger(0, Cal, 100.0);
             before.CompileXSEG(-1);
             Fault_Program after = new Fault_Program(tcf.programs[0], Rate);
 
             Func<Fault_Program, double[]> values = f => new double[] {
-                f.GetTriggerType(0), f.GetTriggerType(1), f.GetTriggerType(2), f.GetTriggerType(3), f.GetTriggerType(4),
-                f.GetVolts1_OverTrigger(2, Cal), f.GetVolts1_UnderTrigger(2, Cal), f.GetVolts1_Hysteresis(2),
-                f.GetVolts3_NegSeqOverTrigger(3, Cal), f.GetAmps1_OverTrigger(4, Cal), f.GetDigital_WhileAbnormalTimer(0),
-                f.GetVoltsDC_OverTrigger(1, Cal), f.GetOperationLimiter(2), f.GetFreqTrigger_DispatchListIndex(), f.GetFreqTrigger_Delay() };
+                f.GetTriggerType(0), f.GetTriggerType(1), f.GetTriggerType(2), f.GetTriggerType(3), f.GetTriggerType(4), f.GetTriggerType(5),
+                f.GetVolts1_OverTrigger(0, Cal), f.GetVolts1_UnderTrigger(0, Cal), f.GetVolts1_Hysteresis(0),
+                f.GetVolts3_NegSeqOverTrigger(1, Cal), f.GetAmps1_OverTrigger(2, Cal), f.GetDigital_WhileAbnormalTimer(3),
+                f.GetVoltsDC_OverTrigger(4, Cal), f.GetOperationLimiter(0), f.GetFreqTrigger_DispatchListIndex(), f.GetFreqTrigger_Delay() };
             Assert.Equal(values(before), values(after));
-            Assert.Equal(100.0, after.GetVolts1_OverTrigger(2, Cal), 1);
+            Assert.Equal(100.0, after.GetVolts1_OverTrigger(0, Cal), 1);
         }
 
         [Fact]

@@ -124,11 +124,13 @@ namespace DFR_Configuration_Editor.Tests
             Assert.Equal(new[] { 0x11, 0x12, 0x31, 0x32 }, scf.digital_groups.Select(g => (int)g.channel_id));
             Assert.Equal(64, scf.digital_inputs.Count);
             Assert.Equal(38, scf.collection_info.channel_count);
-            // channel 17 is board 1's first analog, collected second
+            // channel 17 is board 1's first analog; each board collects from its third analog on,
+            // so that with analog 2 at scan position 1 (+2) the list runs from analog 1 to the counter
             Assert.Equal(0x21, scf.GetSignalByChannelNumber(17).channel_id);
-            Assert.Equal(2, scf.GetSignalByChannelNumber(17).collection_order_index);
+            Assert.Equal(36, scf.GetSignalByChannelNumber(17).collection_order_index);
             List<SCF_ChannelDefinition> board1 = scf.GetSignalListForProgram(1, true);
-            Assert.Equal(Enumerable.Range(0, 19), board1.Select(s => s.dispatch_list_index));
+            Assert.Equal(new[] { 0x23, 0x22 }, new[] { board1[0].channel_id, board1[18].channel_id }.Select(id => (int)id));
+            Assert.Equal(board1.Select(s => (s.channel_id & 31) - 1), board1.Select(s => s.dispatch_list_index));
             Assert.Equal(0x8000, scf.GetDiscreteDigitalInput(17).input_mask);
 
             scf.Save(PathOf("n.scf"));
@@ -145,7 +147,7 @@ namespace DFR_Configuration_Editor.Tests
         public void CcfBuiltAsTheExportsDoReadsBackIntoItsCalculationLists()
         {
             SCF_File scf = new SCF_File(16);
-            SCF_ChannelDefinition a = scf.GetSignalByChannelNumber(1);
+            SCF_ChannelDefinition a = scf.GetSignalByCollectionOrderIndex(1);
             SCF_ChannelDefinition group = scf.digital_groups[0];
             CCF_File ccf = new CCF_File(16, 64, 2, 960, 60);
             ccf.Clear();

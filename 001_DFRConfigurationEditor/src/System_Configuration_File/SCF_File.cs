@@ -40,7 +40,10 @@ namespace System_Configuration_File {
         /// 32, 4 for 48 and 64) has its analogs as words 1 up, its two digital groups as words 17
         /// and 18 and a counter as word 19; a channel id is 32 * board + word. The records hold
         /// the analogs first, then each board's groups and counter. The boards' words are
-        /// collected in turn, one from each board, as PolyEdit deals them out.
+        /// collected in turn, one from each board, as PolyEdit deals them out; each board's from
+        /// its third analog on, its first two analogs last, so that its dispatch list holds
+        /// analog 1 first and ends (end of scan) at the counter, as PolyEdit maps the lines
+        /// (SetIndexes).
         /// </summary>
         public SCF_File(int nAnalogs) : this() {
             int nBoards = nAnalogs <= 16 ? 1 : nAnalogs <= 32 ? 2 : 4;
@@ -85,9 +88,11 @@ namespace System_Configuration_File {
                 }
             }
             int k = 0;
-            for(int word = 0; word < per_board + 3; word++)
-                for(int b = 0; b < nBoards; b++)
+            for(int line = 0; line < per_board + 3; line++)
+                for(int b = 0; b < nBoards; b++) {
+                    int word = (line + 2) % (per_board + 3);
                     collection_info.collection_order[k++] = (ushort)(b << 5 | (word < per_board ? word + 1 : 0x11 + word - per_board));
+                }
             collection_info.channel_count = (ushort)k;
             collection_info.line_frequency = 60;
             configuration_info.digitals_count = (ushort)digital;
@@ -322,19 +327,29 @@ namespace System_Configuration_File {
 
         /// <summary>
         /// collection_order_index is the 1-based place of a channel's id in the collection order;
-        /// dispatch_list_index its 0-based place among its program's collected channels, the
-        /// line of its board's dispatch list. Both are -1 for a channel not collected.
+        /// dispatch_list_index the entry of its board's dispatch list that holds its trigger, as
+        /// PolyEdit's ScreenLineToTriggerLine finds it: the channel's line among its board's
+        /// collected channels plus 3, or plus 2 when the channel at scan position 1 has non-zero
+        /// flags, less the board's channel count once when past the last. The scan order is the
+        /// board's collection order turned to start after its word 19 channel, as UndoScanOrder
+        /// turns it. Both are -1 for a channel not collected.
         /// </summary>
         private void SetIndexes() {
             ushort[] order = collection_info.collection_order;
-            Dictionary<int, int> lines = new Dictionary<int, int>();
+            Dictionary<int, List<SCF_ChannelDefinition>> boards = new Dictionary<int, List<SCF_ChannelDefinition>>();
             for(int k = 0; k < collection_info.channel_count && k < order.Length; k++) {
                 SCF_ChannelDefinition signal = GetSignalByChannelID(order[k]);
                 if(signal == null || signal.collection_order_index > 0) continue;
                 signal.collection_order_index = k + 1;
-                lines.TryGetValue(signal.program_index, out int line);
-                signal.dispatch_list_index = line;
-                lines[signal.program_index] = line + 1;
+                if(!boards.ContainsKey(signal.program_index)) boards[signal.program_index] = new List<SCF_ChannelDefinition>();
+                boards[signal.program_index].Add(signal);
+            }
+            foreach(List<SCF_ChannelDefinition> lines in boards.Values) {
+                int n = lines.Count;
+                int word19 = lines.FindIndex(signal => (signal.channel_id & 0x1F) == 19);
+                int shift = lines[(word19 + 2) % n].flags != 0 ? 2 : 3;
+                for(int line = 0; line < n; line++)
+                    lines[line].dispatch_list_index = line + shift > n - 1 ? line + shift - n : line + shift;
             }
         }
 

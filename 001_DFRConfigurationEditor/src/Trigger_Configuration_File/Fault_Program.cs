@@ -18,16 +18,10 @@ namespace Trigger_Configuration_File
 
         /// <summary>
         /// One entry per scanned word, in list order from the list head; the end of scan entry
-        /// is the last.
+        /// is the last. The ndx of the accessors is the place in this list, a channel's
+        /// dispatch_list_index (PolyEdit's trigger line of the channel).
         /// </summary>
         private List<Entry> entries = new List<Entry>();
-
-        /// <summary>
-        /// A channel's dispatch_list_index (its line among the board's collected channels) and
-        /// its entry differ by PolyEdit's ScreenLineToTriggerLine: the entry is 3 further on, 2
-        /// when the list's second entry is a digital one, wrapping at the end of scan entry.
-        /// </summary>
-        private int rotation;
 
         /// <summary>
         /// The six-word entry at the list head carries the frequency trigger (action 64013 on,
@@ -118,8 +112,6 @@ namespace Trigger_Configuration_File
                 n += e.words;
                 if (e.action == 64000) break;
             }
-            if (Lines > 1)
-                rotation = (IsDigital(entries[1]) ? 2 : 3) % Lines;
 
             // Line entries read a phase of another entry's three phase block; the frequency
             // trigger reads a value in a volts block.
@@ -162,27 +154,21 @@ namespace Trigger_Configuration_File
 
         private static int BlockWords(int code) => sizes.TryGetValue(code, out int[] s) ? s[1] : 0;
 
-        private static bool IsDigital(Entry e) => e.code == 297 || e.code == 329 || e.code == 68;
-
         // entries other than the end of scan
         private int Lines => (entries.Count > 0 && entries[entries.Count - 1].action == 64000) ? entries.Count - 1 : entries.Count;
 
-        // dispatch list index -> entry, and back
-        private int RowOf(int line) => (rotation == 0 || line >= Lines) ? line : (line + rotation) % Lines;
-
-        private int LineOf(int row) => (rotation == 0 || row < 0 || row >= Lines) ? row : (row - rotation + Lines) % Lines;
-
         /// <summary>
-        /// The entry at a dispatch list index; the list grows with off entries to reach it.
+        /// The entry at a dispatch list index; the list grows with off entries before the end
+        /// of scan to reach it.
         /// </summary>
         private Entry Row(int ndx)
         {
             while (Lines <= ndx)
                 entries.Insert(Lines, new Entry { action = 64000 + 272 });
-            return entries[RowOf(ndx)];
+            return entries[ndx];
         }
 
-        private Entry Find(int ndx) => (ndx >= 0 && ndx < Lines) ? entries[RowOf(ndx)] : null;
+        private Entry Find(int ndx) => (ndx >= 0 && ndx < entries.Count) ? entries[ndx] : null;
 
         private ushort Word(int ndx, int word)
         {
@@ -197,10 +183,10 @@ namespace Trigger_Configuration_File
         }
 
         /// <summary>
-        /// Lays out the xseg as PolyEdit does: the data blocks from word 0, the freq_data record,
-        /// the list head, the dispatch entries with the end of scan last, and a last word
-        /// holding the list head's address. The frequency trigger reads the volts of the entry
-        /// at freq_index (-1 keeps its source).
+        /// Lays out the xseg as PolyEdit's RedoDspStruct does: the data blocks from word 0, the
+        /// freq_data record, the list head, the dispatch entries in list order with the end of
+        /// scan last, and a last word holding the list head's address. The frequency trigger
+        /// reads the volts of the entry at freq_index (-1 keeps its source).
         /// </summary>
         public void CompileXSEG(int freq_index)
         {
@@ -218,21 +204,7 @@ namespace Trigger_Configuration_File
                 freq_data[0] = (ushort)(f.block[0] - 4);
             }
 
-            // Entries in line order, then placed so that the entry of line 0 comes 3 (or 2,
-            // when the second entry is digital) into the list, the way PolyEdit reads it.
-            int lines = Lines;
-            List<Entry> by_line = new List<Entry>();
-            for (int l = 0; l < lines; ++l) by_line.Add(entries[RowOf(l)]);
-            Entry end = lines < entries.Count ? entries[lines] : new Entry { action = 64000 };
-            rotation = 0;
-            if (lines > 1)
-            {
-                rotation = 3 % lines;
-                if (IsDigital(by_line[(1 - rotation + lines) % lines])) rotation = 2 % lines;
-            }
-            entries = new List<Entry>();
-            for (int r = 0; r < lines; ++r) entries.Add(by_line[(r - rotation + lines) % lines]);
-            entries.Add(end);
+            if (Lines == entries.Count) entries.Add(new Entry { action = 64000 });
 
             ushort[] x = tcf_prog.program.xseg;
             Array.Clear(x, 0, x.Length);
@@ -273,7 +245,7 @@ namespace Trigger_Configuration_File
             n += 6;
 
             ushort[] g = Words(tcf_prog.program.gseg);
-            if (start == null || !entries.Contains(start)) start = entries[RowOf(0)];
+            if (start == null || !entries.Contains(start)) start = entries[0];
             g[6] = 0x61;
             g[8] = 0x61;
             foreach (Entry e in entries)
@@ -638,7 +610,7 @@ namespace Trigger_Configuration_File
         /// The dispatch list index of the entry whose volts the frequency trigger reads; -1 when
         /// it is off or reads none.
         /// </summary>
-        public int GetFreqTrigger_DispatchListIndex() => (head.action == 64181 || freq_source == null) ? -1 : LineOf(entries.IndexOf(freq_source));
+        public int GetFreqTrigger_DispatchListIndex() => (head.action == 64181 || freq_source == null) ? -1 : entries.IndexOf(freq_source);
 
         public void SetFreqTrigger_Type(byte type, int channel_id)
         {
