@@ -130,7 +130,6 @@ namespace DFR_Configuration_Editor.Tests
             Assert.Equal(36, scf.GetSignalByChannelNumber(17).collection_order_index);
             List<SCF_ChannelDefinition> board1 = scf.GetSignalListForProgram(1, true);
             Assert.Equal(new[] { 0x23, 0x22 }, new[] { board1[0].channel_id, board1[18].channel_id }.Select(id => (int)id));
-            Assert.Equal(board1.Select(s => (s.channel_id & 31) - 1), board1.Select(s => s.dispatch_list_index));
             Assert.Equal(0x8000, scf.GetDiscreteDigitalInput(17).input_mask);
 
             scf.Save(PathOf("n.scf"));
@@ -141,6 +140,45 @@ namespace DFR_Configuration_Editor.Tests
             Assert.Equal(scf.signals.Select(s => s.identifier + s.collection_order_index), scf2.signals.Select(s => s.identifier + s.collection_order_index));
             Assert.Equal(scf.digital_inputs.Select(d => d.graph_label + d.input_mask), scf2.digital_inputs.Select(d => d.graph_label + d.input_mask));
             Assert.Equal(2, tcf2.boards);
+        }
+
+        /// <summary>
+        /// PolyEdit's UndoScanOrder on a DCM program: byte e scans the analog its high nibble
+        /// names (AnaTranslate) after the digital that byte e + 1's low 2 bits name (DigTranslate;
+        /// byte 0's before the last analog); a low nibble of 9 ends the program. Its words
+        /// (WordsScanned of them), turned to start after word 19, are the board's dispatch entries.
+        /// </summary>
+        private static List<int> ScanOrder(byte[] dcm)
+        {
+            int[] ana = { 2, 10, 6, 14, 4, 12, 8, 16, 1, 9, 5, 13, 3, 11, 7, 15 }, dig = { 18, 19, 17, 0 };
+            int bottom = 0;
+            while (bottom < 16 && (dcm[bottom++] & 15) != 9) { }
+            List<int> scan = new List<int>();
+            for (int e = 0; e < bottom; e++)
+            {
+                int digital = dig[dcm[e + 1 == bottom ? 0 : e + 1] & 3];
+                if (digital > 0) scan.Add(digital);
+                scan.Add(ana[dcm[e] >> 4]);
+            }
+            int start = scan.IndexOf(19) + 1;
+            return scan.Skip(start).Concat(scan.Take(start)).ToList();
+        }
+
+        [Fact]
+        public void NewTcfScansEachBoardSoThatEachEntryIsTheWordOfTheChannelNewScfDispatchesThere()
+        {
+            SCF_File scf = new SCF_File(48);
+            new TCF_File(48).Save(PathOf("n.tcf"));
+            TCF_File tcf = new TCF_File(PathOf("n.tcf"));
+            for (int b = 0; b < 4; b++)
+            {
+                List<SCF_ChannelDefinition> lines = scf.GetSignalListForProgram(b, true);
+                List<int> scan = ScanOrder(tcf.programs[b].dcm_program);
+                Assert.Equal(15, scan.Count);
+                Assert.Equal(lines.Select(s => s.channel_id & 31), lines.Select(s => scan[s.dispatch_list_index]));
+            }
+            // PolyEdit finds program 0's DPM address among its DSP addresses
+            Assert.Equal(0x71, tcf.programs[0].program.dpm_address_high);
         }
 
         [Fact]

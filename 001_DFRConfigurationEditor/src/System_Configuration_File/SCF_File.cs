@@ -40,8 +40,9 @@ namespace System_Configuration_File {
         /// 32, 4 for 48 and 64) has its analogs as words 1 up, its two digital groups as words 17
         /// and 18 and a counter as word 19; a channel id is 32 * board + word. The records hold
         /// the analogs first, then each board's groups and counter. The boards' words are
-        /// collected in turn, one from each board, as PolyEdit deals them out; each board's from
-        /// its third analog on, its first two analogs last, so that its dispatch list holds
+        /// collected in turn, one from each board, as PolyEdit deals them out; each board's in the
+        /// order its DCM program scans them (TCF_File(n)), where a digital word stands between two
+        /// analogs: A3...An-2, D17, An-1, D18, An, counter, A1, A2. So its dispatch list holds
         /// analog 1 first and ends (end of scan) at the counter, as PolyEdit maps the lines
         /// (SetIndexes).
         /// </summary>
@@ -87,12 +88,14 @@ namespace System_Configuration_File {
                     }
                 }
             }
+            List<int> words = Enumerable.Range(3, per_board - 2).ToList();
+            words.Insert(per_board - 4, 0x11);
+            words.Insert(per_board - 2, 0x12);
+            words.AddRange(new[] { 0x13, 1, 2 });
             int k = 0;
-            for(int line = 0; line < per_board + 3; line++)
-                for(int b = 0; b < nBoards; b++) {
-                    int word = (line + 2) % (per_board + 3);
-                    collection_info.collection_order[k++] = (ushort)(b << 5 | (word < per_board ? word + 1 : 0x11 + word - per_board));
-                }
+            foreach(int word in words)
+                for(int b = 0; b < nBoards; b++)
+                    collection_info.collection_order[k++] = (ushort)(b << 5 | word);
             collection_info.channel_count = (ushort)k;
             collection_info.line_frequency = 60;
             configuration_info.digitals_count = (ushort)digital;

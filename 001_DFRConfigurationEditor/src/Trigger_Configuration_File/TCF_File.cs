@@ -101,16 +101,31 @@ namespace Trigger_Configuration_File
             }
         }
 
+        // PolyEdit's AnaTranslate: the analog word a DCM program byte's high nibble scans.
+        private static readonly byte[] ana_translate = { 2, 10, 6, 14, 4, 12, 8, 16, 1, 9, 5, 13, 3, 11, 7, 15 };
+
         /// <summary>
         /// A new file for a number of analogs: 16 analogs take one fault board, 32 two, 48 and 64
-        /// four.
+        /// four. Each fault board's DCM program scans its words in the order SCF_File(n) collects
+        /// them, A3...An-2, D17, An-1, D18, An, the counter (19), A1, A2, as PolyEdit's
+        /// UndoScanOrder reads it: one byte per analog, its high nibble the analog (AnaTranslate),
+        /// its low 2 bits the digital scanned before the analog of the byte before (0 = 18,
+        /// 1 = 19, 2 = 17, 3 none; byte 0's before the last analog), a low nibble of 9 ending the
+        /// program. Its DPM address high byte is the board's in PolyEdit's DspAddresses.
         /// </summary>
         public TCF_File(int nAnalogs)
         {
             Load(new byte[crc_length + 2]);
             byte nBoards = (byte)(nAnalogs <= 16 ? 1 : nAnalogs <= 32 ? 2 : 4);
+            int per_board = nAnalogs / nBoards;
             for(int n = 0; n < nBoards; n++)
+            {
                 tcf_binary.program[n].prog_type = ProgType.FAULT;
+                tcf_binary.program[n].dpm_address_high = new byte[] { 0x71, 0xF1, 0x79, 0xF9 }[n];
+                for(int k = 0; k < per_board; k++)
+                    tcf_binary.program[n].dcm_prog[k] = (byte)(Array.IndexOf(ana_translate, (byte)((k + 2) % per_board + 1)) << 4
+                        | (k == per_board - 1 ? 9 : k == per_board - 2 ? 0 : k == per_board - 3 ? 2 : 3));
+            }
             boards = nBoards;
             is_valid = true;
             is_crc_valid = true;
