@@ -248,7 +248,7 @@ Public Class Amps3Dialog
                 it.SubItems(4).Text = ol0.ToString("0.00")
             End If
 
-            ReverseTdispatX(Small_folder_index, 0)
+            ReverseTdispatX(trigger_table_index, 0)
         Catch ex As Exception
             sw.WriteLine(Now.ToString + " Amps3OnOK Exception:" & ex.Message)
         End Try

@@ -270,7 +270,7 @@ Public Class AmpsDialog
 			' The running count is reset to the new minimum-duration base.
 			amp1.i1test.highi.Count.Fcount = amp1.i1test.highi.Count.Fbase
 			' The dispatch data is written back before the folder row.
-			ReverseTdispatX(Small_folder_index, 0)
+			ReverseTdispatX(trigger_table_index, 0)
 			ReverseSetStructFold(trigger_table_index)
 
 		Catch ex As Exception

@@ -264,7 +264,7 @@ Public Class DcVoltsx
             End With
             ' The edited values are written back only after all inputs have been read, so the
             ' folder receives the final levels.
-            ReverseTdispatX(Small_folder_index, 0)
+            ReverseTdispatX(trigger_table_index, 0)
             ReverseDcVoltsx(trigger_table_index)
         Catch exc As Exception
             sw.WriteLine(Now.ToString & " VoltsxOnOK Exception:" & exc.Message)

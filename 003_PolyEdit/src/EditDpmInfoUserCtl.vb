@@ -51,7 +51,7 @@ Public Class EditDpmInfoUserCtl
 
             VUPTextBox.Text = Hex(FltDegLocs.VUP)
             VDNTextBox.Text = Hex(FltDegLocs.VDN)
-            ADOffsetTextBox.Text = FltDegLocs.BIAS
+            ADOffsetTextBox.Text = UShort2Short(FltDegLocs.BIAS)
             FreqLeftShiftTextBox.Text = Hex$(FltDegLocs.Fshift)
 
         Catch ex As Exception
@@ -365,7 +365,7 @@ Public Class EditDpmInfoUserCtl
             ElseIf (ADOffsetVal < -32768) Then
                 FltDegLocs.BIAS = 32768
             Else
-                FltDegLocs.BIAS = ADOffsetVal
+                FltDegLocs.BIAS = Short2UShort(ADOffsetVal)
             End If
 
             FltDegLocs.Fshift = CInt("&H" & FreqLeftShiftTextBox.Text)

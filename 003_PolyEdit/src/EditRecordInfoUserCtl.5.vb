@@ -370,7 +370,7 @@ skip_individual:
         Dim index_t As Integer
         Dim m_chan_id_temp_holder As Short
         Dim j As Integer
-        Dim DigChannelId As Short
+        Dim DigChannelId As UShort
         Dim sigrec_index As Integer
         Dim digrec_index As Integer
         Dim FolderIndex As Short
@@ -379,7 +379,7 @@ skip_individual:
         Dim TriggerType As Short
         Dim TriggerSubType As Short
         Dim indext As Integer
-        Dim ChanId As Short
+        Dim ChanId As UShort
 
         'In this routine we'll be working with the folder index rather than the
         'type or the subtype.

@@ -217,7 +217,8 @@ Module ScfReaderModule
             Next ChCount
 
             ' Any bytes left after the last full digital record are read as a 32-bit checksum, and
-            ' CRC_Flag records that one was present.
+            ' CRC_Flag records whether one was present.
+            CRC_Flag = False
             If br.BaseStream.Position <> br.BaseStream.Length Then
                 dataDescriptor.AppCRC = br.ReadInt32
                 CRC_Flag = True

@@ -564,7 +564,7 @@ Public Class VOLTS3Dialog
             End If
 
             ' The tables are written only after every field, including OpLim0, has been converted.
-            ReverseTdispatX(Small_folder_index, 0)
+            ReverseTdispatX(trigger_table_index, 0)
             ReverseVolts3(trigger_table_index)
         Catch ex As Exception
 

@@ -406,7 +406,7 @@ Public Class VOLTS3XDialog
             End If
 
             ' Both write-backs come last, after every field has been parsed from its text box.
-            ReverseTdispatX(Small_folder_index, 0)
+            ReverseTdispatX(trigger_table_index, 0)
             ReverseVolts3x(trigger_table_index)
         Catch exception As Exception
             sw.WriteLine(Now.ToString & " Volts3XOnOK Exception:" & exception.Message)

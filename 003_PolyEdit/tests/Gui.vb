@@ -15,6 +15,8 @@ Module Gui
             Dim logDir = Path.Combine(Path.GetTempPath(), "polyedit-log")
             Directory.CreateDirectory(logDir)
             Environment.SetEnvironmentVariable("tmp", logDir)
+            ' Mono's file dialog falls back to the desktop when the folder it last used is gone.
+            Environment.SetEnvironmentVariable("XDG_DESKTOP_DIR", Path.GetTempPath())
             UiThread = New Thread(Sub()
                                       For Each a In Work.GetConsumingEnumerable()
                                           a()

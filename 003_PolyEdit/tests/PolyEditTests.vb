@@ -43,10 +43,11 @@ Public Class PolyEditTests
                 Assert.Equal("SUBSTATION ONE 1 - FAULT DPM", f.StationNameTxt.Text.Replace(ChrW(0), ""))
                 Dim r = Rows(f.HomeListView)
                 Assert.Equal(35, r.Count)
-                Assert.Equal({"Counter|CNT|DISABLED", "Bus A volts|VA|VOLTS1", "Breakers|DIG1|DIGITAL", "Line A amps|IA|AMPS1", "|Not available"}, r.Take(5).ToArray())
+                Assert.StartsWith("Phase C|VC|", r(0))                     ' an OFF entry has no limit of its own
+                Assert.Equal({"Counter|CNT|DISABLED", "Bus A volts|VA|VOLTS1", "Breakers|DIG1|DIGITAL", "Line A amps|IA|AMPS1", "|Not available"}, r.Skip(1).Take(5).ToArray())
                 Assert.Equal("Input 15|D15|DIGITAL", r(34))
                 ' double-click opens the channel's trigger dialog
-                f.HomeListView.Items(3).Selected = True
+                f.HomeListView.Items(4).Selected = True
                 Dim seen = Answering(Sub(d) d.Close(), Sub() DoubleClick(f.HomeListView))
                 Assert.Equal("AMPS1", Assert.Single(seen).Split(":"c)(0))
                 f.NextDPMBtn.PerformClick()
@@ -83,6 +84,13 @@ Public Class PolyEditTests
                 Assert.Equal(MakeTcf(), File.ReadAllBytes(Path.ChangeExtension(other, ".tcf")))
                 Assert.EndsWith("(copy.scf)", f.Text)
                 Assert.Equal(35, f.HomeListView.Items.Count)
+                ' an SCF without the trailing check, opened after one with it, is saved without it
+                Dim plain = Path.Combine(Path.GetDirectoryName(scf), "plain.scf")
+                File.WriteAllBytes(plain, MakeScf().Take(MakeScf().Length - 4).ToArray())
+                File.WriteAllBytes(Path.ChangeExtension(plain, ".tcf"), MakeTcf())
+                Open(plain)
+                f.SaveSCFToolStripMenuItem.PerformClick()
+                Assert.Equal(MakeScf().Take(MakeScf().Length - 4), File.ReadAllBytes(plain))
             End Sub)
     End Sub
 
@@ -123,7 +131,7 @@ Public Class PolyEditTests
                 Assert.Equal("8", rec2.SoftWareTextBox.Text)
                 ' the dialog shows the same times as before: counts were rescaled, not the times
                 MainForm().HomeBtn.PerformClick()
-                MainForm().HomeListView.Items(1).Selected = True
+                MainForm().HomeListView.Items(2).Selected = True
                 Dim shown As String = Nothing
                 Answering(Sub(d)
                               shown = CType(d, Volts1Dialog).Volts1OperationLimiterTxtBox.Text
@@ -155,7 +163,7 @@ Public Class PolyEditTests
                                    dpm.BandPassFilterTextBox.Text = "0.6"
                                    dpm.VUPTextBox.Text = "1A"
                                    dpm.VDNTextBox.Text = "C"
-                                   dpm.ADOffsetTextBox.Text = "12"
+                                   dpm.ADOffsetTextBox.Text = "-12"
                                    dpm.FreqLeftShiftTextBox.Text = "3"
                                    DeclarationsModule.DpmFlag = True          ' as a keystroke in a box sets it
                                    dpm.EditDpmApplyBtn.PerformClick()
@@ -163,7 +171,7 @@ Public Class PolyEditTests
                 Dim f2 = MainForm()
                 f2.EditDpmInfoBtn.PerformClick()
                 Dim d2 = f2.EditDpmInfoUserCtl1
-                Assert.Equal({"0.600", "1A", "C", "12", "3"}, {d2.BandPassFilterTextBox.Text, d2.VUPTextBox.Text, d2.VDNTextBox.Text, d2.ADOffsetTextBox.Text, d2.FreqLeftShiftTextBox.Text})
+                Assert.Equal({"0.600", "1A", "C", "-12", "3"}, {d2.BandPassFilterTextBox.Text, d2.VUPTextBox.Text, d2.VDNTextBox.Text, d2.ADOffsetTextBox.Text, d2.FreqLeftShiftTextBox.Text})
             End Sub)
     End Sub
 
@@ -173,17 +181,17 @@ Public Class PolyEditTests
                 Dim scf = EditSaveReopen(Sub(f)
                                              f.EditChannelInfoBtn.PerformClick()
                                              Dim ch = f.EditChannelInfoUserCtl1
-                                             For Each row In {1, 20}
+                                             For Each row In {2, 20}
                                                  ch.ChannelInfoLV.SelectedIndices.Clear()
                                                  ch.ChannelInfoLV.Items(row).Selected = True
                                                  ch.ToEditChNameBtn.PerformClick()
                                                  ch.InputDescriptionTextBox.Text = "Renamed " & row
                                                  ch.GraphLabelTextBox.Text = "R" & row
-                                                 If row = 1 Then ch.GUnitsTxtBox.Text = "kV"
+                                                 If row = 2 Then ch.GUnitsTxtBox.Text = "kV"
                                                  ch.ApplyBtn.PerformClick()
                                              Next
                                              ch.ChannelInfoTabCtl.SelectedIndex = 0
-                                             ch.ChannelInfoLV1.Items(0).Selected = True
+                                             ch.ChannelInfoLV1.Items(1).Selected = True
                                              ch.ToCalibrationDataBtn.PerformClick()
                                              ch.CTPTPrimaryTextBox.Text = "2000"
                                              ch.CTPTSecondaryTextBox.Text = "1"
@@ -191,15 +199,15 @@ Public Class PolyEditTests
                                              ch.ApplyCalibBtn.PerformClick()
                                          End Sub)
                 Dim b = File.ReadAllBytes(scf)
-                Assert.Equal("Renamed 1", Ascii(b, 66 + 36, 30))
-                Assert.Equal("R1", Ascii(b, 66 + 4, 9))
-                Assert.Equal("kV", Ascii(b, 66 + 26, 10))
-                Assert.Equal(2000, BitConverter.ToUInt16(b, 66 + 20))
-                Assert.Equal(&HC01, BitConverter.ToUInt16(b, 66 + 18))        ' winding 1, decimal shift held at 12
+                Assert.Equal("Renamed 2", Ascii(b, 132 + 36, 30))
+                Assert.Equal("R2", Ascii(b, 132 + 4, 9))
+                Assert.Equal("kV", Ascii(b, 132 + 26, 10))
+                Assert.Equal(2000, BitConverter.ToUInt16(b, 132 + 20))
+                Assert.Equal(&HC01, BitConverter.ToUInt16(b, 132 + 18))       ' winding 1, decimal shift held at 12
                 Dim d = 128 * 66 + 264 + 10608 + 33 + 50
                 Assert.Equal("Renamed 20", Ascii(b, d + 20, 30))
                 Assert.Equal("R20", Ascii(b, d + 10, 9))
-                Assert.Equal("Renamed 1|R1|VOLTS1", Rows(MainForm().HomeListView)(1))
+                Assert.Equal("Renamed 2|R2|VOLTS1", Rows(MainForm().HomeListView)(2))
             End Sub)
     End Sub
 
@@ -207,7 +215,7 @@ Public Class PolyEditTests
     Public Sub AnalogTriggerDialogAppliesAndViewSwitchesUnits()
         Run(Sub()
                 EditSaveReopen(Sub(f)
-                                   f.HomeListView.Items(1).Selected = True
+                                   f.HomeListView.Items(2).Selected = True
                                    Dim blocking = Answering(Sub(d)
                                                                 If TypeOf d Is EditTriggerBlockingDialog Then d.Close() : Return
                                                                 Dim v = CType(d, Volts1Dialog)
@@ -220,7 +228,7 @@ Public Class PolyEditTests
                                End Sub)
                 Dim shown As New List(Of String)
                 Dim look = Sub()
-                               MainForm().HomeListView.Items(1).Selected = True
+                               MainForm().HomeListView.Items(2).Selected = True
                                Answering(Sub(d)
                                              Dim v = CType(d, Volts1Dialog)
                                              shown.Add(v.Volts1OperationLimiterTxtBox.Text & " " & v.Volts1UnderTriggerMinDurTxtBox.Text & " " & v.Volts1MaxCalibrTextBox.Text)
@@ -243,7 +251,7 @@ Public Class PolyEditTests
                 EditSaveReopen(Sub(f)
                                    f.EditAnalogInfoBtn.PerformClick()
                                    Dim a = f.EditAnalogTriggerInfoUserCtl1
-                                   a.AnalogTriggerLV.Items(0).Selected = True
+                                   a.AnalogTriggerLV.Items(1).Selected = True
                                    seen.AddRange(Answering(Sub(d) If TypeOf d Is DcVoltsx Then Press(d, "Apply") Else d.Close(),
                                                            Sub()
                                                                a.DCVOLTSXRadioBtn.PerformClick()
@@ -255,9 +263,9 @@ Public Class PolyEditTests
                 Assert.Equal(2, seen.Count)
                 Assert.StartsWith("DCVOLTSX: ", seen(0))
                 Assert.Contains("Over Trigger Min Duration (ms)", seen(0))
-                Assert.Equal("PolyEdit: You need to set the board frequency trigger to a channel", seen(1))   ' none is set
-                Assert.Equal("Bus A volts|VA|DCVOLTSX", Rows(MainForm().HomeListView)(1))
-                MainForm().HomeListView.Items(1).Selected = True
+                Assert.Equal("PolyEdit: You need to set the board frequency trigger to a channel", seen(1))   ' VA was its source
+                Assert.Equal("Bus A volts|VA|DCVOLTSX", Rows(MainForm().HomeListView)(2))
+                MainForm().HomeListView.Items(2).Selected = True
                 Dim dialog As String = Nothing
                 Answering(Sub(d)
                               dialog = d.GetType().Name
@@ -267,11 +275,146 @@ Public Class PolyEditTests
             End Sub)
     End Sub
 
+    ''' <summary>Reads the named boxes of a form, typing a value into each first when given.</summary>
+    Private Shared Function Fields(f As Form, names As IEnumerable(Of String), Optional typed As IList(Of String) = Nothing) As List(Of String)
+        Dim boxes = All(f).OfType(Of TextBox).ToList()
+        Return names.Select(Function(n, i)
+                                Dim t = boxes.First(Function(b) b.Name = n)
+                                If typed IsNot Nothing Then Enter(t, typed(i))
+                                Return t.Text
+                            End Function).ToList()
+    End Function
+
+    ''' <summary>
+    ''' On the C phase of group 1 each type opens its own dialog from Edit Analog Trigger (the
+    ''' three-phase ones turn phases A and B to ALINE); Edit Blocking and every level and time
+    ''' apply, save and show again.
+    ''' </summary>
+    <Theory>
+    <InlineData("VOLTS3", "NegativeSeqTrigTxtbox NegSeqTrigMinDurTxtBox ZeroseqTrigTxtBox ZeroSeqTrigMinDurTxtBox TimeConstVoltageSmoothingTxtBox DeadBanUpperLimitTxtBox RecloseHoldTxtBox RateOfChangeTrigTxtBox RateOfChangeTrigMinDurTxtBox HysteresisTxtBox UnderTrigTxtBox UnderTrigMinDurTxtBox OverTriggerTxtBox OperationLimiterTxtBox",
+                "0.9 40 1.2 130 0.5 0.3 90 5 70 20 3 110 3.4 50")>
+    <InlineData("VOLTS3X", "NegativeSeqTrigTxtbox NegSeqTrigMinDurTxtBox ZeroseqTrigTxtBox ZeroSeqTrigMinDurTxtBox TimeConstVoltageSmoothingTxtBox DeadBanUpperLimitTxtBox RecloseHoldOffTxtBox UnderTrigTxtBox UnderTigMinDurTxtBox OverTrigTxtBox OperationLimiterTxtBox",
+                "0.6 30 1.2 100 0.5 0.3 60 2.7 80 3.3 40")>
+    <InlineData("AMPS3", "Amps3NegSeqTxtBox Amps3NegSeqMinDurTxtBox Amps3ZSTrigTxtBox Amps3ZSTrigMinDurTxtBox Amps3OverTrigTxtBox Amps3OverTrigMinDurTxtBox Amps3opLimiterTxtBox",
+                "0.6 10 2.1 60 1.5 40 30")>
+    <InlineData("AMPS1", "OverTriggerAmpsTextbox OverTriggerMindurationmsTxtBox OperationLimiterMsTextBox", "2.5 40 20")>
+    <InlineData("DCVOLTSX", "VoltsxTimeConstDcSmoothingTxtBox VoltsxOverTrigTxtBox VoltsxOverTrigMinDurTxtBox VoltsxUnderTrigTxtBox VoltsxUnderTrigMinDurTxtBox VoltsxOpLimiterTxtBox",
+                "0.5 3.5 40 1.5 30 25")>
+    Public Sub TriggerDialogsWithBlockingApplyAndSave(kind As String, names As String, typed As String)
+        Run(Sub()
+                Dim boxes = names.Split(" "c)
+                Dim shown As List(Of String) = Nothing
+                Dim edit = Function(f As PolyEditMainFrm)
+                               f.CalibMenuItem.PerformClick()            ' primary units: full scale 5
+                               f.EditAnalogInfoBtn.PerformClick()
+                               f.EditAnalogTriggerInfoUserCtl1.AnalogTriggerLV.Items(0).Selected = True   ' VC, phase C
+                               Return f.EditAnalogTriggerInfoUserCtl1
+                           End Function
+                EditSaveReopen(Sub(f)
+                                   Dim a = edit(f)
+                                   a.Controls.Find(kind & "RadioBtn", True).Cast(Of RadioButton).Single().PerformClick()
+                                   Dim seen = Answering(Sub(d)
+                                                            If TypeOf d Is EditTriggerBlockingDialog Then
+                                                                Dim bl = CType(d, EditTriggerBlockingDialog)
+                                                                bl.EditBlockingLV.Items(0).Selected = True
+                                                                bl.EditBlockingLV.Items(5).Selected = True
+                                                                Press(d, "Apply")
+                                                                Return
+                                                            End If
+                                                            Press(d, "Edit Blocking")
+                                                            shown = Fields(d, boxes, typed.Split(" "c))
+                                                            Press(d, "Apply")
+                                                        End Sub, Sub() a.EditAnalog.PerformClick())
+                                   Assert.Equal({kind, "EditTriggerBlockingDialog"}, seen.Select(Function(t) t.Split(":"c)(0)).ToArray())
+                               End Sub)
+                Dim again = edit(MainForm())
+                Dim opLimit = CDbl(typed.Split(" "c).Last()).ToString("0.00")
+                Dim list = Rows(again.AnalogTriggerLV)
+                Assert.Equal("VC|" & kind & "|8400|0|" & opLimit & "|V|1|C", list(0))
+                Assert.Equal(kind.Contains("3"), list(1).StartsWith("VA|ALINE|") AndAlso list(2).StartsWith("IA|ALINE|"))
+                Dim reread As List(Of String) = Nothing
+                Answering(Sub(d)
+                              reread = Fields(d, boxes)
+                              d.Close()
+                          End Sub, Sub() again.EditAnalog.PerformClick())
+                Assert.Equal(shown.Select(Function(t) CDbl(t)), reread.Select(Function(t) CDbl(t)))
+                Assert.DoesNotContain(0.0, reread.Select(Function(t) CDbl(t)))
+            End Sub)
+    End Sub
+
+    ''' <summary>The board frequency trigger (on VA) is edited on its tab, with EditFreqBlockingDialog, applied and saved.</summary>
+    <Fact>
+    Public Sub FrequencyTriggerTabAndBlockingApplyAndSave()
+        Run(Sub()
+                Dim boxes = {"DeadBandTextBox", "RecloseHoldOffTextBox", "DiviationForTriggerTextBox", "MinDurationTextBox", "OperationLimiterTextBox"}
+                Dim tab = Function(f As PolyEditMainFrm)
+                              f.CalibMenuItem.PerformClick()
+                              f.EditAnalogInfoBtn.PerformClick()
+                              f.EditAnalogTriggerInfoUserCtl1.AnalogTriggerLV.Items(1).Selected = True
+                              f.EditAnalogTriggerInfoUserCtl1.AnalogTriggerInfoTabCtl.SelectedIndex = 1
+                              Return f.EditAnalogTriggerInfoUserCtl1
+                          End Function
+                Dim shown As List(Of String) = Nothing
+                Dim scf = EditSaveReopen(Sub(f)
+                                             Dim a = tab(f)
+                                             Assert.Equal("Board Frequency Trigger :  VA", a.BoardfreTriggerTxtbox.Text.TrimEnd(ChrW(0)))
+                                             Assert.Equal({"0.0", "0.0", "0.000", "0.0", "10.0"}, Fields(f, boxes))
+                                             shown = Fields(f, boxes, {"0.4", "100", "0.5", "50", "200"})
+                                             Dim seen = Answering(Sub(d)
+                                                                      Dim bl = CType(d, EditFreqBlockingDialog)
+                                                                      bl.EditBlockLV.Items(1).Selected = True
+                                                                      bl.EditBlockLV.Items(2).Selected = True
+                                                                      Press(d, "Apply")
+                                                                  End Sub, Sub() a.EditFreqBlockingButton.PerformClick())
+                                             Assert.Equal("EditFreqBlockingDialog", Assert.Single(seen).Split(":"c)(0))
+                                             a.ApplyFreqBtn.PerformClick()
+                                         End Sub)
+                Dim x = Function(i As Integer) BitConverter.ToUInt16(File.ReadAllBytes(Path.ChangeExtension(scf, ".tcf")), 32 + 2 * i)
+                Assert.Equal({600, 600, 300, 300, &H6000, 0, 1200, 1200}, {x(36), x(37), x(43), x(44), x(47), x(48), x(49), x(50)})
+                tab(MainForm())
+                Assert.Equal(shown, Fields(MainForm(), boxes))
+            End Sub)
+    End Sub
+
+    ''' <summary>
+    ''' The type-group tab sets a channel's type, group and phase in the SCF; a three-phase trigger
+    ''' is refused off the C phase and on a group without all of A, B and C.
+    ''' </summary>
+    <Fact>
+    Public Sub TypeGroupTabAndThreePhaseRules()
+        Run(Sub()
+                Dim seen As New List(Of String)
+                Dim scf = EditSaveReopen(Sub(f)
+                                             f.EditAnalogInfoBtn.PerformClick()
+                                             Dim a = f.EditAnalogTriggerInfoUserCtl1
+                                             a.AnalogTriggerLV.Items(1).Selected = True                ' VA, phase A
+                                             seen.AddRange(Answering(Sub(d) d.Close(), Sub() a.VOLTS3RadioBtn.PerformClick()))
+                                             a.AnalogTriggerLV.SelectedIndices.Clear()
+                                             a.AnalogTriggerLV.Items(2).Selected = True                ' IA, phase B
+                                             a.AnalogTriggerInfoTabCtl.SelectedIndex = 2
+                                             Assert.Equal({"IA", "V", "1", "B"}, {a.GLableTypeTxt.Text.TrimEnd(ChrW(0)), a.TypeComboBox.Text, a.GroupTextBox.Text, a.PhaseComboBox.Text})
+                                             a.TypeComboBox.SelectedIndex = 1
+                                             a.GroupTextBox.Text = "3"
+                                             a.PhaseComboBox.SelectedIndex = 2
+                                             a.EdiTypeGroupApplybtn.PerformClick()
+                                             a.AnalogTriggerInfoTabCtl.SelectedIndex = 0
+                                             a.AnalogTriggerLV.SelectedIndices.Clear()
+                                             a.AnalogTriggerLV.Items(0).Selected = True                ' VC, phase C
+                                             seen.AddRange(Answering(Sub(d) d.Close(), Sub() a.VOLTS3RadioBtn.PerformClick()))
+                                         End Sub)
+                Assert.Equal({"Three phase Triggers must be set on the C phase channel of this group", "You need to give phases A, B and C the same GROUP NUMBER"},
+                             seen.Select(Function(t) t.Split({": "}, StringSplitOptions.None)(1)).ToArray())
+                Assert.Equal(&H32, File.ReadAllBytes(scf)(4 * 66 + 3))                    ' IA: type I, group 3, phase B
+                MainForm().EditAnalogInfoBtn.PerformClick()
+                Assert.Equal({"VC|OFF/LOSE B&O||||V|1|C", "VA|VOLTS1|0|0|10.00|V|1|A", "IA|AMPS1|0|0|10.00|I|3|B"}, Rows(MainForm().EditAnalogTriggerInfoUserCtl1.AnalogTriggerLV).ToArray())
+            End Sub)
+    End Sub
+
     <Fact>
     Public Sub DigitalGroupAndInputTriggersApplyAndSave()
         Run(Sub()
                 Dim scf = EditSaveReopen(Sub(f)
-                                             f.HomeListView.Items(2).Selected = True
+                                             f.HomeListView.Items(3).Selected = True
                                              DoubleClick(f.HomeListView)
                                              Dim dg = f.EditDigitalTriggerInfoUserCtl1
                                              Enter(dg.WhileAbnormalTextBox, "20")
@@ -289,7 +432,7 @@ Public Class PolyEditTests
                 Assert.Equal(180, BitConverter.ToUInt16(tcf, 32 + 2 * 61))    ' operation limit, counts
                 Assert.Equal(&H4000, BitConverter.ToUInt16(tcf, 32 + 2 * 20)) ' group's normal states: input 1
                 Assert.Equal(1, File.ReadAllBytes(scf)(128 * 66 + 264 + 10608 + 33 + 50 + 4))
-                MainForm().HomeListView.Items(2).Selected = True
+                MainForm().HomeListView.Items(3).Selected = True
                 DoubleClick(MainForm().HomeListView)
                 Assert.Equal("20.0", MainForm().EditDigitalTriggerInfoUserCtl1.WhileAbnormalTextBox.Text)
                 Dim blocking = Answering(Sub(d) d.Close(), Sub() MainForm().EditDigitalTriggerInfoUserCtl1.EditDigitalBlockingButton.PerformClick())
@@ -369,6 +512,7 @@ Public Class PolyEditTests
                 Assert.Equal(16, tcf(0))                                     ' prefault, stored one higher
                 Assert.Equal(MakeTcf().Skip(1).Take(5759), tcf.Skip(1).Take(5759))
                 Assert.Equal(4, tcf(8186))                                   ' IRIG-B offset, also in the SCF
+                Assert.Equal(0, tcf(8187))                                   ' IRIG-B mask as it was
                 Assert.Equal(4, BitConverter.ToUInt16(File.ReadAllBytes(scf), 128 * 66 + 264 + 10608))
                 MainForm().EditRecorderInfoBtn.PerformClick()
                 Assert.Equal("15", MainForm().EditRecordInfoUserCtl1.PrefaultTextBox.Text)
