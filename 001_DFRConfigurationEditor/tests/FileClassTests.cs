@@ -177,8 +177,10 @@ namespace DFR_Configuration_Editor.Tests
                 Assert.Equal(15, scan.Count);
                 Assert.Equal(lines.Select(s => s.channel_id & 31), lines.Select(s => scan[s.dispatch_list_index]));
             }
-            // PolyEdit finds program 0's DPM address among its DSP addresses
+            // PolyEdit finds program 0's DPM address among its DSP addresses, and divides the scan
+            // rate by its pack factor
             Assert.Equal(0x71, tcf.programs[0].program.dpm_address_high);
+            Assert.Equal(1, tcf.programs[0].program.union[2]);
         }
 
         [Fact]

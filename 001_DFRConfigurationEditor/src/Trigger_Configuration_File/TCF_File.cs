@@ -126,6 +126,9 @@ namespace Trigger_Configuration_File
                     tcf_binary.program[n].dcm_prog[k] = (byte)(Array.IndexOf(ana_translate, (byte)((k + 2) % per_board + 1)) << 4
                         | (k == per_board - 1 ? 9 : k == per_board - 2 ? 0 : k == per_board - 3 ? 2 : 3));
             }
+            // Program 0's pack factor, the third byte of its union: the editor's sample clock is its
+            // scan rate, and PolyEdit divides the scan rate by this byte.
+            tcf_binary.program[0].union[2] = 1;
             boards = nBoards;
             is_valid = true;
             is_crc_valid = true;
