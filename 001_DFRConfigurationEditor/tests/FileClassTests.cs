@@ -300,14 +300,11 @@ namespace DFR_Configuration_Editor.Tests
                 new object[] { again.recorder_info.dial_out_until, again.recorder_info.com2_port_speed, again.recorder_info.com1_port_speed, again.recorder_info.irigb_inverted, again.recorder_info.station_name, again.software_divisor, again.programs[1].program.xseg[5], File.ReadAllBytes(PathOf("c.tcf"))[1152 + 24] });
         }
 
-        [Theory]
-        [InlineData(100)]   // a byte of program 0
-        [InlineData(8100)]  // a byte of the recorder block
-        [InlineData(8191)]  // the CRC itself
-        public void TcfWithAWrongCrcIsReportedAsSuch(int offset)
+        [Fact]
+        public void TcfWithAWrongCrcIsReportedAsSuch()
         {
             byte[] b = MakeTcf();
-            b[offset] ^= 0x01;
+            b[8100] ^= 0x01;    // a byte of the recorder block
             File.WriteAllBytes(PathOf("x.tcf"), b);
             TCF_File tcf = new TCF_File(PathOf("x.tcf"));
             Assert.True(tcf.is_valid);

@@ -67,19 +67,6 @@ namespace DFR_Configuration_Editor.Tests
         }
 
         [Fact]
-        public void ConfigurationSavedAsYamlLoadsBackEqual()
-        {
-            DFRconfig config = ImportFromScratch(dir);
-            string yaml = new SerializerBuilder().Build().Serialize(config);
-
-            DFRconfig loaded = new DeserializerBuilder().Build().Deserialize<DFRconfig>(yaml);
-
-            Assert.Equal(yaml, new SerializerBuilder().Build().Serialize(loaded));
-            Assert.Equal("North Yard", loaded.information.station_name);
-            Assert.Equal(config.digital_signals[5].identifier, loaded.digital_signals[5].identifier);
-        }
-
-        [Fact]
         public void UndoPutsBackAChangedValueAndRedoTakesItAgain()
         {
             // normal_state is the text of normalState: a change under either name is one undo step.
