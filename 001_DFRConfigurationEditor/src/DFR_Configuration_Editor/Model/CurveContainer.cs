@@ -9,8 +9,7 @@ namespace DFR_Configuration_Editor
     {
         /// <summary>
         /// A CT/PT turns ratio made from its "primary:secondary" text, as AnalogSignal.ctpt_ratio
-        /// gives it. Text without a colon counts as primary:1; a part that does not parse counts
-        /// as 1.
+        /// gives it.
         /// </summary>
         public class CTPT_TurnsRatio
         {
@@ -19,10 +18,9 @@ namespace DFR_Configuration_Editor
 
             public CTPT_TurnsRatio(string ratio)
             {
-                string[] segs = (ratio ?? "").Split(':');
-                int p, s;
-                primary = int.TryParse(segs[0], out p) && p > 0 ? p : 1;
-                secondary = segs.Length > 1 && int.TryParse(segs[1], out s) && s > 0 ? s : 1;
+                string[] segs = ratio.Split(':');
+                primary = int.Parse(segs[0]);
+                secondary = int.Parse(segs[1]);
             }
 
             /// <summary>
