@@ -1271,8 +1271,8 @@ Module TCFReaderModule
 
         Try
             If TCF.dsp Is Nothing Then Exit Function
-            ' Scan order comes first because WordsScanned decides how many StructureFolder rows
-            ' are cleared below, and CheckFltFreq reads TwistedDsp at the end.
+            ' Scan order comes first because WordsScanned decides how many StructureFolder and
+            ' SmallFolder rows are cleared below, and CheckFltFreq reads TwistedDsp at the end.
             UndoScanOrder(TCF.dsp(CType(uiThisDPM, Integer)))
 
             SecondProcessor = 0 'Structure folder corresponds to the Dpm Index and is an array of dispatch lists.Second index is Action word's sub index
@@ -1280,6 +1280,7 @@ Module TCFReaderModule
             For SSindex = 0US To CType(WordsScanned - 1, UShort)
                 For XSegOffvar = 0US To 63US
                     StructureFolder(SSindex, XSegOffvar) = &H0US
+                    If XSegOffvar <= 11US Then SmallFolder(SSindex, XSegOffvar) = &H0US
                 Next
             Next
 

@@ -112,10 +112,6 @@ Module Gui
         GetType(Control).GetMethod("OnLeave", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(t, {EventArgs.Empty})
     End Sub
 
-    Public Function Boxes(f As Control) As String
-        Return String.Join(" ", All(f).OfType(Of TextBox).Where(Function(t) t.Visible).Select(Function(t) t.Name & "=" & t.Text))
-    End Function
-
     Public Sub Pump()
         For i = 1 To 5
             Application.DoEvents()

@@ -43,8 +43,7 @@ Public Class PolyEditTests
                 Assert.Equal("SUBSTATION ONE 1 - FAULT DPM", f.StationNameTxt.Text.Replace(ChrW(0), ""))
                 Dim r = Rows(f.HomeListView)
                 Assert.Equal(35, r.Count)
-                Assert.StartsWith("Phase C|VC|", r(0))                     ' an OFF entry has no limit of its own
-                Assert.Equal({"Counter|CNT|DISABLED", "Bus A volts|VA|VOLTS1", "Breakers|DIG1|DIGITAL", "Line A amps|IA|AMPS1", "|Not available"}, r.Skip(1).Take(5).ToArray())
+                Assert.Equal({"Phase C|VC|DISABLED", "Counter|CNT|DISABLED", "Bus A volts|VA|VOLTS1", "Breakers|DIG1|DIGITAL", "Line A amps|IA|AMPS1", "|Not available"}, r.Take(6).ToArray())
                 Assert.Equal("Input 15|D15|DIGITAL", r(34))
                 ' double-click opens the channel's trigger dialog
                 f.HomeListView.Items(4).Selected = True
@@ -373,6 +372,30 @@ Public Class PolyEditTests
                 Assert.Equal({600, 600, 300, 300, &H6000, 0, 1200, 1200}, {x(36), x(37), x(43), x(44), x(47), x(48), x(49), x(50)})
                 tab(MainForm())
                 Assert.Equal(shown, Fields(MainForm(), boxes))
+            End Sub)
+    End Sub
+
+    ''' <summary>
+    ''' An OFF-LOSE B&amp;O entry is two words, with no blocking or limiter: turned on again after a
+    ''' save and reopen, IA starts with none, not with the ones it had before in the same run.
+    ''' </summary>
+    <Fact>
+    Public Sub TriggerOnFromOffLoseStartsWithoutBlockingOrLimiter()
+        Run(Sub()
+                Dim setIA = Sub(f As PolyEditMainFrm, kind As String)
+                                f.EditAnalogInfoBtn.PerformClick()
+                                Dim a = f.EditAnalogTriggerInfoUserCtl1
+                                a.AnalogTriggerLV.Items(2).Selected = True
+                                Answering(Sub(d) d.Close(), Sub() a.Controls.Find(kind & "RadioBtn", True).Cast(Of RadioButton).Single().PerformClick())
+                            End Sub
+                Dim scf = EditSaveReopen(Sub(f) setIA(f, "TriggerOffLoseBlocking"))
+                Assert.Equal("Line A amps|IA|DISABLED", Rows(MainForm().HomeListView)(4))
+                setIA(MainForm(), "AMPS1")
+                MainForm().SaveSCFToolStripMenuItem.PerformClick()
+                Dim tcf = File.ReadAllBytes(Path.ChangeExtension(scf, ".tcf"))
+                Dim x = Enumerable.Range(0, 512).Select(Function(i) BitConverter.ToUInt16(tcf, 32 + 2 * i)).ToArray()
+                Dim at = Array.LastIndexOf(x, CUShort(&HFB5B))                 ' IA's entry: AMPS1, then blocking and limits
+                Assert.Equal({0US, 0US, 0US, 0US}, x.Skip(at + 1).Take(4).ToArray())
             End Sub)
     End Sub
 
