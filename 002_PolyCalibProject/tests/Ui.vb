@@ -28,7 +28,7 @@ Friend Module Ui
                 t.IsBackground = True
                 t.SetApartmentState(ApartmentState.STA)
                 t.Start()
-                ready.WaitOne()
+                Assert.True(ready.WaitOne(seconds * 1000), "UI thread did not start")
             End If
         End SyncLock
         Dim failure As Exception = Nothing
