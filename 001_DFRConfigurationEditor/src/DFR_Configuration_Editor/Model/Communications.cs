@@ -1,5 +1,4 @@
 using System;
-using System.Collections.Generic;
 using System.Runtime.CompilerServices;
 
 namespace DFR_Configuration_Editor.Model
@@ -40,15 +39,11 @@ namespace DFR_Configuration_Editor.Model
         Modem.DialOutOption fDialOutOption;
 
         /// <summary>
-        /// Records the old value for undo, stores the new one and announces it under both names.
+        /// The base Set, and a change also announced under alias.
         /// </summary>
         void Set<T>(ref T field, T value, string alias, [CallerMemberName] string propertyName = null)
         {
-            if (EqualityComparer<T>.Default.Equals(field, value)) return;
-            PushUndoRedo(this, field, propertyName);
-            field = value;
-            OnPropertyChanged(propertyName);
-            if (alias != null) OnPropertyChanged(alias);
+            if (base.Set(ref field, value, propertyName) && alias != null) OnPropertyChanged(alias);
         }
 
         public ComPortSpeed com1PortSpeed { get => fCom1PortSpeed; set => Set(ref fCom1PortSpeed, value, nameof(com1_port_speed)); }

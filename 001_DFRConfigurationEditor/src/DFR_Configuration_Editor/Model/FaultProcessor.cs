@@ -27,18 +27,6 @@ namespace DFR_Configuration_Editor.Model
         double fFrequencyDeviation;
         double fTriggerDelay;
 
-        /// <summary>
-        /// Records the old value for undo, stores the new one and announces it.
-        /// </summary>
-        bool Set<T>(ref T field, T value, [CallerMemberName] string propertyName = null)
-        {
-            if (EqualityComparer<T>.Default.Equals(field, value)) return false;
-            PushUndoRedo(this, field, propertyName);
-            field = value;
-            OnPropertyChanged(propertyName);
-            return true;
-        }
-
         public int board_number { get => fBoardNumber; set => Set(ref fBoardNumber, value); }
         public int adc_offset { get => fAdcOffset; set => Set(ref fAdcOffset, value); }
         public double base_frequency { get => fBaseFrequency; set => Set(ref fBaseFrequency, value); }

@@ -1,6 +1,4 @@
 using System;
-using System.Collections.Generic;
-using System.Runtime.CompilerServices;
 
 namespace DFR_Configuration_Editor.Model
 {
@@ -40,17 +38,6 @@ namespace DFR_Configuration_Editor.Model
         UInt16 fFrequencyShift;
         double fFrequencyHoldOff;
         short fAdcOffset;
-
-        /// <summary>
-        /// Records the old value for undo, stores the new one and announces it.
-        /// </summary>
-        void Set<T>(ref T field, T value, [CallerMemberName] string propertyName = null)
-        {
-            if (EqualityComparer<T>.Default.Equals(field, value)) return;
-            PushUndoRedo(this, field, propertyName);
-            field = value;
-            OnPropertyChanged(propertyName);
-        }
 
         public int board_number { get => fBoardNumber; set => Set(ref fBoardNumber, value); }
 

@@ -1,4 +1,5 @@
 using System;
+using System.Collections.Generic;
 using System.Collections.ObjectModel;
 using System.Linq;
 using System.Runtime.CompilerServices;
@@ -107,6 +108,19 @@ namespace DFR_Configuration_Editor.Model
         public void EnableUndoRedo()
         {
             UndoRedoEnabled = UndoRedoState.enabled;
+        }
+
+        /// <summary>
+        /// Records the old value for undo, stores the new one and announces it. False when the
+        /// value is unchanged.
+        /// </summary>
+        protected bool Set<T>(ref T field, T value, [CallerMemberName] string propertyName = null)
+        {
+            if (EqualityComparer<T>.Default.Equals(field, value)) return false;
+            PushUndoRedo(this, field, propertyName);
+            field = value;
+            OnPropertyChanged(propertyName);
+            return true;
         }
 
         public void PushUndoRedo(object sender, object propValue, [System.Runtime.CompilerServices.CallerMemberName] string propName = null)
