@@ -438,7 +438,7 @@ Public Class EditChannelInfoUserCtl
                     ' gunits is fixed at 10 bytes, indices 0..9.
                     ReDim Preserve WriteData.sigrec(this_index).vdata.asets.gunits(9)
                 End If
-                index = this_index
+                index = Mdpm(iCurrentDPM).PosnInTypeOrder(index) - 1
             ElseIf allchannellist_box_index >= Boundary And allchannellist_box_index < 19 Then
                 Exit Sub
             Else

@@ -560,10 +560,10 @@ skip_individual:
             Dim dbldfre2 As Double
 
             ' A zero register pair returns 0.0 without calling Atan. Otherwise the result is
-            ' atan(lng / (f32k * f32k)) * scan rate / Two_PI. A ratio of 1 gives atan = pi/4, so
+            ' atan(lng / 2^32) * scan rate / Two_PI. A ratio of 1 gives atan = pi/4, so
             ' the result is scan rate / 8, e.g. 240 for a scan rate of 1920.
             If temp.lng Then 'fault flag = 0
-                dbldfre2 = temp.lng / (f32k * f32k) '2^32 
+                dbldfre2 = temp.lng / 4294967296.0 '2^32 
                 ' The ToString round trips round to 15, then 14, then 12 decimals, and the strings
                 ' are converted back to Double implicitly.
                 dbldfre1 = Atan(dbldfre2.ToString(".000000000000000")) 'bloody dbls can't handel this many figures past the decimal. grrr

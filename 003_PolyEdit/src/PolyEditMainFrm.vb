@@ -953,6 +953,7 @@ Public Class PolyEditMainFrm
                 MsgValue = MessageBox.Show("Save changes before exiting?", "POLYEDIT Version 2.0.1", _
                                                MessageBoxButtons.YesNo, MessageBoxIcon.Warning)
                 If MsgValue = DialogResult.No Then
+                    saveflag = False
                     Me.Close()
                     Me.Dispose()
                 ElseIf MsgValue = DialogResult.Yes Then

@@ -122,12 +122,15 @@ Public Class PolyEditTests
                 Assert.Equal(15, BitConverter.ToUInt16(tcf, 32 + 2 * 16))     ' under trigger duration, counts
                 Assert.Equal(2000, BitConverter.ToUInt16(tcf, 32 + 2 * 3))    ' smoothing time constant
                 Assert.Equal(2000, BitConverter.ToUInt16(tcf, 1056 + 2 * 21)) ' band-pass time constant
+                Assert.Equal({&H2057US, &H1F44US}, {BitConverter.ToUInt16(tcf, 1056 + 2 * 19), BitConverter.ToUInt16(tcf, 1056 + 2 * 20)}) ' base frequency: 60 Hz at 3000/s, to a count
                 Assert.Equal(3000, BitConverter.ToUInt16(tcf, 8188))          ' IRIG-B rate
                 Assert.Equal(750, BitConverter.ToUInt16(File.ReadAllBytes(scf), 128 * 66 + 2))
                 Dim rec2 = MainForm().EditRecordInfoUserCtl1
                 MainForm().EditRecorderInfoBtn.PerformClick()
                 Assert.Equal("3000", rec2.ScanRateTextBox.Text)
                 Assert.Equal("8", rec2.SoftWareTextBox.Text)
+                MainForm().EditDpmInfoBtn.PerformClick()
+                Assert.Equal("60", MainForm().EditDpmInfoUserCtl1.BaseFreqTextBox.Text)
                 ' the dialog shows the same times as before: counts were rescaled, not the times
                 MainForm().HomeBtn.PerformClick()
                 MainForm().HomeListView.Items(2).Selected = True
@@ -189,6 +192,7 @@ Public Class PolyEditTests
                                                  If row = 2 Then ch.GUnitsTxtBox.Text = "kV"
                                                  ch.ApplyBtn.PerformClick()
                                              Next
+                                             Assert.Equal({"VC", "R2", "IA"}, Rows(ch.ChannelInfoLV1).Select(Function(r) r.Split("|"c)(0)).ToArray())   ' VA's calibration row takes the new label
                                              ch.ChannelInfoTabCtl.SelectedIndex = 0
                                              ch.ChannelInfoLV1.Items(1).Selected = True
                                              ch.ToCalibrationDataBtn.PerformClick()
@@ -542,19 +546,22 @@ Public Class PolyEditTests
             End Sub)
     End Sub
 
-    <Fact>
-    Public Sub ExitAsksOnceAndSavesOnce()
+    <Theory>
+    <InlineData("Yes")>
+    <InlineData("No")>
+    Public Sub ExitAsksOnceAndSavesOnYes(answer As String)
         Run(Sub()
                 Dim scf = WriteFiles()
                 Open(scf)
                 Dim f = MainForm()
                 f.EditRecorderInfoBtn.PerformClick()
+                f.EditRecordInfoUserCtl1.StationNameTxtBox.Text = "NORTH YARD"
                 f.EditRecordInfoUserCtl1.RecorderAppBtn.PerformClick()
-                Dim seen = Answering(Sub(d) Press(d, "Yes"), Sub() f.ExitToolStripMenuItem.PerformClick())
+                Dim seen = Answering(Sub(d) Press(d, answer), Sub() f.ExitToolStripMenuItem.PerformClick())
                 Assert.Single(seen)
                 Assert.True(f.IsDisposed)
                 Dim tcf = File.ReadAllBytes(Path.ChangeExtension(scf, ".tcf"))
-                Assert.Equal(MakeTcf().Take(4), tcf.Take(4))
+                Assert.Equal(If(answer = "Yes", "NORTH YARD", "SUBSTATION ONE"), Ascii(tcf, StationAt, 32))
             End Sub)
     End Sub
 End Class
