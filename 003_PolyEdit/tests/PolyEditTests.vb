@@ -476,7 +476,9 @@ Public Class PolyEditTests
                                                            f.AboutPolyEditToolStripMenuItem.PerformClick()
                                                            f.HelpPolyEditToolStripMenuItem.PerformClick()   ' no .chm beside the program: nothing opens
                                                        End Sub)
-                Assert.Equal("About PolyEdit: PolyEdit Version " & GetType(PolyEditMainFrm).Assembly.GetName().Version.ToString() & " OK", Assert.Single(seen))
+                Dim version = GetType(PolyEditMainFrm).Assembly.GetName().Version
+                Assert.Equal("About PolyEdit: PolyEdit Version " & version.ToString() & " OK", Assert.Single(seen))
+                Assert.StartsWith("PolyEdit Version " & version.ToString(3) & " ", f.Text)      ' the version the title shows
                 Open(WriteFiles())
                 f.EditRecorderInfoBtn.PerformClick()
                 f.EditRecordInfoUserCtl1.RecorderAppBtn.PerformClick()
