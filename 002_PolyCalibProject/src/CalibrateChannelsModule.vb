@@ -707,9 +707,7 @@ Module CalibrateChannelsModule
             '   Now calculate total RMS amplitude.
             CC.Trms = Math.Sqrt(CC.Sum_total_rms_upto(CC.Max_harmonic)) / 1.414213562
 
-            ' C_term(0,0) already holds the mean here, so Dcbias is half the mean. Samples
-            ' averaging 320 give 640 from DoFourier, 320 after halving, and a Dcbias of 160.
-            CC.Dcbias = CC.C_term(0, 0) / 2
+            CC.Dcbias = CC.C_term(0, 0)
             If calculation_type = 4 Then
                 '       Calculate the fraction of distortion.
 

@@ -95,8 +95,8 @@ Public Class PolyCalibTests
         Dim dir = TestFiles.Make()
         Ui.Run(Sub() Open(dir))
         Ui.Run(Sub()
-                   ' AC: 5 / 0.25 / 2048 * (1024 * 16 / 16 / sqrt 2) * sqrt 2 = 10; DC: 5 / 0.25 / 2048 * (8000 / 2 / 16) = 2.44
-                   Assert.Equal({"VA;10.0", "DC1;2.4"}, Rows(Main.CalibrateChannelsListview))
+                   ' AC: 5 / 0.25 / 2048 * (1024 * 16 / 16 / sqrt 2) * sqrt 2 = 10; DC: 5 / 0.25 / 2048 * (8000 / 16) = 4.88
+                   Assert.Equal({"VA;10.0", "DC1;4.9"}, Rows(Main.CalibrateChannelsListview))
                    Assert.Equal("POLYCALIB (test.scf   test.x01   14-Feb-2011  13:14:15)", Main.Text)
                    Assert.Empty(Ui.Messages)
                    ' bytes of 128 and more and words of &H8000 and more are read, not refused
@@ -137,13 +137,13 @@ Public Class PolyCalibTests
                    Calibrate(0, True, "120", "V", True)
                    Assert.Equal(16384.0 * 10 / (120 * 65536), CC.Secondarycalib, 6)
                    Assert.Equal(CC.Secondarycalib / 250, CC.Calib, 8)
-                   ' DC: Secondarycalib = mean * 10 / (input * 65536); the DC listed is Dcbias (mean / 2) scaled
+                   ' DC: Secondarycalib = mean * 10 / (input * 65536); the DC listed, the mean scaled by it, is the input
                    Calibrate(1, False, "50", "A", True)
                    Assert.Equal(8000.0 * 10 / (50 * 65536), CC.Secondarycalib, 8)
-                   Assert.Equal({"VA;0.0;0.0;120.0;240.0;V", "DC1;25.0;0.0;50.0;204.8;A"}, Rows(Main.CalibratedChannelsListView))
+                   Assert.Equal({"VA;0.0;0.0;120.0;240.0;V", "DC1;50.0;0.0;50.0;204.8;A"}, Rows(Main.CalibratedChannelsListView))
                    Assert.True(Main.Enabled)
                    Calibrate(0, True, "120", "V", False)
-                   Assert.Equal({"DC1;25.0;0.0;50.0;204.8;A"}, Rows(Main.CalibratedChannelsListView))
+                   Assert.Equal({"DC1;50.0;0.0;50.0;204.8;A"}, Rows(Main.CalibratedChannelsListView))
                End Sub)
     End Sub
 
@@ -193,5 +193,9 @@ Public Class PolyCalibTests
                    Assert.Equal("V", New String(va.gunits).TrimEnd(ChrW(0)))
                    Assert.Equal("A", New String(dc.gunits).TrimEnd(ChrW(0)))
                End Sub)
+        ' Opened again, each channel reads the input it was calibrated at.
+        File.Delete(Path.Combine(dir, "copy.scf"))
+        Ui.Run(Sub() Open(dir))
+        Ui.Run(Sub() Assert.Equal({"VA;120.0", "DC1;50.0"}, Rows(Main.CalibrateChannelsListview)))
     End Sub
 End Class
