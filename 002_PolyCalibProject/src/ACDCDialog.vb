@@ -103,8 +103,7 @@ Public Class ACDCDialog
             End If
 
 
-            ' The AC/DC choice is saved only after both checks pass, so ACDCOnInIt restores it
-            ' when the dialog next opens.
+            ' The AC/DC choice is saved only after both checks pass; DoAnalysis reads it.
             ar = ACRadiobtn.Checked
             dr = DCRadioBtn.Checked
 

@@ -180,6 +180,9 @@ Public Class PolyCalibMainFrm
             CC.Buff_offset = Buffoffset(j)
             CC.Primary = Tempprimary(j)
             CC.Secondary = Tempsecondary(j)
+            ' The channel decides AC or DC, as in CalibrateChannelsOnInIt.
+            dr = CC.Primary And 32768
+            ar = Not dr
 
             Dim dialog As New ACDCDialog
             dialog.ShowDialog()

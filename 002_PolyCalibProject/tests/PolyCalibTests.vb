@@ -42,13 +42,13 @@ Public Class PolyCalibTests
         Main.OpenToolStripMenuItem.PerformClick()
     End Sub
 
-    ''' <summary>Calibrate command on list row with ACDCDialog filled in and OK or Cancel.</summary>
-    Private Shared Sub Calibrate(ByVal row As Integer, ByVal ac As Boolean, ByVal input As String, ByVal units As String, ByVal ok As Boolean, ByVal ParamArray more As Action(Of Form)())
+    ''' <summary>Calibrate command on list row with ACDCDialog filled in and OK or Cancel; ac Nothing
+    ''' leaves the AC/DC choice as the dialog opens.</summary>
+    Private Shared Sub Calibrate(ByVal row As Integer, ByVal ac As Boolean?, ByVal input As String, ByVal units As String, ByVal ok As Boolean, ByVal ParamArray more As Action(Of Form)())
         Dim answers As New List(Of Action(Of Form)) From {
             Sub(f)
                 Dim d = DirectCast(f, ACDCDialog)
-                d.ACRadiobtn.Checked = ac
-                d.DCRadioBtn.Checked = Not ac
+                If ac.HasValue Then d.ACRadiobtn.Checked = ac : d.DCRadioBtn.Checked = Not ac
                 d.SignalInputTxtBox.Text = input
                 d.GraphUnitsTxtBox.Text = units
                 If ok Then d.ACDCOKBtn.PerformClick()
@@ -133,12 +133,14 @@ Public Class PolyCalibTests
         Dim dir = TestFiles.Make()
         Ui.Run(Sub() Open(dir))
         Ui.Run(Sub()
+                   ' A new session has no AC/DC choice and no factor yet: each channel gives its own.
+                   ar = False : dr = False : CC.Secondarycalib = 0
                    ' AC: Secondarycalib = rms * 10 * sqrt 2 / (input * 65536) = 16384 * 10 / (120 * 65536)
-                   Calibrate(0, True, "120", "V", True)
+                   Calibrate(0, Nothing, "120", "V", True)
                    Assert.Equal(16384.0 * 10 / (120 * 65536), CC.Secondarycalib, 6)
                    Assert.Equal(CC.Secondarycalib / 250, CC.Calib, 8)
                    ' DC: Secondarycalib = mean * 10 / (input * 65536); the DC listed, the mean scaled by it, is the input
-                   Calibrate(1, False, "50", "A", True)
+                   Calibrate(1, Nothing, "50", "A", True)
                    Assert.Equal(8000.0 * 10 / (50 * 65536), CC.Secondarycalib, 8)
                    Assert.Equal({"VA;0.0;0.0;120.0;240.0;V", "DC1;50.0;0.0;50.0;204.8;A"}, Rows(Main.CalibratedChannelsListView))
                    Assert.True(Main.Enabled)
