@@ -21,6 +21,10 @@ Public Class PolyCalibMainFrm
     End Sub
 
     Private Sub PolyCalibMainFrm_FormClosed(ByVal sender As System.Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles MyBase.FormClosed
+        If Saveflag AndAlso MessageBox.Show("Save changes before exiting?", "Calib Windows Application", MessageBoxButtons.YesNo, MessageBoxIcon.Warning) = DialogResult.Yes Then
+            StoreCalibration()
+            SaveSCF(False)
+        End If
         sw.Close()
     End Sub
 
@@ -45,11 +49,13 @@ Public Class PolyCalibMainFrm
     Private Sub SaveToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SaveToolStripMenuItem.Click
         StoreCalibration()
         SaveSCF(False)
+        Saveflag = False
     End Sub
 
     Private Sub SaveAsToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SaveAsToolStripMenuItem.Click
         StoreCalibration()
         SaveSCF(True)
+        Saveflag = False
     End Sub
 
     Private Sub ExitToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ExitToolStripMenuItem.Click

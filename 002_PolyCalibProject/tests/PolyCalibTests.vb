@@ -200,4 +200,33 @@ Public Class PolyCalibTests
         Ui.Run(Sub() Open(dir))
         Ui.Run(Sub() Assert.Equal({"VA;120.0", "DC1;50.0"}, Rows(Main.CalibrateChannelsListview)))
     End Sub
+
+    ''' <summary>Exit closes the main window; logFile is emptied after it, so that the next main
+    ''' window loads as at a new start of the program.</summary>
+    <Fact>
+    Public Sub ExitAsksOnceToSaveCalibrationsNotSaved()
+        Dim dir = TestFiles.Make()
+        Ui.Run(Sub() Open(dir))
+        Ui.Run(Sub()
+                   Calibrate(1, False, "50", "A", True)
+                   Main.SaveToolStripMenuItem.PerformClick()
+                   Ui.Expect()
+                   Main.ExitToolStripMenuItem.PerformClick()
+                   logFile = ""
+                   Assert.Empty(Ui.Messages)
+               End Sub)
+        Ui.Run(Sub() Open(dir))
+        Ui.Run(Sub()
+                   Calibrate(1, False, "25", "A", True)
+                   Ui.Expect(Sub(f)
+                                 Ui.Messages.Add(f.Text)
+                                 f.Controls.OfType(Of Button).First(Function(b) b.Text = "Yes").PerformClick()
+                             End Sub)
+                   Main.ExitToolStripMenuItem.PerformClick()
+                   logFile = ""
+                   Assert.Equal({"Calib Windows Application"}, Ui.Messages)
+                   Assert.True(ReadScf(Path.Combine(dir, "test.scf")))
+                   Assert.Equal(CSng(8000.0 * 10 / (25 * 65536)), dataDescriptor.sigrec(2).vdata.asets.secondary)
+               End Sub)
+    End Sub
 End Class
