@@ -29,6 +29,8 @@ namespace DFR_Configuration_Editor.Model
             return Enum.IsDefined(typeof(ComPortSpeed), baud_rate) ? (ComPortSpeed)baud_rate : ComPortSpeed.bps115200;
         }
 
+        public static ComPortSpeed[] ComPortSpeeds { get; } = (ComPortSpeed[])Enum.GetValues(typeof(ComPortSpeed));
+
         ComPortSpeed fCom1PortSpeed;
         ComPortSpeed fCom2PortSpeed;
         Modem.ModemType fModem;
