@@ -67,7 +67,7 @@ namespace DFR_Configuration_Editor.ViewModel
         public Visibility help_panel
         {
             get { return fHelpPanel; }
-            set { fHelpPanel = value; OnPropertyChanged( "help_panel" ); }
+            set { fHelpPanel = value; base.OnPropertyChanged( "help_panel" ); }
         }
 
         private SimpleCommand fHelpCommand;
