@@ -1,7 +1,11 @@
-// Stand-in: the two WPF DataGrid types that the editor's view-models hold in fields.
+// Stand-in: the WPF controls that the editor's view-models and dialogs hold in fields.
 namespace System.Windows.Controls
 {
     public struct DataGridCellInfo
+    {
+    }
+
+    public class DataGridColumn
     {
     }
 
