@@ -220,21 +220,16 @@ namespace DFR_Configuration_Editor.Tests
             Assert.Equal(new[] { event_id, (ushort)(event_id | 128) }, read.digital_inputs.Select(d => d.channel_id).Distinct());
         }
 
-        internal static ushort Crc(byte[] b)
+        [Fact]
+        public void TcfCrcIsCrc16XmodemOfItsBytes()
         {
-            ushort disk = 0;
-            for (int i = 0; i < 8190; i++)
-            {
-                int data = b[i];
-                for (int bit = 0; bit < 8; bit++)
-                {
-                    bool carry = (disk & 0x8000) != 0;
-                    disk = (ushort)(disk << 1 | ((data & 0x80) != 0 ? 1 : 0));
-                    data <<= 1;
-                    if (carry) disk ^= 0x1021;
-                }
-            }
-            return disk;
+            // The CRC shifts the bytes in, so zeros then "123456789" and two zero bytes give
+            // CRC-16/XMODEM of "123456789": its published check value, 0x31C3.
+            byte[] b = new byte[8192];
+            Encoding.ASCII.GetBytes("123456789").CopyTo(b, 8179);
+            b[8190] = 0xC3; b[8191] = 0x31;
+            File.WriteAllBytes(PathOf("check.tcf"), b);
+            Assert.True(new TCF_File(PathOf("check.tcf")).is_crc_valid);
         }
 
         // A TCF with fault programs 0 and 1, a continuous program 2, and a filled recorder block.
@@ -259,8 +254,7 @@ namespace DFR_Configuration_Editor.Tests
             w.Write((byte)(0x20 | 0x18 | 0x04));  // US Robotics on COM3 at 57600
             w.Write((byte)0); w.Write((short)0);
             w.Write((byte)6); w.Write((byte)4); w.Write((short)-3840);
-            ushort crc = Crc(b);
-            b[8190] = (byte)crc; b[8191] = (byte)(crc >> 8);
+            b[8190] = 0x6B; b[8191] = 0x58;      // CRC: XMODEM's of bytes 0-8187, xor bytes 8188-8189
             return b;
         }
 
