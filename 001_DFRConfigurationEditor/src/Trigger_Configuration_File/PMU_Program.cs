@@ -27,10 +27,7 @@ namespace Trigger_Configuration_File
         // pmu_dseg_t spare words
         private const int PHASOR_RATE = 0, FAST_PHASOR_RATE = 1, SLOW_PHASOR_RATE = 2, SAMPLE_RATE = 3, IRIGB_INVERTED = 4;
 
-        // options word of an analog record; an event record has the top bit of its first word set
-        public const ushort OUTPUT_PHASOR = 1;
-        public const ushort OUTPUT_DIRECT = 2;
-        public const ushort OUTPUT_FREQUENCY = 48;
+        // an event record has the top bit of its first word set
         public const ushort EVENT = 0x8000;
 
         public PMU_Program(TCF_Program tcf_program)
