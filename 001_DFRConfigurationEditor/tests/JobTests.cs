@@ -2,6 +2,7 @@ using System;
 using System.IO;
 using System.Text;
 using System.Windows;
+using System.Windows.Input;
 using DFR_Configuration_Editor.Dialogs;
 using DFR_Configuration_Editor.Model;
 using DFR_Configuration_Editor.ViewModel;
@@ -132,6 +133,18 @@ namespace DFR_Configuration_Editor.Tests
             Exception e = Record.Exception(() => editor.cmd_show_changes.Execute(null));
             Assert.Empty(MessageBox.Shown);
             Assert.Contains("System.Windows.Documents.Run", e.Message);
+        }
+
+        [Fact]
+        public void SaveIsAskedAgainAfterAnEditWhenWpfSuggestsIt()
+        {
+            MainWindowViewModel editor = ImportedAndSaved();
+            bool enabled = editor.cmd_save_config.CanExecute(null);
+            editor.cmd_save_config.CanExecuteChanged += (sender, e) => enabled = editor.cmd_save_config.CanExecute(null);
+            Assert.False(enabled);
+            editor.recorderViewModel.information.station_name = "South Yard";
+            CommandManager.InvalidateRequerySuggested();    // as WPF does after the user's input
+            Assert.True(enabled);
         }
 
         [Fact]

@@ -5,14 +5,19 @@ namespace DFR_Configuration_Editor.ViewModel
 {
     /// <summary>
     /// An ICommand made of two delegates. With no CanExecuteDelegate the command can always run.
-    /// CanExecute is asked again only when OnCanExecuteChanged is called.
+    /// CanExecute is asked again when OnCanExecuteChanged is called and whenever WPF suggests it.
     /// </summary>
     class SimpleCommand : ICommand
     {
         public Predicate<object> CanExecuteDelegate { get; set; }
         public Action<object> ExecuteDelegate { get; set; }
 
-        public event EventHandler CanExecuteChanged;
+        private event EventHandler canExecuteChanged;
+        public event EventHandler CanExecuteChanged
+        {
+            add { canExecuteChanged += value; CommandManager.RequerySuggested += value; }
+            remove { canExecuteChanged -= value; CommandManager.RequerySuggested -= value; }
+        }
 
         public bool CanExecute(object parameter)
         {
@@ -26,7 +31,7 @@ namespace DFR_Configuration_Editor.ViewModel
 
         public void OnCanExecuteChanged()
         {
-            CanExecuteChanged?.Invoke(this, EventArgs.Empty);
+            canExecuteChanged?.Invoke(this, EventArgs.Empty);
         }
     }
 }
