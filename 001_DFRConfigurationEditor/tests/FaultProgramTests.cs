@@ -133,7 +133,7 @@ namespace DFR_Configuration_Editor.Tests
             Assert.Equal(new[] { 272, 0, 87, 297, 347 }, ids.Select(id => fp.GetTriggerType(channel(id).dispatch_list_index)));
             Assert.Equal(new double[] { 5, 10, 10 }, new double[] { fp.GetVolts1_UnderTriggerDelay(channel(1).dispatch_list_index),
                 fp.GetDigital_WhileAbnormalTimer(channel(18).dispatch_list_index), fp.GetAmps1_OverTriggerDelay(channel(2).dispatch_list_index) });
-            Assert.Equal(channel(1).dispatch_list_index, fp.GetFreqTrigger_DispatchListIndex());
+            Assert.Equal(channel(1).channel_id - 1, fp.GetFreqTrigger_DispatchListIndex());
         }
 
         [Fact]
@@ -219,7 +219,7 @@ namespace DFR_Configuration_Editor.Tests
                 back.v_up, back.v_down, Math.Round(back.base_frequency, 2), back.bandpass_q, Math.Round(back.cos_limit),
                 Math.Round(back.frequency_smoothing, 2), back.frequency_left_shift, back.adc_offset });
             Assert.True(back.frequency_trigger_enabled);
-            Assert.Equal(1, back.GetFreqTrigger_DispatchListIndex());
+            Assert.Equal(0, back.GetFreqTrigger_DispatchListIndex());   // entry 1, analog 1 of the board
             Assert.Equal(new double[] { 1000, 0.25, 2.5 }, new double[] {
                 back.GetFreqTrigger_OperationLimit(), Math.Round(back.GetFreqTrigger_Deviation(), 2), Math.Round(back.GetFreqTrigger_DeadBandLimit(1.0), 1) });
 

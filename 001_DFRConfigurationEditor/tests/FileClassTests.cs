@@ -236,7 +236,7 @@ namespace DFR_Configuration_Editor.Tests
         private static byte[] MakeTcf()
         {
             byte[] b = new byte[8192];
-            new byte[] { 3, 4, 5, 6, 3, 7 }.CopyTo(b, 0);       // pre, post, min, max fault, boards, cminus1
+            new byte[] { 3, 4, 5, 6, 3, 7 }.CopyTo(b, 0);       // pre, post, min, max fault (plus 1), boards, cminus1
             b[24] = 0x20;                                         // slowdown: 4 bit-reversed
             b[25] = 1; b[1152 + 25] = 1; b[2 * 1152 + 25] = 5;     // program types
             b[30] = 100;                                          // hardware divisor
@@ -264,7 +264,7 @@ namespace DFR_Configuration_Editor.Tests
             File.WriteAllBytes(PathOf("a.tcf"), MakeTcf());
             TCF_File tcf = new TCF_File(PathOf("a.tcf"));
             Assert.True(tcf.is_valid && tcf.is_crc_valid);
-            Assert.Equal(new[] { 3, 3, 4, 5, 6, 7, 4, 100 }, new[] { tcf.boards, tcf.prefault, tcf.postfault, tcf.minfault, tcf.maxfault, tcf.cminus1, tcf.software_divisor, tcf.hardware_divisor }.Select(x => (int)x));
+            Assert.Equal(new[] { 3, 2, 3, 4, 5, 7, 4, 100 }, new[] { tcf.boards, tcf.prefault, tcf.postfault, tcf.minfault, tcf.maxfault, tcf.cminus1, tcf.software_divisor, tcf.hardware_divisor }.Select(x => (int)x));
             Assert.Equal(new[] { 12000000u, 16000000u }, new[] { tcf.bus_clock, tcf.dsp_speed });
             Assert.Equal(5760, tcf.scan_rate);                  // the sync clock's rate
             Assert.Equal(new[] { true, true, false, false }, new[] { tcf.programs[0].is_fault, tcf.programs[1].is_fault, tcf.programs[2].is_fault, tcf.programs[3].is_fault });

@@ -607,10 +607,10 @@ namespace Trigger_Configuration_File
         public bool frequency_trigger_enabled => head.action == 64013;
 
         /// <summary>
-        /// The dispatch list index of the entry whose volts the frequency trigger reads; -1 when
-        /// it is off or reads none.
+        /// The place on its board (0-15) of the analog whose volts the frequency trigger reads, as
+        /// the fault code of its entry's block gives it; -1 when it is off or reads none.
         /// </summary>
-        public int GetFreqTrigger_DispatchListIndex() => (head.action == 64181 || freq_source == null) ? -1 : entries.IndexOf(freq_source);
+        public int GetFreqTrigger_DispatchListIndex() => (head.action == 64181 || freq_source == null) ? -1 : (freq_source.block[0] >> 3) & 15;
 
         public void SetFreqTrigger_Type(byte type, int channel_id)
         {

@@ -24,7 +24,7 @@ namespace Trigger_Configuration_File
         public ref recorder_t recorder_info => ref tcf_binary.recorder;
 
         // The board count, fault times and software divisor are each program's own bytes;
-        // program 0 gives them.
+        // program 0 gives them. A fault time is stored one higher, as PolyEdit reads and writes it.
         public byte boards
         {
             get { return tcf_binary.program[0].boards; }
@@ -33,23 +33,23 @@ namespace Trigger_Configuration_File
         public byte cminus1 => tcf_binary.program[0].cminus1;
         public byte prefault
         {
-            get { return tcf_binary.program[0].prefault; }
-            set { for(int n = 0; n < boards; n++) tcf_binary.program[n].prefault = value; }
+            get { return (byte)(tcf_binary.program[0].prefault - 1); }
+            set { for(int n = 0; n < boards; n++) tcf_binary.program[n].prefault = (byte)(value + 1); }
         }
         public byte postfault
         {
-            get { return tcf_binary.program[0].postfault; }
-            set { for(int n = 0; n < boards; n++) tcf_binary.program[n].postfault = value; }
+            get { return (byte)(tcf_binary.program[0].postfault - 1); }
+            set { for(int n = 0; n < boards; n++) tcf_binary.program[n].postfault = (byte)(value + 1); }
         }
         public byte minfault
         {
-            get { return tcf_binary.program[0].minfault; }
-            set { for(int n = 0; n < boards; n++) tcf_binary.program[n].minfault = value; }
+            get { return (byte)(tcf_binary.program[0].minfault - 1); }
+            set { for(int n = 0; n < boards; n++) tcf_binary.program[n].minfault = (byte)(value + 1); }
         }
         public byte maxfault
         {
-            get { return tcf_binary.program[0].maxfault; }
-            set { for(int n = 0; n < boards; n++) tcf_binary.program[n].maxfault = value; }
+            get { return (byte)(tcf_binary.program[0].maxfault - 1); }
+            set { for(int n = 0; n < boards; n++) tcf_binary.program[n].maxfault = (byte)(value + 1); }
         }
 
         /// <summary>

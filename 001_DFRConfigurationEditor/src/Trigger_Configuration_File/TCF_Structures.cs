@@ -714,9 +714,9 @@ namespace Trigger_Configuration_File
         public byte irigb_offset;
         public byte irigb_mask;
         /// <summary>
-        /// The IRIG-B rate; PolyEdit shows a negative value as non-inverted.
+        /// The IRIG-B rate: the scan rate, negative when not inverted, as PolyEdit reads it.
         /// </summary>
-        short irigb_rate;
+        public short irigb_rate;
 
         public string station_name { get { return GetText(station); } set { SetText(station, value); } }
         public string record_label { get { return GetText(label); } set { SetText(label, value); } }

@@ -80,7 +80,7 @@ namespace DFR_Configuration_Editor.Model
             timestamp = time_stamp;
 
             information = new DFRconfig_Information(scf, tcf);
-            scm = new DFRconfig_SyncClock(tcf);
+            if (information.has_SCM) scm = new DFRconfig_SyncClock(tcf);
             memory = new DFRconfig_Memory(scf, tcf);
             communications = new DFRconfig_Communications(tcf);
 

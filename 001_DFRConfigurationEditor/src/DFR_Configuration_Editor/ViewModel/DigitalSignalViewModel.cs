@@ -656,11 +656,9 @@ namespace DFR_Configuration_Editor.ViewModel
                 {
                     DigitalGroups.RemoveAt(DigitalGroups.Count - 1);
                 }
-                // The early return skips clearing the undo history when groups are removed.
-                return;
             }
-            // else if we need to un hide groups because the number is increasing
-            else
+            // if we need to un hide groups because the number is increasing; either way the groups
+            // take their collection order from the new file
             {
                 System_Configuration_File.SCF_File scf = new System_Configuration_File.SCF_File(Information.Properties.number_of_analogs);
                 while (DigitalGroups.Count < number_of_groups)
@@ -684,8 +682,8 @@ namespace DFR_Configuration_Editor.ViewModel
                     DigitalGroups.Add(g);
                 }
 
-                // Adding groups can shift the collection order of existing ones, so every group is
-                // resynced to the new file.
+                // Adding or removing groups can shift the collection order of existing ones, so
+                // every group is resynced to the new file.
                 foreach (DigitalGroup g in DigitalGroups)
                 {
                     g.collection_order = scf.GetSignalByChannelID(g.channel_id).collection_order_index;

@@ -131,7 +131,7 @@ namespace DFR_Configuration_Editor.ViewModel
         {
             memory.prc_028 = false;
             memory.is_50Hz = false;
-            memory.use_bus_clock = false;
+            memory.use_bus_clock = true;
             memory.prefault_buffers = 1;
             memory.postfault_buffers = 1;
             // maxfault is raised to 255 before minfault is set, presumably so the model's min/max

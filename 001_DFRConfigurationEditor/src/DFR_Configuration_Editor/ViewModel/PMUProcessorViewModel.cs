@@ -184,10 +184,10 @@ namespace DFR_Configuration_Editor.ViewModel
             int board_index = tcf.boards - 1;
             Trigger_Configuration_File.PMU_Program pmu = new Trigger_Configuration_File.PMU_Program(tcf.programs[board_index], Information.Properties.scan_width);
 
-            pmu.program.prefault = tcf.prefault;
-            pmu.program.postfault = tcf.postfault;
-            pmu.program.minfault = tcf.minfault;
-            pmu.program.maxfault = tcf.maxfault;
+            pmu.program.prefault = tcf.tcf_binary.program[0].prefault;
+            pmu.program.postfault = tcf.tcf_binary.program[0].postfault;
+            pmu.program.minfault = tcf.tcf_binary.program[0].minfault;
+            pmu.program.maxfault = tcf.tcf_binary.program[0].maxfault;
             pmu.program.boards = tcf.boards;
             pmu.program.cminus1 = tcf.cminus1;
             pmu.program.prog_type = 32;

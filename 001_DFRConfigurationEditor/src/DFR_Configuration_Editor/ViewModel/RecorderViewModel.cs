@@ -125,11 +125,11 @@ namespace DFR_Configuration_Editor.ViewModel
             information.station_name = "New Station";
             information.record_label = "DFR1";
             information.number_of_analogs = 32;
-            information.dsp_speed = 50000000;
-            // 5760 Hz bus scan rate: 46,080,000 / 80 / 100.
-            information.bus_clock = 46080000;
+            information.dsp_speed = 16000000;
+            // 5760 Hz bus scan rate: 9,216,000 / 80 / 20.
+            information.bus_clock = 9216000;
             information.hardware_divisor = 80;
-            information.software_divisor = 100;
+            information.software_divisor = 20;
             information.has_SCM = false;
             information.ddr = Information.DDROption.None;
             information.irigb_channel = -1;
@@ -169,7 +169,8 @@ namespace DFR_Configuration_Editor.ViewModel
         /// <summary>
         /// The reverse of DFRconfig_Information(scf, tcf). The IRIG-B input is written as the
         /// collection order slot of its digital word (two byte offsets per slot, the odd one for
-        /// the high byte) and the byte mask of its bit.
+        /// the high byte) and the byte mask of its bit; its polarity as the sign of the IRIG-B rate,
+        /// the scan rate the recorder takes.
         /// </summary>
         public void Export(System_Configuration_File.SCF_File scf, Trigger_Configuration_File.TCF_File tcf)
         {
@@ -179,7 +180,7 @@ namespace DFR_Configuration_Editor.ViewModel
             tcf.bus_clock = (uint)information.bus_clock;
             tcf.hardware_divisor = (byte)information.hardware_divisor;
             tcf.software_divisor = (byte)information.software_divisor;
-            tcf.recorder_info.irigb_inverted = information.irigb_inverted;
+            tcf.recorder_info.irigb_rate = (short)((information.irigb_inverted ? 1 : -1) * (information.has_SCM ? SyncClock.Properties.sample_clock : tcf.scan_rate));
             tcf.recorder_info.irigb_alarm_inhibit = information.irigb_alarm_inhibit;
             tcf.recorder_info.mass_storage_alarm_inhibit = information.mass_storage_alarm_inhibit;
             scf.configuration_info.irigb_inverted = information.irigb_inverted;
