@@ -174,6 +174,7 @@ Module PolyCalibScfWriteModule
                 MsgBox("SaveSCF: Error in Writng SCF. Please try again.")
                 Exit Try
             End If
+            Saveflag = False
 
         Catch ex As Exception
             sw.WriteLine(Date.Now.ToString & ": SaveSCF  exception: " & ex.Message)

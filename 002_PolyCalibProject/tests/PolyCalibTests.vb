@@ -218,6 +218,8 @@ Public Class PolyCalibTests
         Ui.Run(Sub() Open(dir))
         Ui.Run(Sub()
                    Calibrate(1, False, "25", "A", True)
+                   Ui.Expect(Sub(f) f.Close())     ' Save As cancelled: nothing saved
+                   Main.SaveAsToolStripMenuItem.PerformClick()
                    Ui.Expect(Sub(f)
                                  Ui.Messages.Add(f.Text)
                                  f.Controls.OfType(Of Button).First(Function(b) b.Text = "Yes").PerformClick()
