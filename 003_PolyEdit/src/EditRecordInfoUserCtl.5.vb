@@ -219,7 +219,7 @@ Partial Public Class EditRecordInfoUserCtl
         Try
             IRIGOffsetTextBox.Text = CType(TCF.recorder.irigb.ost, Int16)
             IRIGMaskTextBox.Text = CType(TCF.recorder.irigb.msk, Int16)
-            ScfTime.Text = CType(TCF.recorder.SCF_Time, Int16)
+            ScfTime.Text = TCF.recorder.SCF_Time
             SamplePerSecond.Text = CType(TCF.recorder.RTC_Sample_rate, UInt16)
             RTCCableDelay.Text = CType(TCF.recorder.RTC_Cable_delay, UInt16)
             RTCGlitchCounter.Text = CType(TCF.recorder.RTC_Glitch_cntr, UInt16)

@@ -532,6 +532,8 @@ Public Class PolyEditTests
                                              rec.PrefaultTextBox.Text = "15"
                                              rec.MemoryAppButton.PerformClick()
                                              rec.RecordInfoTabCtl.SelectedIndex = 4
+                                             Assert.Equal(3, rec.IRIGStateComboBox.SelectedIndex)    ' AUTO
+                                             Assert.Equal("1700000000", rec.ScfTime.Text)
                                              rec.IRIGOffsetTextBox.Text = "4"
                                              rec.IrigBApplyBtn.PerformClick()
                                          End Sub)

@@ -90,6 +90,7 @@ Module TestFiles
         PutU16(b, 1120 + 8, &H600 + 51) : PutU16(b, 1120 + 12, &H61) : PutU16(b, 1120 + 16, &H600 + 21) ' gseg 4, 6, 8
         ' recorder
         Dim r0 = 5760 + 2048 + 256
+        BitConverter.GetBytes(1700000000UI).CopyTo(b, r0)  ' SCF time, as the recorder stamps it
         b(r0 + 26) = &H63 : PutU16(b, r0 + 28, 100)
         PutText(b, r0 + 32, "SUBSTATION ONE")
         PutText(b, r0 + 64, "LAB1")
