@@ -1,36 +1,27 @@
 using System;
 using System.IO;
 using System.Linq;
+using System.Text;
+using System.Windows;
 using DFR_Configuration_Editor.Model;
 using DFR_Configuration_Editor.ViewModel;
+using Microsoft.Win32;
 using System_Configuration_File;
 using Trigger_Configuration_File;
 using Xunit;
-using YamlDotNet.Serialization;
 
 namespace DFR_Configuration_Editor.Tests
 {
     /// <summary>
-    /// Import, Save, Open, Export and Compare on legacy pairs made from scratch and on New
-    /// configurations, through the model, the tab view models and the file classes, with
-    /// MainWindowViewModel's steps (LoadConfig, SaveConfig, ExportConfig) repeated: it needs WPF.
+    /// Import, Save As, Open, Export and Compare with legacy files through MainWindowViewModel's
+    /// commands, on legacy pairs made from scratch and on a New configuration.
     /// </summary>
     public class ImportExportTests : IDisposable
     {
-        const string Stamp = "Tuesday, November 14, 2023 10:13:20 PM";
         readonly string dir = Path.Combine(Path.GetTempPath(), "dfr-io-" + Guid.NewGuid().ToString("N"));
-        // the tabs in the order MainWindowViewModel makes them; each starts New
-        readonly RecorderViewModel recorder = new RecorderViewModel();
-        readonly SyncClockViewModel syncClock = new SyncClockViewModel();
-        readonly MemoryViewModel memory = new MemoryViewModel();
-        readonly CommunicationsViewModel communications = new CommunicationsViewModel();
-        readonly GraphViewModel graphs = new GraphViewModel();
-        readonly FaultProcessorViewModel faults = new FaultProcessorViewModel();
-        readonly AnalogSignalViewModel analogs = new AnalogSignalViewModel();
-        readonly DigitalSignalViewModel digitals = new DigitalSignalViewModel();
-        static readonly ISerializer json = new SerializerBuilder().JsonCompatible().Build();
+        readonly MainWindowViewModel editor = new MainWindowViewModel();
 
-        public ImportExportTests() { Directory.CreateDirectory(dir); }
+        public ImportExportTests() { Directory.CreateDirectory(dir); MessageBox.Shown.Clear(); }
         public void Dispose() { Directory.Delete(dir, true); }
 
         /// <summary>
@@ -38,15 +29,17 @@ namespace DFR_Configuration_Editor.Tests
         /// scanned in SCF_File(n)'s order: VOLTS1 on channels 1, 15 and 27 (120 V full scale),
         /// AMPS1 on 2 and 14 (10 A), each board's frequency trigger on its channel in freq with a
         /// dead band of 20 V, IRIG-B on input 32 not inverted (rate -5760), bus clock 9,216,000 /
-        /// 80 / 20 = 5760 scans/s, buffers 1, 2, 3 and 9 (bytes 2, 3, 4, 10).
+        /// 80 / 20 = 5760 scans/s, buffers 1, 2, 3 and 9 (bytes 2, 3, 4, 10), 50 Hz, station North
+        /// Yard; memory, overwrite, port and dial settings other than New's.
         /// </summary>
-        string Legacy(string name, int n, params int[] freq)
+        void Legacy(string name, int n, params int[] freq)
         {
             SCF_File scf = new SCF_File(n);
             TCF_File tcf = new TCF_File(n);
             scf.configuration_info.timestamp = tcf.recorder_info.timestamp = 1700000000u;
             tcf.bus_clock = 9216000; tcf.hardware_divisor = 80; tcf.software_divisor = 20; tcf.dsp_speed = 16000000;
             scf.collection_info.output_rate = 5760;
+            scf.collection_info.line_frequency = 50;
             scf.configuration_info.irigb_inverted = false;
             tcf.recorder_info.irigb_offset = (byte)(scf.configuration_info.irigb_offset = (ushort)(2 * Array.IndexOf(scf.collection_info.collection_order, (ushort)0x12)));
             tcf.recorder_info.irigb_mask = (byte)(scf.configuration_info.irigb_mask = 1);
@@ -82,126 +75,84 @@ namespace DFR_Configuration_Editor.Tests
                 }
             }
             foreach (Fault_Program fp in programs) fp.CompileXSEG(source[fp.index]);
-            string path = Path.Combine(dir, name);
-            scf.Save(path + ".SCF");
-            tcf.Save(path + ".TCF");
-            byte[] t = File.ReadAllBytes(path + ".TCF");
-            for (int b = 0; b < tcf.boards; b++) new byte[] { 2, 3, 4, 10 }.CopyTo(t, 1152 * b);
-            BitConverter.GetBytes((short)-5760).CopyTo(t, 8188);
-            BitConverter.GetBytes(FileClassTests.Crc(t)).CopyTo(t, 8190);
-            File.WriteAllBytes(path + ".TCF", t);
-            return path;
-        }
-
-        static DFRconfig Import(string path) =>
-            new DFRconfig(new SCF_File(path + ".SCF"), new TCF_File(path + ".TCF"), new CCF_File(path + ".CCF"), Stamp);
-
-        // LoadConfig's steps, after a Save and Open of the configuration
-        void Load(DFRconfig config)
-        {
-            config = new DeserializerBuilder().Build().Deserialize<DFRconfig>(new SerializerBuilder().Build().Serialize(config));
-            recorder.Load(config.information);
-            syncClock.Load(config.scm);
-            memory.Load(config.memory);
-            communications.Load(config.communications);
-            graphs.Load(config.graphs);
-            faults.Load(config.fault_processors, config.analog_signals);
-            analogs.Load(config.analog_signals);
-            digitals.Load(config.digital_groups, config.digital_signals);
-        }
-
-        // SaveConfig's steps
-        DFRconfig Save() => new DFRconfig
-        {
-            timestamp = Stamp,
-            information = new DFRconfig_Information(recorder.information),
-            scm = Information.Properties.has_SCM ? new DFRconfig_SyncClock(syncClock.sync_clock) : null,
-            memory = new DFRconfig_Memory(memory.memory),
-            communications = new DFRconfig_Communications(communications.communications),
-            graphs = graphs.graphs.Select(g => new DFRconfig_Graph(g)).ToList(),
-            fault_processors = faults.FaultProcessors.Select(f => new DFRconfig_Fault_Processor(f)).ToList(),
-            analog_signals = analogs.AnalogSignals.Select(s => new DFRconfig_Analog_Signal(s)).ToList(),
-            digital_groups = digitals.DigitalGroups.Select(g => new DFRconfig_Digital_Group(g)).ToList(),
-            digital_signals = digitals.DigitalSignals.Select(s => new DFRconfig_Digital_Signal(s)).ToList(),
-        };
-
-        // ExportConfig's steps
-        string Export(string name)
-        {
-            SCF_File scf = new SCF_File(Information.Properties.number_of_analogs);
-            TCF_File tcf = new TCF_File(Information.Properties.number_of_analogs);
-            scf.configuration_info.timestamp = tcf.recorder_info.timestamp = 1700000000u;
-            recorder.Export(scf, tcf);
-            syncClock.Export(tcf, Information.Properties.has_SCM);
-            memory.Export(scf, tcf);
-            communications.Export(tcf);
-            graphs.Export(scf);
-            analogs.Export(scf);
-            digitals.Export(scf);
-            var list = faults.Export(tcf);
-            analogs.Export(list, scf);
-            digitals.Export(list, scf);
-            foreach (Fault_Program fault in list)
+            for (int b = 0; b < tcf.boards; b++)
             {
-                FaultProcessor fp = faults.FaultProcessors.First(x => x.board_number == 1 + fault.index);
-                SCF_ChannelDefinition signal = scf.GetSignalByChannelNumber(fp.channel_number);
-                if (fp.trigger_enabled) fault.SetFreqTrigger_Type(13, signal.channel_id);
-                fault.SetFreqTrigger_DeadBandLimit(fp.dead_band_upper_limit, fp.trigger_enabled ? signal.secondary_calibration : 1.0);
-                fault.CompileXSEG(fp.trigger_enabled ? signal.dispatch_list_index : -1);
+                tcf.tcf_binary.program[b].prefault = 2; tcf.tcf_binary.program[b].postfault = 3;
+                tcf.tcf_binary.program[b].minfault = 4; tcf.tcf_binary.program[b].maxfault = 10;
             }
-            string path = Path.Combine(dir, name);
-            scf.Save(path + ".SCF");
-            tcf.Save(path + ".TCF");
-            return path;
+            tcf.recorder_info.irigb_rate = -5760;
+            tcf.recorder_info.station_name = "North Yard";
+            tcf.recorder_info.memory_limit = 50;
+            tcf.recorder_info.overwrite_mask = (ushort)Memory.OverwriteOption.In_Memory;
+            tcf.recorder_info.com1_port_speed = 9600;
+            tcf.recorder_info.dial_string = "ATDT5/ATZ\r";
+            tcf.recorder_info.irigb_alarm_inhibit = true;
+            scf.Save(Path.Combine(dir, name + ".SCF"));
+            tcf.Save(Path.Combine(dir, name + ".TCF"));
+        }
+
+        /// <summary>
+        /// Runs a command whose file dialog the user answers with file (in dir).
+        /// </summary>
+        void Do(SimpleCommand command, string file, object parameter = null)
+        {
+            CommonDialog.Answer = Path.Combine(dir, file);
+            command.Execute(parameter);
         }
 
         [Fact]
-        public void LegacyPairsImportWithTheValuesPolyEditShows()
+        public void LegacyPairsImportWithTheValuesPolyEditShowsAndExportThemAgain()
         {
-            DFRconfig a = Import(Legacy("A", 16, 15)), c = Import(Legacy("C", 32, 15, 27));
-            Assert.Equal(new[] { 15 }, a.fault_processors.Select(f => f.frequency_trigger.channel_number));
-            Assert.Equal(new[] { 15, 27 }, c.fault_processors.Select(f => f.frequency_trigger.channel_number));
-            Assert.Equal(20, a.fault_processors[0].frequency_trigger.dead_band_upper_limit);
-            Assert.Equal(new[] { 1, 2, 3, 9 }, new[] { a.memory.prefault_buffers, a.memory.postfault_buffers, a.memory.minfault_buffers, a.memory.maxfault_buffers });
-            Assert.Equal(new object[] { 5760, 32, "Non-Inverted" }, new object[] { a.information.bus_scan_rate, a.information.irigb_channel, a.information.irigb_polarity });
-        }
-
-        [Fact]
-        public void LegacyPairsExportWhatTheyImportedAndCompareIdenticalWithTheirExport()
-        {
-            foreach (string pair in new[] { Legacy("A", 16, 15), Legacy("C", 32, 15, 27) })
+            foreach ((string pair, int[] freq) in new[] { ("A", new[] { 15 }), ("C", new[] { 15, 27 }) })
             {
-                DFRconfig config = Import(pair);
-                Load(config);
-                string out_path = Export("OUT");
-                DFRconfig again = Import(out_path);
-                Assert.Equal(json.Serialize(config), json.Serialize(again));
-                // Compare with legacy files: the export against the editor's configuration
-                Assert.Equal(json.Serialize(Save()), json.Serialize(again));
-                // where PolyEdit reads the buffers and the IRIG-B rate and sign
-                byte[] t = File.ReadAllBytes(out_path + ".TCF");
+                Legacy(pair, 16 * freq.Length, freq);
+                Do(editor.cmd_import_config, pair + ".SCF");
+                DFRconfig config = editor.SaveConfig(StreamWriter.Null);
+                Assert.Equal(freq, config.fault_processors.Select(f => f.frequency_trigger.channel_number));
+                Assert.All(config.fault_processors, f => Assert.Equal(20, f.frequency_trigger.dead_band_upper_limit));
+                Assert.Equal(new[] { 1, 2, 3, 9 }, new[] { config.memory.prefault_buffers, config.memory.postfault_buffers, config.memory.minfault_buffers, config.memory.maxfault_buffers });
+                Assert.Equal(new object[] { 5760, 32, "Non-Inverted" }, new object[] { config.information.bus_scan_rate, config.information.irigb_channel, config.information.irigb_polarity });
+
+                Do(editor.cmd_save_config, pair + ".DFRconfig", "SaveAs");
+                Do(editor.cmd_open_config, pair + ".DFRconfig");
+                Do(editor.cmd_export_config, "OUT.SCF");
+                // Compare with legacy files: the pair and its export each as the editor holds them
+                // (the Compare window that opens after the message needs WPF)
+                foreach (string file in new[] { pair, "OUT" })
+                {
+                    MessageBox.Shown.Clear();
+                    Record.Exception(() => Do(editor.cmd_compare_configs, file + ".SCF"));
+                    Assert.Equal(new[] { "The configurations are identical." }, MessageBox.Shown);
+                }
+                // where PolyEdit reads the buffers, the IRIG-B rate and sign and the station name
+                byte[] t = File.ReadAllBytes(Path.Combine(dir, "OUT.TCF"));
                 Assert.Equal(new byte[] { 2, 3, 4, 10 }, t.Take(4));
                 Assert.Equal(-5760, BitConverter.ToInt16(t, 8188));
+                Assert.Equal("North Yard", Encoding.ASCII.GetString(t, 8096, 32).TrimEnd('\0', ' '));
             }
         }
 
         [Fact]
         public void NewConfigurationExportsAtItsScanRateAndStillExportsWithFewerAnalogs()
         {
-            string path = Export("NEW");
-            TCF_File tcf = new TCF_File(path + ".TCF");
-            Assert.Equal(new[] { recorder.information.bus_clock, recorder.information.dsp_speed, 5760 }, new[] { (int)tcf.bus_clock, (int)tcf.dsp_speed, tcf.scan_rate });
-            Assert.Equal(memory.memory.sample_clock_source, Import(path).memory.sample_clock_source);
+            editor.toggle_factory_mode.Execute(null);   // New is offered in factory mode
+            editor.cmd_new_config.Execute(null);
+            editor.toggle_factory_mode.Execute(null);
+            Information information = editor.recorderViewModel.information;
+            string source = editor.memoryViewModel.memory.sample_clock_source;
+            Do(editor.cmd_save_config, "NEW.DFRconfig", "SaveAs");
+            Do(editor.cmd_export_config, "NEW.SCF");
+            TCF_File tcf = new TCF_File(Path.Combine(dir, "NEW.TCF"));
+            Assert.Equal(new[] { information.bus_clock, information.dsp_speed, 5760 }, new[] { (int)tcf.bus_clock, (int)tcf.dsp_speed, tcf.scan_rate });
 
-            // RecorderPropertyChanged's steps for a lowered analog count
-            digitals.DigitalGroups[1].abnormal_delay = 250;
-            recorder.information.number_of_analogs = 16;
-            faults.SetNumberOfDMCs();
-            analogs.SetNumberOfSignals();
-            digitals.SetNumberOfGroups();
-            digitals.SetNumberOfSignals();
-            graphs.New();
-            Assert.Equal(new[] { 0.0, 250 }, Import(Export("LOW")).digital_groups.Select(g => g.abnormal_delay));
+            editor.digitalSignalViewModel.DigitalGroups[1].abnormal_delay = 250;
+            information.number_of_analogs = 16;     // on the Recorder tab
+            editor.cmd_save_config.Execute(null);
+            Do(editor.cmd_export_config, "LOW.SCF");
+            Do(editor.cmd_import_config, "NEW.SCF");
+            Assert.Equal(source, editor.memoryViewModel.memory.sample_clock_source);
+            Do(editor.cmd_import_config, "LOW.SCF");
+            Assert.Equal(new[] { 0.0, 250 }, editor.digitalSignalViewModel.DigitalGroups.Select(g => g.abnormal_delay));
         }
     }
 }

@@ -1,16 +1,12 @@
 using System;
 using System.IO;
-using System.Text;
 using System.Windows;
 using System.Windows.Input;
 using DFR_Configuration_Editor.Dialogs;
 using DFR_Configuration_Editor.Model;
 using DFR_Configuration_Editor.ViewModel;
 using Microsoft.Win32;
-using System_Configuration_File;
-using Trigger_Configuration_File;
 using Xunit;
-using YamlDotNet.Serialization;
 
 // The view models share Information.Properties and Memory.Properties: the tests run one at a time.
 [assembly: CollectionBehavior(DisableTestParallelization = true)]
@@ -32,9 +28,9 @@ namespace DFR_Configuration_Editor.Tests
         /// The editor with REC.SCF, REC.TCF and REC.CCF imported by its Import command, then saved
         /// by Save As to NY01.DFRconfig.
         /// </summary>
-        MainWindowViewModel ImportedAndSaved(Action<SCF_File, TCF_File> edit = null)
+        MainWindowViewModel ImportedAndSaved()
         {
-            ModelTests.ImportFromScratch(dir, edit);
+            ModelTests.ImportFromScratch(dir);
             MainWindowViewModel editor = new MainWindowViewModel();
             OpenFileDialog.Answer = Path.Combine(dir, "REC.SCF");
             editor.cmd_import_config.Execute(null);
@@ -81,43 +77,6 @@ namespace DFR_Configuration_Editor.Tests
             preferences.Load(file, false);
             Assert.Equal("The preferences file has been modified by an external editor.", MessageBox.Shown[0]);
             Assert.Equal(3840, Customer.Preferences.min_sample_clock);
-        }
-
-        [Fact]
-        public void ImportedConfigurationExportsAnScfAndTcfWithTheSameValues()
-        {
-            MainWindowViewModel editor = ImportedAndSaved((scf, tcf) =>
-            {
-                scf.collection_info.line_frequency = 50;
-                tcf.bus_clock = 23040000; tcf.hardware_divisor = 100; tcf.software_divisor = 40; tcf.dsp_speed = 50000000;
-                tcf.prefault = 2; tcf.postfault = 3; tcf.minfault = 4; tcf.maxfault = 9;
-                tcf.recorder_info.memory_limit = 50;
-                tcf.recorder_info.overwrite_mask = (ushort)Memory.OverwriteOption.In_Memory;
-                tcf.recorder_info.com1_port_speed = 9600;
-                tcf.recorder_info.dial_string = "ATDT5/ATZ\r";
-                tcf.recorder_info.irigb_alarm_inhibit = true;
-            });
-            SaveFileDialog.Answer = Path.Combine(dir, "OUT.SCF");
-            editor.cmd_export_config.Execute(null);
-            Assert.Empty(MessageBox.Shown);
-
-            DFRconfig config = editor.SaveConfig(StreamWriter.Null);
-            SCF_File scf = new SCF_File(Path.Combine(dir, "OUT.SCF"));
-            TCF_File tcf = new TCF_File(Path.Combine(dir, "OUT.TCF"));
-            Assert.True(scf.is_valid && tcf.is_valid && tcf.is_crc_valid);
-            DFRconfig again = new DFRconfig(scf, tcf, new CCF_File(Path.Combine(dir, "REC.CCF")), config.timestamp);
-            ISerializer yaml = new SerializerBuilder().Build();
-            foreach (Func<DFRconfig, object> section in new Func<DFRconfig, object>[] { c => c.information, c => c.memory, c => c.communications,
-                c => c.graphs, c => c.fault_processors, c => c.analog_signals, c => c.digital_groups, c => c.digital_signals })
-            {
-                Assert.Equal(yaml.Serialize(section(config)), yaml.Serialize(section(again)));
-            }
-
-            // where PolyEdit reads them: the TCF's buffer counts and station name, the SCF's line frequency
-            byte[] t = File.ReadAllBytes(Path.Combine(dir, "OUT.TCF"));
-            Assert.Equal(new byte[] { 2, 3, 4, 9, 1 }, new ArraySegment<byte>(t, 0, 5));
-            Assert.Equal("North Yard", Encoding.ASCII.GetString(t, 8096, 32).TrimEnd('\0', ' '));
-            Assert.Equal(50, BitConverter.ToUInt16(File.ReadAllBytes(Path.Combine(dir, "OUT.SCF")), 128 * 66 + 4));
         }
 
         [Fact]

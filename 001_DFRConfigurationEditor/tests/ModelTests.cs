@@ -16,10 +16,10 @@ namespace DFR_Configuration_Editor.Tests
         public void Dispose() { Directory.Delete(dir, true); }
 
         /// <summary>
-        /// Writes an SCF, TCF and CCF made from scratch for 16 analogs into dir, with what edit
-        /// sets besides, and builds the configuration from the files read back, as Import does.
+        /// Writes an SCF, TCF and CCF made from scratch for 16 analogs into dir, and builds the
+        /// configuration from the files read back, as Import does.
         /// </summary>
-        internal static DFRconfig ImportFromScratch(string dir, Action<SCF_File, TCF_File> edit = null)
+        internal static DFRconfig ImportFromScratch(string dir)
         {
             SCF_File scf = new SCF_File(16);
             scf.analog_signals[2].identifier = "Bus 1 Volts A";
@@ -31,7 +31,6 @@ namespace DFR_Configuration_Editor.Tests
             TCF_File tcf = new TCF_File(16);
             tcf.recorder_info.station_name = "North Yard";
             tcf.recorder_info.record_label = "NY01";
-            edit?.Invoke(scf, tcf);
             scf.Save(Path.Combine(dir, "REC.SCF"));
             tcf.Save(Path.Combine(dir, "REC.TCF"));
 
