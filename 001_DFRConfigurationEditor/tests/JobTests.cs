@@ -1,4 +1,5 @@
 using System;
+using System.Collections.Generic;
 using System.IO;
 using System.Windows;
 using System.Windows.Input;
@@ -104,6 +105,19 @@ namespace DFR_Configuration_Editor.Tests
             editor.recorderViewModel.information.station_name = "South Yard";
             CommandManager.InvalidateRequerySuggested();    // as WPF does after the user's input
             Assert.True(enabled);
+        }
+
+        [Fact]
+        public void HelpShowsEachTabsHelpPanel()
+        {
+            foreach (TabItem tab in new MainWindowViewModel().TabControl)
+            {
+                Type type = tab.DataContext.GetType();
+                List<string> raised = new List<string>();
+                tab.DataContext.PropertyChanged += (sender, e) => raised.Add(e.PropertyName);
+                ((SimpleCommand)type.GetProperty("help_command").GetValue(tab.DataContext)).Execute(null);
+                Assert.Equal((tab.Header, Visibility.Visible, true), (tab.Header, (Visibility)type.GetProperty("help_panel").GetValue(tab.DataContext), raised.Contains("help_panel")));
+            }
         }
 
         [Fact]
