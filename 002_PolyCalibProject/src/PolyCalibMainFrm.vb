@@ -22,8 +22,7 @@ Public Class PolyCalibMainFrm
 
     Private Sub PolyCalibMainFrm_FormClosed(ByVal sender As System.Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles MyBase.FormClosed
         If Saveflag AndAlso MessageBox.Show("Save changes before exiting?", "Calib Windows Application", MessageBoxButtons.YesNo, MessageBoxIcon.Warning) = DialogResult.Yes Then
-            StoreCalibration()
-            SaveSCF(False)
+            SaveToolStripMenuItem_Click(sender, e)
         End If
         sw.Close()
     End Sub
