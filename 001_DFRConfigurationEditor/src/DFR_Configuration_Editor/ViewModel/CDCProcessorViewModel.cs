@@ -229,10 +229,10 @@ namespace DFR_Configuration_Editor.ViewModel
             CDC_Program prog = new CDC_Program( tcf.programs[tcf.boards - 1] );
             // The fault timing and board count are copied from the file header into the program so
             // both agree.
-            prog.tcf_prog.program.prefault = tcf.tcf_binary.program[0].prefault;
-            prog.tcf_prog.program.postfault = tcf.tcf_binary.program[0].postfault;
-            prog.tcf_prog.program.minfault = tcf.tcf_binary.program[0].minfault;
-            prog.tcf_prog.program.maxfault = tcf.tcf_binary.program[0].maxfault;
+            prog.tcf_prog.program.prefault = tcf.prefault;
+            prog.tcf_prog.program.postfault = tcf.postfault;
+            prog.tcf_prog.program.minfault = tcf.minfault;
+            prog.tcf_prog.program.maxfault = tcf.maxfault;
             prog.tcf_prog.program.boards = tcf.boards;
             prog.tcf_prog.program.cminus1 = tcf.cminus1;
             // The program's slowdown field takes its value from the file's software_divisor.

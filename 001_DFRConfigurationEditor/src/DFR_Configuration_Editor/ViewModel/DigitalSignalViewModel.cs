@@ -659,35 +659,33 @@ namespace DFR_Configuration_Editor.ViewModel
             }
             // if we need to un hide groups because the number is increasing; either way the groups
             // take their collection order from the new file
+            System_Configuration_File.SCF_File scf = new System_Configuration_File.SCF_File(Information.Properties.number_of_analogs);
+            while (DigitalGroups.Count < number_of_groups)
             {
-                System_Configuration_File.SCF_File scf = new System_Configuration_File.SCF_File(Information.Properties.number_of_analogs);
-                while (DigitalGroups.Count < number_of_groups)
+                System_Configuration_File.SCF_ChannelDefinition d = scf.digital_groups[DigitalGroups.Count];
+                DigitalGroup g = new DigitalGroup
                 {
-                    System_Configuration_File.SCF_ChannelDefinition d = scf.digital_groups[DigitalGroups.Count];
-                    DigitalGroup g = new DigitalGroup
-                    {
-                        group_number = d.group_number,
-                        collection_order = d.collection_order_index,
-                        channel_id = d.channel_id,
-                        identifier = d.identifier,
-                        graph_label = d.graph_label,
-                        abnormal_delay = 0,
-                        op_limit = Customer.Preferences.digital_op_limit
-                    };
+                    group_number = d.group_number,
+                    collection_order = d.collection_order_index,
+                    channel_id = d.channel_id,
+                    identifier = d.identifier,
+                    graph_label = d.graph_label,
+                    abnormal_delay = 0,
+                    op_limit = Customer.Preferences.digital_op_limit
+                };
 
-                    g.ClearUndoRedo();
-                    g.UndoStack = ViewModelStack.UndoStack;
-                    g.RedoStack = ViewModelStack.RedoStack;
+                g.ClearUndoRedo();
+                g.UndoStack = ViewModelStack.UndoStack;
+                g.RedoStack = ViewModelStack.RedoStack;
 
-                    DigitalGroups.Add(g);
-                }
+                DigitalGroups.Add(g);
+            }
 
-                // Adding or removing groups can shift the collection order of existing ones, so
-                // every group is resynced to the new file.
-                foreach (DigitalGroup g in DigitalGroups)
-                {
-                    g.collection_order = scf.GetSignalByChannelID(g.channel_id).collection_order_index;
-                }
+            // Adding or removing groups can shift the collection order of existing ones, so
+            // every group is resynced to the new file.
+            foreach (DigitalGroup g in DigitalGroups)
+            {
+                g.collection_order = scf.GetSignalByChannelID(g.channel_id).collection_order_index;
             }
 
             ViewModelStack.ClearUndoRedo();

@@ -12,11 +12,11 @@ namespace DFR_Configuration_Editor.ViewModel
         public Predicate<object> CanExecuteDelegate { get; set; }
         public Action<object> ExecuteDelegate { get; set; }
 
-        private event EventHandler canExecuteChanged;
+        private event EventHandler fCanExecuteChanged;
         public event EventHandler CanExecuteChanged
         {
-            add { canExecuteChanged += value; CommandManager.RequerySuggested += value; }
-            remove { canExecuteChanged -= value; CommandManager.RequerySuggested -= value; }
+            add { fCanExecuteChanged += value; CommandManager.RequerySuggested += value; }
+            remove { fCanExecuteChanged -= value; CommandManager.RequerySuggested -= value; }
         }
 
         public bool CanExecute(object parameter)
@@ -31,7 +31,7 @@ namespace DFR_Configuration_Editor.ViewModel
 
         public void OnCanExecuteChanged()
         {
-            canExecuteChanged?.Invoke(this, EventArgs.Empty);
+            fCanExecuteChanged?.Invoke(this, EventArgs.Empty);
         }
     }
 }
