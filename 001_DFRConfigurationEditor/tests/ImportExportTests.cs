@@ -154,5 +154,19 @@ namespace DFR_Configuration_Editor.Tests
             Do(editor.cmd_import_config, "LOW.SCF");
             Assert.Equal(new[] { 0.0, 250 }, editor.digitalSignalViewModel.DigitalGroups.Select(g => g.abnormal_delay));
         }
+
+        [Fact]
+        public void SyncClockSampleClockIsExportedWhenTheRecorderHasAnScm()
+        {
+            editor.toggle_factory_mode.Execute(null);
+            editor.cmd_new_config.Execute(null);
+            editor.toggle_factory_mode.Execute(null);
+            editor.recorderViewModel.information.has_SCM = true;   // Memory then takes the SCM's clock
+            editor.syncClockViewModel.sync_clock.sample_clock = 7680;
+            Do(editor.cmd_save_config, "SCM.DFRconfig", "SaveAs");
+            Do(editor.cmd_export_config, "SCM.SCF");
+            TCF_File tcf = new TCF_File(Path.Combine(dir, "SCM.TCF"));
+            Assert.Equal(new[] { 7680, 7680 }, new int[] { tcf.recorder_info.scm_sample_clock_rate, new SCF_File(Path.Combine(dir, "SCM.SCF")).collection_info.output_rate });
+        }
     }
 }

@@ -1,6 +1,7 @@
 using System;
 using System.Collections.Generic;
 using System.IO;
+using System.Linq;
 using System.Windows;
 using System.Windows.Input;
 using DFR_Configuration_Editor.Dialogs;
@@ -118,6 +119,48 @@ namespace DFR_Configuration_Editor.Tests
                 ((SimpleCommand)type.GetProperty("help_command").GetValue(tab.DataContext)).Execute(null);
                 Assert.Equal((tab.Header, Visibility.Visible, true), (tab.Header, (Visibility)type.GetProperty("help_panel").GetValue(tab.DataContext), raised.Contains("help_panel")));
             }
+        }
+
+        [Fact]
+        public void RecorderChoicesShowTheirTabsOnANewConfigurationInFactoryMode()
+        {
+            MainWindowViewModel editor = new MainWindowViewModel();
+            editor.toggle_factory_mode.Execute(null);
+            try
+            {
+                editor.cmd_new_config.Execute(null);
+                Information information = editor.recorderViewModel.information;
+                information.has_SCM = true;
+                information.ddr = Information.DDROption.PMU;
+                Assert.Equal(new[] { "Recorder", "Sync Clock", "Memory", "Communications", "Frequency Triggers", "Analog Inputs", "Digital Inputs", "PMU Processor", "DDR / PMU" },
+                             editor.TabControl.Where(t => t.Visible == Visibility.Visible).Select(t => t.Header));
+                information.ddr = Information.DDROption.CDC;
+                Assert.Equal(new[] { "DDR Processor", "DDR" }, editor.TabControl.Skip(7).Where(t => t.Visible == Visibility.Visible).Select(t => t.Header));
+            }
+            finally
+            {
+                editor.toggle_factory_mode.Execute(null);
+            }
+        }
+
+        [Fact]
+        public void DdrAndPmuProcessorSettingsAreKeptThroughSaveAndOpen()
+        {
+            MainWindowViewModel editor = ImportedAndSaved();
+            editor.recorderViewModel.information.ddr = Information.DDROption.CDC;
+            editor.cdcProcessorViewModel.cdc_processor.time_spacing = 7;
+            editor.cmd_save_config.Execute(null);
+            editor.cdcProcessorViewModel.cdc_processor.time_spacing = 1;
+            MessageBox.Answer = MessageBoxResult.No;    // don't save the edit
+            editor.cmd_open_config.Execute(null);
+            Assert.Equal(7, editor.cdcProcessorViewModel.cdc_processor.time_spacing);
+
+            editor.recorderViewModel.information.ddr = Information.DDROption.PMU;
+            editor.pmuProcessorViewModel.pmu_processor.phasor_rate = 480;
+            editor.cmd_save_config.Execute(null);
+            editor.pmuProcessorViewModel.pmu_processor.phasor_rate = 960;
+            editor.cmd_open_config.Execute(null);
+            Assert.Equal(480, editor.pmuProcessorViewModel.pmu_processor.phasor_rate);
         }
 
         [Fact]

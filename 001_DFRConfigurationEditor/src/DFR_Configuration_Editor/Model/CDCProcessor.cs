@@ -25,6 +25,8 @@ namespace DFR_Configuration_Editor.Model
             return Enum.IsDefined(typeof(ComPortSpeed), baud_rate) ? (ComPortSpeed)baud_rate : ComPortSpeed.bps230400;
         }
 
+        public static ComPortSpeed[] ComPortSpeeds { get; } = (ComPortSpeed[])Enum.GetValues(typeof(ComPortSpeed));
+
         int fBoardNumber;
         ComPortSpeed fComPortSpeed;
         int fIrigbOffset;

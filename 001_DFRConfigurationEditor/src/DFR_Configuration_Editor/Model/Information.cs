@@ -51,6 +51,7 @@ namespace DFR_Configuration_Editor.Model
         {
             None = 0x00, CDC = 0x01, PMU = 0x02
         };
+        static public DDROption[] DDROptions { get; } = (DDROption[])Enum.GetValues(typeof(DDROption));
         private Information.DDROption fDDR;
         private bool fIsGroupInDDR;
 
@@ -352,6 +353,7 @@ namespace DFR_Configuration_Editor.Model
                 }
                 PushUndoRedo(this, fDDR, "ddr");
                 fDDR = value;
+                OnPropertyChanged("ddr");
                 OnPropertyChanged("has_CDC");
                 OnPropertyChanged("has_PMU");
                 // DDR on/off => made sure an input is selected (validation controls this)

@@ -11,7 +11,7 @@ namespace DFR_Configuration_Editor.View {
     /// </summary>
     public partial class PMUProcessorView : UserControl {
         /// <summary>
-        /// Shows the processor help text. This page has no editable fields.
+        /// Shows the processor settings beside their help text.
         /// </summary>
         public PMUProcessorView() {
             InitializeComponent();

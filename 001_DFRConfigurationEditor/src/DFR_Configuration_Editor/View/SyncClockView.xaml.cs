@@ -11,7 +11,7 @@ namespace DFR_Configuration_Editor.View {
     /// </summary>
     public partial class SyncClockView : UserControl {
         /// <summary>
-        /// Shows the sync clock help text. This page has no editable fields.
+        /// Shows the sync clock settings beside their help text.
         /// </summary>
         public SyncClockView() {
             InitializeComponent();
