@@ -187,8 +187,9 @@ Public Class PolyCalibMainFrm
             dr = CC.Primary And 32768
             ar = Not dr
 
-            Dim dialog As New ACDCDialog
-            dialog.ShowDialog()
+            Using dialog As New ACDCDialog
+                dialog.ShowDialog()
+            End Using
             ' OK hides the dialog without closing it; Mono then leaves this form disabled.
             Me.Enabled = True
 
