@@ -79,7 +79,6 @@ Public Class ACDCDialog
             ' Ref keeps the units from before this attempt, so a blank entry puts the previous
             ' label back in the box.
             Dim Ref As String = gtxt
-            Saveflag = True
             CC.cancel_button = False
             CC.ok_button = True
             ctxt = Me.ChannelTxtBox.Text
@@ -103,6 +102,7 @@ Public Class ACDCDialog
             End If
 
 
+            Saveflag = True
             ' The AC/DC choice is saved only after both checks pass; DoAnalysis reads it.
             ar = ACRadiobtn.Checked
             dr = DCRadioBtn.Checked
@@ -196,7 +196,6 @@ Public Class ACDCDialog
             ' Enter repeats the steps of OnAcDcok; keep the copies in step.
             If Asc(e.KeyChar) = 13 Then
                 Dim Ref As String = gtxt
-                Saveflag = True
                 CC.cancel_button = False
                 CC.ok_button = True
                 ctxt = Me.ChannelTxtBox.Text
@@ -215,6 +214,7 @@ Public Class ACDCDialog
                 End If
 
 
+                Saveflag = True
                 ar = ACRadiobtn.Checked
                 dr = DCRadioBtn.Checked
 
@@ -236,7 +236,6 @@ Public Class ACDCDialog
             ' characters.
             If Asc(e.KeyChar) = 13 Then
                 Dim Ref As String = gtxt
-                Saveflag = True
                 CC.cancel_button = False
                 CC.ok_button = True
                 ctxt = Me.ChannelTxtBox.Text
@@ -255,6 +254,7 @@ Public Class ACDCDialog
                 End If
 
 
+                Saveflag = True
                 ar = ACRadiobtn.Checked
                 dr = DCRadioBtn.Checked
 

@@ -152,13 +152,16 @@ Public Class PolyCalibTests
     <Theory>
     <InlineData("", "5", "Enter an ENGINEERING UNITS lable")>
     <InlineData("V", "0", "Enter a SIGNAL INPUT")>
-    Public Sub CalibrateRefusesEmptyUnitsAndZeroInput(ByVal units As String, ByVal input As String, ByVal message As String)
+    Public Sub CalibrateRefusesEmptyUnitsAndZeroInputAndLeavesNothingToSave(ByVal units As String, ByVal input As String, ByVal message As String)
         Dim dir = TestFiles.Make()
         Ui.Run(Sub() Open(dir))
         Ui.Run(Sub()
+                   Saveflag = False
                    Calibrate(0, True, input, units, True, Ui.CloseMessage)
                    Assert.Equal({"Calib Windows Application: " & message}, Ui.Messages)
                    Assert.Empty(Main.CalibratedChannelsListView.Items)
+                   ' nothing accepted: Exit has nothing to ask about
+                   Assert.False(Saveflag)
                End Sub)
     End Sub
 
