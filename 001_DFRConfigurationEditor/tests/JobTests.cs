@@ -79,6 +79,14 @@ namespace DFR_Configuration_Editor.Tests
             preferences.Load(file, false);
             Assert.Equal("The preferences file has been modified by an external editor.", MessageBox.Shown[0]);
             Assert.Equal(3840, Customer.Preferences.min_sample_clock);
+
+            // a file that isn't preferences at all, imported: the current ones stay
+            Customer.Preferences.min_sample_clock = 5760;
+            File.WriteAllText(file, "min_sample_clock: [");
+            MessageBox.Shown.Clear();
+            preferences.Load(file, true);
+            Assert.Equal(new[] { "The preferences file is corrupt. Nothing loaded." }, MessageBox.Shown);
+            Assert.Equal(5760, Customer.Preferences.min_sample_clock);
         }
 
         [Fact]

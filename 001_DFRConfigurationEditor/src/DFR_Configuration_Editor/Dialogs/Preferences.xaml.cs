@@ -110,6 +110,11 @@ namespace DFR_Configuration_Editor.Dialogs
                 }
                 catch
                 {
+                    if (import)
+                    {
+                        MessageBox.Show("The preferences file is corrupt. Nothing loaded.", "DFRconfig Preferences", MessageBoxButton.OK, MessageBoxImage.Error);
+                        return;
+                    }
                     ResetToFactory();
                     return;
                 }
