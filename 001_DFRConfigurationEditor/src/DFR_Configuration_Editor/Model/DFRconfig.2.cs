@@ -246,7 +246,7 @@ namespace DFR_Configuration_Editor.Model
                                     int irigb_group = 1 + ((information.irigb_channel - 1) / 16);
                                     // A relay bit in the same group as IRIG-B is skipped, so that
                                     // group is never listed twice alongside the IRIG-B event.
-                                    if (relay_group.group_number != irigb_group)
+                                    if (relay_group != null && relay_group.group_number != irigb_group)
                                     {
                                         cdc_digital_events.Add(new DFRconfig_CDC_Digital_Event(cdc_channel, relay_group.group_number));
                                     }
