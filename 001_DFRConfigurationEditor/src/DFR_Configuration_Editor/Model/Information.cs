@@ -59,7 +59,7 @@ namespace DFR_Configuration_Editor.Model
         private bool fIRIGbInverted;
         /// <summary>
         /// -1 marks an IRIG-B input that has not been set, and irigb_input shows "None" for it.
-        /// Validation, however, only rejects 0.
+        /// Validation rejects it as well as 0.
         /// </summary>
         private int fIRIGbChannel = -1;
 
@@ -442,14 +442,14 @@ namespace DFR_Configuration_Editor.Model
         }
         void ValidateIRIGB(ref List<string> errors)
         {
-            if (this.irigb_channel == 0)
+            if (this.irigb_channel <= 0)
             {
                 errors.Add("An IRIG-B input is required. Select a signal on the Digital Inputs tab.");
             }
 
             if (this.has_CDC || this.has_PMU)
             {
-                if ((this.irigb_channel == 0) || (this.is_GroupInDDR == false))
+                if ((this.irigb_channel <= 0) || (this.is_GroupInDDR == false))
                 {
                     errors.Add("DDR/PMU requires the IRIG-B digital group. Select the group on the Digital Inputs tab.");
                 }
