@@ -88,6 +88,14 @@ namespace DFR_Configuration_Editor.Tests
             signal.Redo();
             Assert.Equal("Trip coil", signal.identifier);
             Assert.False(signal.CanRedo());
+
+            // an entry below the 600 Hz floor while the clock is there is no step to undo
+            SyncClock clock = SyncClock.Properties;
+            clock.sample_clock = 600;
+            clock.ClearUndoRedo();
+            clock.sample_clock = 500;
+            Assert.Equal(600, clock.sample_clock);
+            Assert.False(clock.CanUndo());
         }
     }
 }

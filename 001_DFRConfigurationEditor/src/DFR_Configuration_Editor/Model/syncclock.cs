@@ -21,15 +21,16 @@ namespace DFR_Configuration_Editor.Model
             get { return fSampleClock; }
             set
             {
+                // A 0 value falls back to 5760 Hz. Other values are held to 600..21600 Hz.
+                if (value == 0) value = 5760; // Default
+                else if (value < 600) value = 600;
+                else if (value > 21600) value = 21600;
+
                 if (fSampleClock == value) return;
 
                 PushUndoRedo(this, fSampleClock);
 
-                // A 0 value falls back to 5760 Hz. Other values are held to 600..21600 Hz.
-                if (value == 0) fSampleClock = 5760; // Default
-                else if (value < 600) fSampleClock = 600;
-                else if (value > 21600) fSampleClock = 21600;
-                else fSampleClock = value;
+                fSampleClock = value;
 
                 OnPropertyChanged();
 
