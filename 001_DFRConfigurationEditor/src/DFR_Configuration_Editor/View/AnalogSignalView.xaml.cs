@@ -193,6 +193,10 @@ namespace DFR_Configuration_Editor.View
                             // Splitting on both CR and LF with RemoveEmptyEntries treats CRLF as a
                             // single break and drops blank lines.
                             string[] strings = Clipboard.GetText().Split(new char[] { '\r', '\n' }, StringSplitOptions.RemoveEmptyEntries);
+                            if (strings.Length == 0)
+                            {
+                                break;
+                            }
                             string header = lvAnalogs.CurrentColumn.Header as string;
                             switch (header)
                             {
