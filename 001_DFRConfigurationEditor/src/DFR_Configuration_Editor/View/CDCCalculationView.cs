@@ -241,9 +241,9 @@ namespace DFR_Configuration_Editor.View
                                 int index = 0;
                                 // Empty lines are removed, so "A\r\n\r\nB" yields two cells. If
                                 // the clipboard holds only line breaks, cells is empty and
-                                // cells[0] would throw.
+                                // nothing is pasted.
                                 string[] cells = Clipboard.GetText().Split(new char[] { '\r', '\n' }, StringSplitOptions.RemoveEmptyEntries);
-                                if (lvCDCCalcs.CurrentColumn.Header as string == "Description")
+                                if (cells.Length > 0 && lvCDCCalcs.CurrentColumn.Header as string == "Description")
                                 {
                                     if (lvCDCCalcs.SelectedItems.Count > 1)  // multiselected in the first column
                                     {
@@ -352,14 +352,14 @@ namespace DFR_Configuration_Editor.View
                             {
                                 int index = 0;
                                 string[] cells = Clipboard.GetText().Split(new char[] { '\r', '\n' }, StringSplitOptions.RemoveEmptyEntries);
-                                if (lvCDCEvents.CurrentColumn.Header as string == "Description")
+                                if (cells.Length > 0 && lvCDCEvents.CurrentColumn.Header as string == "Description")
                                 {
                                     if (lvCDCEvents.SelectedItems.Count > 1)  // multiselected in the first column
                                     {
                                         foreach (CDCDigitalEvent row in lvCDCEvents.SelectedItems)
                                         {
                                             // Same cyclic fill as the calculations paste. An empty
-                                            // cells array would throw here too.
+                                            // cells array never reaches here.
                                             row.description = cells[index++].Trim();
                                             if (index == cells.Length)
                                             {
