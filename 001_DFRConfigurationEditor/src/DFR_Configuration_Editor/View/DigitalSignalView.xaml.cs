@@ -169,6 +169,10 @@ namespace DFR_Configuration_Editor.View
                             // entry per line for either line-ending style, and ignores blank
                             // lines.
                             string[] clips = Clipboard.GetText().Split(new char[] { '\r', '\n' }, StringSplitOptions.RemoveEmptyEntries);
+                            if (clips.Length == 0)
+                            {
+                                break;
+                            }
                             switch (lvDigitals.CurrentColumn.Header as string)
                             {
                                 case "Description":
