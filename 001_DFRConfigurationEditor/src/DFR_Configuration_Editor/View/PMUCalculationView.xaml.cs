@@ -181,6 +181,7 @@ namespace DFR_Configuration_Editor.View {
                                         // wrap around. Three rows and the lines "A" and "B" get A,
                                         // B, A. The order follows SelectedItems, which is the
                                         // order of selection, not the order in the grid.
+                                        if (lines.Length == 0) { break; }
                                         if (lvPMUCalcs.SelectedItems.Count > 1) {
                                             foreach (PMUCalculation row in lvPMUCalcs.SelectedItems) {
                                                 row.description = lines[i++].Trim();
@@ -276,6 +277,7 @@ namespace DFR_Configuration_Editor.View {
                                 string columnHeader = lvPMUEvents.CurrentColumn.Header as string;
                                 switch (columnHeader) {
                                     case "Description":
+                                        if (lines.Length == 0) { break; }
                                         if (lvPMUEvents.SelectedItems.Count > 1) {
                                             foreach (PMUDigitalEvent row in lvPMUEvents.SelectedItems) {
                                                 row.description = lines[i++].Trim();
