@@ -1,6 +1,7 @@
 using System;
 using System.IO;
 using DFR_Configuration_Editor.Model;
+using DFR_Configuration_Editor.ViewModel;
 using System_Configuration_File;
 using Trigger_Configuration_File;
 using Xunit;
@@ -96,6 +97,16 @@ namespace DFR_Configuration_Editor.Tests
             clock.sample_clock = 500;
             Assert.Equal(600, clock.sample_clock);
             Assert.False(clock.CanUndo());
+
+            // a channel added by raising the number of analogs is undone from the grid
+            MainWindowViewModel editor = new MainWindowViewModel();
+            editor.recorderViewModel.information.number_of_analogs = 16;
+            editor.recorderViewModel.information.number_of_analogs = 32;
+            AnalogSignal added = editor.analogSignalViewModel.AnalogSignals[20];
+            string name = added.identifier;
+            added.identifier = "Bus 2 Volts A";
+            editor.analogSignalViewModel.undo_command.Execute(null);
+            Assert.Equal(name, added.identifier);
         }
     }
 }

@@ -994,6 +994,9 @@ namespace DFR_Configuration_Editor.ViewModel
                     iv_pair = ch.iv_pair,
                     trigger = new AnalogTrigger(ch.secondary_max_value),
                 };
+                signal.ClearUndoRedo();
+                signal.UndoStack = ViewModelStack.UndoStack;
+                signal.RedoStack = ViewModelStack.RedoStack;
                 AnalogSignals.Add(signal);
             }
             foreach (AnalogSignal signal in AnalogSignals)
