@@ -468,9 +468,9 @@ namespace DFR_Configuration_Editor.ViewModel
                 // overwritten keep the source values.
                 SCF_ChannelDefinition destination = new SCF_ChannelDefinition(signal);
                 // Output routines read from the copy of the input data that sits eventsSize words
-                // past the original block. This is measured from the data pointer of the IRIG-B
-                // dispatch entry.
-                data_ptr = (ushort)(cdc.dispatch_in[irigb.collection_order_index].data_ptr + eventsSize);
+                // past the original block. This is measured from the data pointer of the
+                // calculation's own input dispatch entry.
+                data_ptr = (ushort)(cdc.dispatch_in[calc.signal.collection_order].data_ptr + eventsSize);
                 switch (calc.calc) {
                     case CDC.Calc.direct_current:
                         destination.flags = 3;
