@@ -126,7 +126,7 @@ namespace DFR_Configuration_Editor.ViewModel
                 switch (node.Name)
                 {
                     case "Top":
-                        val = Double.Parse(node.InnerText);
+                        if (!Double.TryParse(node.InnerText, out val)) break;
                         // A saved edge must lie strictly inside the primary working area, or the
                         // window could open off-screen. An out-of-range value falls back to 50
                         // from the edge, not to the default of 150. With a working area top of 0
@@ -134,17 +134,17 @@ namespace DFR_Configuration_Editor.ViewModel
                         MainWindow["Top"] = (val > workingArea.Top && val < workingArea.Bottom) ? val : (workingArea.Top + 50);
                         break;
                     case "Left":
-                        val = Double.Parse(node.InnerText);
+                        if (!Double.TryParse(node.InnerText, out val)) break;
                         MainWindow["Left"] = (val > workingArea.Left && val < workingArea.Right) ? val : (workingArea.Left + 50);
                         break;
                     case "Width":
-                        val = Double.Parse(node.InnerText);
+                        if (!Double.TryParse(node.InnerText, out val)) break;
                         // Sizes under 100 are treated as unusable and replaced with the default
                         // size. There is no upper bound.
                         MainWindow["Width"] = (val >= 100) ? val : 800;
                         break;
                     case "Height":
-                        val = Double.Parse(node.InnerText);
+                        if (!Double.TryParse(node.InnerText, out val)) break;
                         MainWindow["Height"] = (val >= 100) ? val : 600;
                         break;
                     default:
@@ -159,22 +159,22 @@ namespace DFR_Configuration_Editor.ViewModel
                 switch (node.Name)
                 {
                     case "Top":
-                        val = Double.Parse(node.InnerText);
+                        if (!Double.TryParse(node.InnerText, out val)) break;
                         // Same on-screen rule as the main window: the saved value must fall
                         // strictly inside the working area, otherwise 50 from its edge.
                         DialogWindow["Top"] = (val > workingArea.Top && val < workingArea.Bottom) ? val : (workingArea.Top + 50);
                         break;
                     case "Left":
-                        val = Double.Parse(node.InnerText);
+                        if (!Double.TryParse(node.InnerText, out val)) break;
                         DialogWindow["Left"] = (val > workingArea.Left && val < workingArea.Right) ? val : (workingArea.Left + 50);
                         break;
                     case "Width":
-                        val = Double.Parse(node.InnerText);
+                        if (!Double.TryParse(node.InnerText, out val)) break;
                         // Same 100 minimum as the main window, with the same defaults.
                         DialogWindow["Width"] = (val >= 100) ? val : 800;
                         break;
                     case "Height":
-                        val = Double.Parse(node.InnerText);
+                        if (!Double.TryParse(node.InnerText, out val)) break;
                         DialogWindow["Height"] = (val >= 100) ? val : 600;
                         break;
                     default:
@@ -211,9 +211,12 @@ namespace DFR_Configuration_Editor.ViewModel
                             {
                                 break;
                             }
-                            // A failed parse yields 0, which passes the check and sets the width
-                            // to 0. Only negative values get 100.
-                            double.TryParse(attribute.Value, out double newWidth);
+                            // A failed parse keeps the column's default width. Only negative
+                            // values get 100.
+                            if (!double.TryParse(attribute.Value, out double newWidth))
+                            {
+                                break;
+                            }
                             column.Width = (newWidth > -1) ? newWidth : 100;
                             break;
                         default:
@@ -247,9 +250,12 @@ namespace DFR_Configuration_Editor.ViewModel
                             {
                                 break;
                             }
-                            // The same rules as the analog table: an unreadable width becomes 0
-                            // and a negative width becomes 100.
-                            double.TryParse(attribute.Value, out double newWidth);
+                            // The same rules as the analog table: an unreadable width keeps the
+                            // default and a negative width becomes 100.
+                            if (!double.TryParse(attribute.Value, out double newWidth))
+                            {
+                                break;
+                            }
                             column.Width = (newWidth > -1) ? newWidth : 100;
                             break;
                         default:
@@ -279,7 +285,10 @@ namespace DFR_Configuration_Editor.ViewModel
                             {
                                 break;
                             }
-                            double.TryParse(attribute.Value, out double newWidth);
+                            if (!double.TryParse(attribute.Value, out double newWidth))
+                            {
+                                break;
+                            }
                             column.Width = (newWidth > -1) ? newWidth : 100;
                             break;
                         default:
@@ -309,7 +318,10 @@ namespace DFR_Configuration_Editor.ViewModel
                             {
                                 break;
                             }
-                            double.TryParse(attribute.Value, out double newWidth);
+                            if (!double.TryParse(attribute.Value, out double newWidth))
+                            {
+                                break;
+                            }
                             column.Width = (newWidth > -1) ? newWidth : 100;
                             break;
                         default:
@@ -339,7 +351,10 @@ namespace DFR_Configuration_Editor.ViewModel
                             {
                                 break;
                             }
-                            double.TryParse(attribute.Value, out double newWidth);
+                            if (!double.TryParse(attribute.Value, out double newWidth))
+                            {
+                                break;
+                            }
                             column.Width = (newWidth > -1) ? newWidth : 100;
                             break;
                         default:
@@ -369,7 +384,10 @@ namespace DFR_Configuration_Editor.ViewModel
                             {
                                 break;
                             }
-                            double.TryParse(attribute.Value, out double newWidth);
+                            if (!double.TryParse(attribute.Value, out double newWidth))
+                            {
+                                break;
+                            }
                             column.Width = (newWidth > -1) ? newWidth : 100;
                             break;
                         default:
@@ -411,7 +429,7 @@ namespace DFR_Configuration_Editor.ViewModel
                 writer.WriteStartElement("WindowMetrics");
                 writer.WriteStartElement("Top");
                 // Values are written with the current culture's ToString, and Load reads them back
-                // with Double.Parse, also in the current culture. The two calls stay in step only
+                // with Double.TryParse, also in the current culture. The two calls stay in step only
                 // while the culture does not change between runs.
                 writer.WriteString(this.MainWindow["Top"].ToString());
                 writer.WriteEndElement();
