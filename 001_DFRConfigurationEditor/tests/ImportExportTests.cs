@@ -168,5 +168,32 @@ namespace DFR_Configuration_Editor.Tests
             TCF_File tcf = new TCF_File(Path.Combine(dir, "SCM.TCF"));
             Assert.Equal(new[] { 7680, 7680 }, new int[] { tcf.recorder_info.scm_sample_clock_rate, new SCF_File(Path.Combine(dir, "SCM.SCF")).collection_info.output_rate });
         }
+
+        [Fact]
+        public void PmuCalculationsExportAndOneOnAChannelThatIsNotThereIsLeftOutOnOpen()
+        {
+            editor.toggle_factory_mode.Execute(null);
+            editor.cmd_new_config.Execute(null);
+            editor.toggle_factory_mode.Execute(null);
+            editor.recorderViewModel.information.ddr = Information.DDROption.PMU;
+            DigitalSignal irigb = editor.digitalSignalViewModel.DigitalSignals[31];
+            irigb.is_irigb = true;                              // on the Digital Inputs tab
+            editor.digitalSignalViewModel.AddEvent(irigb.digital_group);
+            var signals = editor.analogSignalViewModel.AnalogSignals;
+            editor.analogSignalViewModel.AddCalculation(Tuple.Create((object)PMU.Calc.frequency, (System.Collections.IList)new[] { signals[0] }));
+            editor.analogSignalViewModel.AddCalculation(Tuple.Create((object)PMU.Calc.phasor, (System.Collections.IList)new[] { signals[5] }));
+            Do(editor.cmd_save_config, "PMU.DFRconfig", "SaveAs");
+            // the phasor's channel edited to one this recorder hasn't, and the edit accepted
+            string file = Path.Combine(dir, "PMU.DFRconfig"), text = File.ReadAllText(file);
+            int calcs = text.IndexOf("pmu_analog_calcs:");
+            File.WriteAllText(file, text.Substring(0, calcs) + text.Substring(calcs).Replace("channel_number: 6", "channel_number: 40"));
+            MessageBox.Answer = MessageBoxResult.Yes;
+            Do(editor.cmd_open_config, "PMU.DFRconfig");
+            Do(editor.cmd_save_config, "PMU.DFRconfig", "SaveAs");
+            Do(editor.cmd_export_config, "PMU.SCF");
+            Do(editor.cmd_import_config, "PMU.SCF");
+            Assert.Equal(new[] { (1, PMU.Calc.phasor), (1, PMU.Calc.frequency) },
+                         editor.pmuCalculationViewModel.PMUCalculations.Select(c => (c.channel_number, c.calc)).OrderBy(c => c.calc));
+        }
     }
 }

@@ -222,7 +222,8 @@ namespace DFR_Configuration_Editor.ViewModel
             calc_list.Sort(delegate (DFRconfig_PMU_Analog_Calc x, DFRconfig_PMU_Analog_Calc y) {
                 return x.calculation_id.CompareTo(y.calculation_id);
             });
-            foreach (DFRconfig_PMU_Analog_Calc calc in calc_list)
+            // A calculation whose channel matches no analog signal is left out.
+            foreach (DFRconfig_PMU_Analog_Calc calc in calc_list.Where(x => signals.Any(s => s.channel_number == x.channel_number)))
             {
                 PMUCalculation anlgCalc = new PMUCalculation
                 {
@@ -393,11 +394,11 @@ namespace DFR_Configuration_Editor.ViewModel
             int i = 0;
             // Moves each frequency calculation's phasor on the same channel to the front, in
             // frequency order. FindIndex returns -1 when no phasor exists for that channel, and
-            // pmu_phasor[-1] then throws, so every frequency calculation needs a phasor on its
-            // channel.
+            // that frequency calculation is then left out of the reordering.
             foreach (PMUCalculation freq in pmu_freq)
             {
                 int j = pmu_phasor.FindIndex(phasor => phasor.channel_number == freq.channel_number);
+                if (j < 0) continue;
                 // After Insert the original entry has shifted to j + 1, so removing there drops
                 // the old copy. Example: [A,B,C] with j = 2 and i = 0 becomes [C,A,B,C], then
                 // [C,A,B].
@@ -406,7 +407,6 @@ namespace DFR_Configuration_Editor.ViewModel
             }
             foreach (PMUCalculation calc in pmu_phasor)
             {
-                // Looks up a null signal (from an unmatched load) and throws.
                 System_Configuration_File.SCF_ChannelDefinition chnl = scf.GetSignalByCollectionOrderIndex(calc.signal.collection_order);
                 pmu.SetOutputOption(chnl, 1);
                 System_Configuration_File.SCF_ChannelDefinition pmu_chnl = new System_Configuration_File.SCF_ChannelDefinition(chnl);
