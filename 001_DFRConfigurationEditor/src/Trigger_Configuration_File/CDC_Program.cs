@@ -191,7 +191,8 @@ namespace Trigger_Configuration_File
                             dsp_atI = program.xseg[xseg++],
                             dsp_atV = program.xseg[xseg++],
                             cosine = program.xseg[xseg++],
-                            sine = program.xseg[xseg++]
+                            sine = program.xseg[xseg++],
+                            dsp_atXpower = program.xseg[xseg]
                         };
                         break;
 
