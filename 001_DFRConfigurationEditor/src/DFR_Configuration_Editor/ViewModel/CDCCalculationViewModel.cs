@@ -218,7 +218,8 @@ namespace DFR_Configuration_Editor.ViewModel
             }
             // calc_list is sorted in place, so the caller's list order changes.
             calc_list.Sort((x, y) => x.calculation_id.CompareTo(y.calculation_id));
-            foreach (DFRconfig_CDC_Analog_Calc calc in calc_list) {
+            // A calculation whose channel matches no analog signal is left out.
+            foreach (DFRconfig_CDC_Analog_Calc calc in calc_list.Where(x => signals.Any(s => s.channel_number == x.channel_number))) {
                 CDCCalculation cdc_calc = new CDCCalculation {
                     signal = signals.FirstOrDefault(x => x.channel_number == calc.channel_number),
                     calculation_id = calc.calculation_id,
