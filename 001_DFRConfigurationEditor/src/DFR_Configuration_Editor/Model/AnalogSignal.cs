@@ -275,7 +275,7 @@ namespace DFR_Configuration_Editor.Model
             get => fGroup;
             set
             {
-                if (fGroup == value) return;
+                if (fGroup == Math.Max(0, Math.Min(value, 15))) return;
                 PushUndoRedo(this, fGroup);
 
                 // Group is held to 0..15. Group 0 counts as ungrouped for three-phase triggers.
@@ -350,7 +350,7 @@ namespace DFR_Configuration_Editor.Model
             get => fIVPair;
             set
             {
-                if (fIVPair == value) return;
+                if (fIVPair == Math.Max(0, Math.Min(value, 63))) return;
                 PushUndoRedo(this, fIVPair);
 
                 // The current/voltage pair index is held to 0..63.

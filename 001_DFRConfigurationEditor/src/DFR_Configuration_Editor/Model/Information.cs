@@ -274,7 +274,7 @@ namespace DFR_Configuration_Editor.Model
             }
             set
             {
-                if (fSoftwareDiv == value)
+                if (fSoftwareDiv == Math.Max(1, Math.Min(value, 255)))
                 {
                     return;
                 }

@@ -234,7 +234,7 @@ namespace DFR_Configuration_Editor.Model
             get { return fPreFaultBuffers; }
             set
             {
-                if (fPreFaultBuffers == value) return;
+                if (fPreFaultBuffers == Math.Max(0, Math.Min(value, 255))) return;
 
                 PushUndoRedo(this, fPreFaultBuffers);
 
@@ -287,7 +287,7 @@ namespace DFR_Configuration_Editor.Model
             get { return fPostFaultBuffers; }
             set
             {
-                if (fPostFaultBuffers == value) return;
+                if (fPostFaultBuffers == Math.Max(0, Math.Min(value, 255))) return;
 
                 PushUndoRedo(this, fPostFaultBuffers);
 
@@ -334,7 +334,7 @@ namespace DFR_Configuration_Editor.Model
             get { return fMinFaultBuffers; }
             set
             {
-                if (fMinFaultBuffers == value) return;
+                if (fMinFaultBuffers == (value <= 0 ? 0 : Math.Min(value, fMaxFaultBuffers))) return;
 
                 PushUndoRedo(this, fMinFaultBuffers);
 
@@ -384,7 +384,7 @@ namespace DFR_Configuration_Editor.Model
             get { return fMaxFaultBuffers; }
             set
             {
-                if (fMaxFaultBuffers == value) return;
+                if (fMaxFaultBuffers == (value < fMinFaultBuffers ? fMinFaultBuffers : Math.Min(value, 255))) return;
 
                 PushUndoRedo(this, fMaxFaultBuffers);
 
@@ -427,8 +427,8 @@ namespace DFR_Configuration_Editor.Model
             get { return fMinRecordRequired; }
             set
             {
-                // Exact double comparison; any different value counts as an edit.
-                if (fMinRecordRequired== value) return;
+                // Exact double comparison of the value to be stored; any difference counts as an edit.
+                if (fMinRecordRequired == Math.Max(value, 0)) return;
 
                 PushUndoRedo(this, fMinRecordRequired);
 
@@ -499,7 +499,7 @@ namespace DFR_Configuration_Editor.Model
             get { return fMemoryLimitBuffers; }
             set
             {
-                if (fMemoryLimitBuffers == value) return;
+                if (fMemoryLimitBuffers == Math.Max(0, Math.Min(value, 1024))) return;
 
                 PushUndoRedo(this, fMemoryLimitBuffers);
 
