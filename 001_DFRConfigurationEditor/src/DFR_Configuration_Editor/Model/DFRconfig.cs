@@ -1,471 +1,547 @@
 using System;
 using System.Collections.Generic;
 using System.Linq;
-using System.Xml.Serialization;
-using System.Windows;
-using DFR_Configuration_Editor.Model;
+using System_Configuration_File;
+using Trigger_Configuration_File;
 
 namespace DFR_Configuration_Editor.Model
 {
-    /////////////////////////////////////////////////////////////////////////
-    #region DFRconfig - Simple Data structures for holding member settings
-
-    class DFRconfig_Digital_Group
+    // supporting class to model the full of DFR+ Configuration file from a text file
+    class DFRconfig
     {
-        public int group_number { get; set; }
+        // file header info
+        public string identifier { get; set; }
+        public int configuration_version { get; set; }
+        public string timestamp { get; set; }
+
+        // information tab properties
+        public DFRconfig_Information information { get; set; } = null;
+
+        // sync clock support section
+        public DFRconfig_SyncClock scm { get; set; } = null;
+
+        // memory tab properties
+        public DFRconfig_Memory memory  { get; set; } = null;
+
+        // communications tab properties
+        public DFRconfig_Communications communications { get; set; } = null;
+
+        // fault processor (TCF) tab properties
+        public List<DFRconfig_Fault_Processor> fault_processors { get; set; } = null;
+
+        // analog signals tab properties
+        public List<DFRconfig_Analog_Signal> analog_signals { get; set; } = null;
+
+        // digital tab properties
+        public List<DFRconfig_Digital_Group> digital_groups { get; set; } = null;
+        public List<DFRconfig_Digital_Signal> digital_signals { get; set; } = null;
+
+        // graphs tab properties
+        public List<DFRconfig_Graph> graphs { get; set; } = null;
+
+        // CDC DDR programming
+        public DFRconfig_CDC_Processor cdc_processor { get; set; } = null;
+        public List<DFRconfig_CDC_Analog_Calc> cdc_analog_calcs { get; set; } = null;
+        public List<DFRconfig_CDC_Digital_Event> cdc_digital_events { get; set; } = null;
+
+        // PMU 
+        public DFRconfig_PMU_Processor pmu_processor { get; set; } = null;
+        public List<DFRconfig_PMU_Analog_Calc> pmu_analog_calcs { get; set; } = null;
+        public List<DFRconfig_PMU_Digital_Event> pmu_digital_events { get; set; } = null;
+
+        // file checksum 
+        public string file_check { get; set; } = null;
+
+        #region Constructors
         /// <summary>
-        /// Collection order is copied as-is from the model or the SCF channel.
+        /// The default constructor only stamps the file header; every section stays null until the
+        /// converting constructor fills it, so a bare instance has no fault, signal, graph, CDC or
+        /// PMU data.
         /// </summary>
-        public int collection_order { get; set; } // order it gets collected
-        public int channel_id { get; set; }
-        public string identifier { get; set; } // name in the SCF file - ex: XFM1
-        public string graph_label { get; set; } // ex: XFM1
-        public double abnormal_delay { get; set; } // group delay - if any independent delay 
-        public double op_limit { get; set; } // group operational limit - if any independent op limit
-
-        public DFRconfig_Digital_Group() { }
-
-        // constructor that initializes itself with the params from the DigitalGroup class
-        public DFRconfig_Digital_Group(DigitalGroup group)
+        public DFRconfig()
         {
-            group_number = group.group_number;
-            collection_order = group.collection_order;
-            channel_id = group.channel_id;
-            identifier = group.identifier;
-            graph_label = group.graph_label;
-            // One decimal place with Math.Round's default midpoint-to-even rule. For example, 2.46
-            // becomes 2.5 and 0.25 becomes 0.2.
-            abnormal_delay = Math.Round(group.abnormal_delay, 1);
-            op_limit = Math.Round(group.op_limit, 1);
+            // set default file parameters
+            identifier = "Belvatia Tech DFR+ Configuration File";
+            configuration_version = 1;
         }
 
-        // This is used when creating the new files from scratch
-        public DFRconfig_Digital_Group(
-            System_Configuration_File.SCF_ChannelDefinition channel, 
-            Trigger_Configuration_File.Fault_Program fault)
+        /// <summary>
+        /// Builds the whole model from the three device files. The order matters: information must
+        /// exist before the fault, IRIG-B and relay-group steps read number_of_analogs and
+        /// irigb_channel, and analog_signals and digital_groups must be filled before the CDC and
+        /// PMU passes look entries up in them.
+        /// </summary>
+        public DFRconfig(
+            SCF_File scf,
+            TCF_File tcf,
+            CCF_File ccf,
+            string time_stamp) : this()
         {
-            // first verify the dispatch list type is set to 297 - if it is not
-            // the SetTriggerType method will also set some defaults for us
-            if (fault.GetTriggerType(channel.dispatch_list_index) != 297)
-                fault.SetTriggerType(channel.dispatch_list_index, (int)Dispatch.Groups.Digitals_Group, channel.channel_id);
+            timestamp = time_stamp;
 
-            // calculate the group number based on the fault index
-            group_number = 2 * fault.index + (channel.channel_id & 3);
-            // group_number above is two groups per fault program plus the low two bits of
-            // channel_id. For example, fault index 3 and channel_id 6 give 2*3 + (6 & 3 = 2) = 8.
-            // Higher bits of channel_id never affect it.
-            collection_order = channel.collection_order_index;
-            channel_id = channel.channel_id;
-            identifier = channel.identifier;
-            graph_label = channel.graph_label;
-            // Timer and limiter are rounded to one decimal here, the same as when the values come
-            // from DigitalGroup.
-            abnormal_delay = Math.Round(fault.GetDigital_WhileAbnormalTimer(channel.dispatch_list_index), 1);
-            op_limit = Math.Round(fault.GetOperationLimiter(channel.dispatch_list_index), 1);
-        }
-    }
+            information = new DFRconfig_Information(scf, tcf);
+            if (information.has_SCM) scm = new DFRconfig_SyncClock(tcf);
+            memory = new DFRconfig_Memory(scf, tcf);
+            communications = new DFRconfig_Communications(tcf);
 
-    /// <summary>
-    /// Flat record of one digital input, saved alongside the group identified by digital_group.
-    /// </summary>
-    class DFRconfig_Digital_Signal
-    {
-        public int channel_number { get; set; } // 8-bit IRIG 200 Channel number
-        public int digital_group { get; set; } // group number that presides over this channel
-        public string identifier { get; set; } // trigger value name used in the event time line view
-        public string graph_label { get; set; } // graph channel name that appears below graphs
-        public string normal_state { get; set; } // normal binary state "OPEN" or "CLOSED"
-        public string event_type { get; set; } // single point event type "Any Change" or "To Abnormal" or "While Abnormal" or "Not Used"
+            fault_processors = new List<DFRconfig_Fault_Processor>();
+            analog_signals = new List<DFRconfig_Analog_Signal>();
+            digital_groups = new List<DFRconfig_Digital_Group>();
+            digital_signals = new List<DFRconfig_Digital_Signal>();
 
-        public DFRconfig_Digital_Signal() { }
-
-        // constructor that initializes itself with the params from the DigitalSignal class
-        public DFRconfig_Digital_Signal(DigitalSignal signal)
-        {
-            // Only the group number is kept, not the group object. signal.digital_group must be
-            // non-null here.
-            digital_group = signal.digital_group.group_number;
-            channel_number = signal.channel_number;
-            identifier = signal.identifier;
-            graph_label = signal.graph_label;
-            normal_state = signal.normal_state;
-            event_type = signal.event_type;
-        }
-
-        // This is used when creating the new files from scratch
-        public DFRconfig_Digital_Signal(
-            System_Configuration_File.SCF_ChannelDefinition channel, 
-            System_Configuration_File.SCF_DigitalInputDefinition digital_input, 
-            Trigger_Configuration_File.Fault_Program fault)
-        {
-            // calculate the group number based on the fault index and source
-            digital_group = 2 * fault.index + (channel.channel_id & 3);
-            // digital_group above uses the same formula as DFRconfig_Digital_Group, so a signal
-            // links to the group built from the same fault program and channel.
-            channel_number = digital_input.channel_number;
-            identifier = digital_input.identifier;
-            graph_label = digital_input.graph_label;
-            // The raw normal_state number is cast to the enum and looked up in NormalStates. A
-            // value with no entry in that dictionary throws KeyNotFoundException.
-            normal_state = Digital.NormalStates[(Digital.NormalState)digital_input.normal_state];
-            Digital.EventType event_type = Digital.EventType.None;
-            // Any trigger type not listed below leaves event_type as None, which still maps to a
-            // string at the end.
-            switch (fault.GetTriggerType(channel.dispatch_list_index))
+            // add all TCF fault settings - and analogs and digitals that belong to a program
+            for (int n = 0; n < tcf.boards; ++n)
             {
-                // Precedence is AnyChange, then ToAbnormal, then WhileAbnormal, so only the first
-                // flag found "ON" is kept when several are set.
-                case (int)Dispatch.Signals.DMED_Stat_Change: // Breaker monitor
-                case (int)Dispatch.Groups.Digitals_Group:    // Digital Group
-                    event_type =
-                          fault.GetDigital_AnyChange(channel.dispatch_list_index, digital_input.input_mask) == "ON" ? Digital.EventType.AnyChange
-                        : fault.GetDigital_ToAbnormal(channel.dispatch_list_index, digital_input.input_mask) == "ON" ? Digital.EventType.ToAbnormal
-                        : fault.GetDigital_WhileAbnormal(channel.dispatch_list_index, digital_input.input_mask) == "ON" ? Digital.EventType.WhileAbnormal
-                        : Digital.EventType.None;
-                    break;
-                // SOE inputs are never checked for WhileAbnormal, so they can only be AnyChange,
-                // ToAbnormal or None.
-                case (int)Dispatch.Signals.SOE: // SOE
-                    event_type =
-                          fault.GetDigital_AnyChange(channel.dispatch_list_index, digital_input.input_mask) == "ON" ? Digital.EventType.AnyChange
-                        : fault.GetDigital_ToAbnormal(channel.dispatch_list_index, digital_input.input_mask) == "ON" ? Digital.EventType.ToAbnormal
-                        : Digital.EventType.None;
-                    break;
-            }
-            // The enum is stored as its display string from EventTypes, in the same form the
-            // editor model uses.
-            this.event_type = Digital.EventTypes[event_type];
-        }
-    }
+                // get fault program
+                TCF_Program p = tcf.programs[n];
 
-    // CDC processor
-    class DFRconfig_CDC_Processor
-    {
-        public int board_number { get; set; }
-        public int baud_rate { get; set; }
-        public int irigb_offset { get; set; }
-        public int irigb_mask { get; set; }
-        public short time_spacing { get; set; }
-        public double direct_current_tc { get; set; }
-        public double power_tc { get; set; }
-        public UInt16 power_scale { get; set; }
-        public double frequency_tc { get; set; }
-        public UInt16 frequency_scale { get; set; }
-        public UInt16 frequency_shift { get; set; }
-        public double frequency_hold_off { get; set; }
-        public short adc_offset { get; set; }
-
-        public DFRconfig_CDC_Processor() { }
-
-        // Initializes the object from the CDC processor object
-        public DFRconfig_CDC_Processor(CDCProcessor dpm)
-        {
-            board_number = dpm.board_number;
-            baud_rate = dpm.baud_rate;
-            irigb_offset = dpm.irigb_offset;
-            irigb_mask = dpm.irigb_mask;
-            time_spacing = dpm.time_spacing;
-            // Time constants and hold-off keep three decimals, while power_tc keeps one. For
-            // example, 0.12345 becomes 0.123.
-            direct_current_tc = Math.Round(dpm.direct_current_tc, 3);
-            power_tc = Math.Round(dpm.power_tc, 1);
-            power_scale = dpm.power_scale;
-            frequency_tc = Math.Round(dpm.frequency_tc, 3);
-            frequency_scale = dpm.frequency_scale;
-            frequency_shift = dpm.frequency_shift;
-            frequency_hold_off = Math.Round(dpm.frequency_hold_off, 3);
-            adc_offset = dpm.adc_offset;
-        }
-
-        // used when building the config from scratch
-        public DFRconfig_CDC_Processor(Trigger_Configuration_File.CDC_Program cdc)
-        {
-            // The program index is zero-based and board numbers start at 1, so index 0 gives board
-            // 1.
-            board_number = cdc.index + 1;
-            baud_rate = cdc.baud_rate;
-            irigb_offset = cdc.irigb_offset;
-            irigb_mask = cdc.irigb_mask;
-            time_spacing = cdc.time_spacing;
-            direct_current_tc = Math.Round(cdc.direct_current_tc, 3);
-            power_tc = Math.Round(cdc.power_tc, 1);
-            power_scale = cdc.power_scale;
-            frequency_tc = Math.Round(cdc.frequency_tc, 3);
-            frequency_scale = cdc.frequency_scale;
-            frequency_shift = cdc.frequency_shift;
-            frequency_hold_off = Math.Round(cdc.frequency_hold_off, 3);
-            adc_offset = cdc.adc_offset;
-        }
-    }
-
-    // CDC calulation channel
-    class DFRconfig_CDC_Analog_Calc
-    {
-        public int calculation_id { get; set; } // ID for this calculation
-        public int channel_number { get; set; } // Analog Channel Number
-        public string description { get; set; } // Descrption for event list use when event happens
-        public string calculation { get; set; } // calculation equation
-
-        public DFRconfig_CDC_Analog_Calc() { }
-
-        // Initializes the object from the CDC calc object
-        public DFRconfig_CDC_Analog_Calc(CDCCalculation cdc_calc)
-        {
-            calculation_id = cdc_calc.calculation_id;
-            channel_number = cdc_calc.channel_number;
-            description = cdc_calc.description;
-            calculation = cdc_calc.calculation;
-        }
-
-        // used when building the config from scratch
-        public DFRconfig_CDC_Analog_Calc(
-            System_Configuration_File.SCF_ChannelDefinition cdc_calc, 
-            int analog_channel, 
-            CDC.Calc calc)
-        {
-            calculation_id = cdc_calc.channel_id;
-            channel_number = analog_channel;
-            // Drops the first two characters of the identifier. An identifier shorter than two
-            // characters throws ArgumentOutOfRangeException.
-            description = cdc_calc.identifier.Substring(2);
-            calculation = CDC.Calculations[calc];
-        }
-    }
-
-    // CDC digital event
-    class DFRconfig_CDC_Digital_Event
-    {
-        public int event_id { get; set; } // ID for this configuration
-        public int digital_group { get; set; } // DMED Group to trigger monitor - 0 if N/A
-        public string description { get; set; } //  Descrption for event list use when event happens
-
-        public DFRconfig_CDC_Digital_Event() { }
-
-        // Initializes the object from the CDC digital event object
-        public DFRconfig_CDC_Digital_Event(CDCDigitalEvent dig_event)
-        {
-            event_id = dig_event.event_id;
-            digital_group = dig_event.group_number;
-            description = dig_event.description;
-        }
-
-        // used when building the config from scratch
-        public DFRconfig_CDC_Digital_Event(System_Configuration_File.SCF_ChannelDefinition calc, int group_number)
-        {
-            event_id = calc.channel_id;
-            digital_group = group_number;
-            // Drops the first two characters, as in the CDC calc. Identifiers under two characters
-            // throw.
-            description = calc.identifier.Substring(2);
-        }
-    }
-
-    // PMU processor
-    class DFRconfig_PMU_Processor
-    {
-        public int board_number { get; set; }
-        public int baud_rate { get; set; }
-        public UInt16 phasor_rate { get; set; }
-        public int fast_phasor_rate { get; set; }
-        public int slow_phasor_rate { get; set; }
-        public double direct_current_tc { get; set; }
-        public double power_tc { get; set; }
-        public UInt16 power_scale { get; set; }
-        public double frequency_tc { get; set; }
-        public UInt16 frequency_scale { get; set; }
-        public UInt16 frequency_shift { get; set; }
-        public double frequency_hold_off { get; set; }
-        public short adc_offset { get; set; }
-
-        public DFRconfig_PMU_Processor() { }
-
-        public DFRconfig_PMU_Processor(PMUProcessor dpm)
-        {
-            board_number = dpm.board_number;
-            baud_rate = dpm.baud_rate;
-            phasor_rate =  dpm.phasor_rate;
-            fast_phasor_rate = dpm.fast_phasor_rate;
-            slow_phasor_rate = dpm.slow_phasor_rate;
-            direct_current_tc = Math.Round(dpm.direct_current_tc, 3);
-            power_tc = Math.Round(dpm.power_tc, 1);
-            power_scale = dpm.power_scale;
-            frequency_tc = Math.Round(dpm.frequency_tc, 3);
-            frequency_scale = dpm.frequency_scale;
-            frequency_shift = dpm.frequency_shift;
-            frequency_hold_off = Math.Round(dpm.frequency_hold_off, 3);
-            adc_offset = dpm.adc_offset;
-        }
-
-        // used when building the config from scratch
-        public DFRconfig_PMU_Processor(Trigger_Configuration_File.PMU_Program pmu)
-        {
-            // The same offset applies here: PMU program index 0 becomes board 1.
-            board_number = pmu.index + 1;
-            baud_rate = pmu.baud_rate;
-            phasor_rate =  pmu.phasor_rate;
-            fast_phasor_rate = pmu.fast_phasor_rate;
-            slow_phasor_rate = pmu.slow_phasor_rate;
-            direct_current_tc = Math.Round(pmu.direct_current_tc, 3);
-            power_tc = Math.Round(pmu.power_tc, 1);
-            power_scale = pmu.power_scale;
-            frequency_tc = Math.Round(pmu.frequency_tc, 3);
-            frequency_scale = pmu.frequency_scale;
-            frequency_shift = pmu.frequency_shift;
-            frequency_hold_off = Math.Round(pmu.frequency_hold_off, 3);
-            adc_offset = pmu.adc_offset;
-        }
-    }
-
-    /// <summary>
-    /// PMU counterpart of DFRconfig_CDC_Analog_Calc. It differs only in how the description is cut
-    /// from the identifier.
-    /// </summary>
-    class DFRconfig_PMU_Analog_Calc
-    {
-        public int calculation_id { get; set; } // ID for this calculation
-        public int channel_number { get; set; } // Analog Channel Number
-        public string description { get; set; } //  Descrption for event list use when event happens
-        public string calculation { get; set; } // calculation equation
-
-        public DFRconfig_PMU_Analog_Calc() { }
-
-        // Initializes the object from the PMU calc object
-        public DFRconfig_PMU_Analog_Calc(PMUCalculation pmu_calc)
-        {
-            calculation_id = pmu_calc.calculation_id;
-            channel_number = pmu_calc.channel_number;
-            description = pmu_calc.description;
-            calculation = pmu_calc.calculation;
-        }
-
-        // used when building the config from scratch
-        public DFRconfig_PMU_Analog_Calc(
-            System_Configuration_File.SCF_ChannelDefinition pmu_calc, 
-            int analog_channel,
-            PMU.Calc calc)
-        {
-            calculation_id = pmu_calc.channel_id;
-            channel_number = analog_channel;
-            // PMU identifiers lose their last two characters instead. For example, "ABCD" gives
-            // "AB". Lengths under two throw.
-            description = pmu_calc.identifier.Substring(0, pmu_calc.identifier.Length - 2);
-            calculation = PMU.Calculations[calc];
-        }
-    }
-
-    /// <summary>
-    /// PMU counterpart of the CDC digital event. digital_group is 0 when the member takes no part.
-    /// </summary>
-    class DFRconfig_PMU_Digital_Event
-    {
-        public int event_id { get; set; } // ID for this calculation
-        public int digital_group { get; set; } // Digital group ID for this entry - 0 if member not participating
-        public string description { get; set; } // Descrption for event list use when event happens
-
-        public DFRconfig_PMU_Digital_Event() { }
-
-        // Initializes the object from the PMU digital event object
-        public DFRconfig_PMU_Digital_Event(PMUDigitalEvent dig_event)
-        {
-            event_id = dig_event.event_id;
-            digital_group = dig_event.group_number;
-            description = dig_event.description;
-        }
-
-        // used when building the config from scratch
-        public DFRconfig_PMU_Digital_Event(System_Configuration_File.SCF_ChannelDefinition digital_event, int group_number)
-        {
-            event_id = digital_event.channel_id;
-            digital_group = group_number;
-            // Trims the last two characters, as in the PMU calc. Identifiers under two characters
-            // throw.
-            description = digital_event.identifier.Substring(0, digital_event.identifier.Length - 2);
-        }
-    }
-
-    /// <summary>
-    /// One graph layout holding its traces in display order. traces stays null after the
-    /// parameterless constructor.
-    /// </summary>
-    class DFRconfig_Graph
-    {
-        public class DFRconfig_Trace
-        {
-            public int channel_id { get; set; }
-            public int color { get; set; }
-            public float height { get; set; }
-            public float scale { get; set; }
-            private bool fDisplayMode;
-            public bool display_mode
-            {
-                // The getter reads only scale: the flag is the low bit of the first byte
-                // BitConverter returns for the float. On little-endian hardware that is the lowest
-                // mantissa bit, so 1.0f (bytes 00 00 80 3F) reads false.
-                get { return (BitConverter.GetBytes(this.scale)[0] & 0x01) > 0; }
-                set { fDisplayMode = value; }
-            }
-        }
-
-        public string name { get; set; }
-        public int magnification { get; set; }
-        private int fTraceCount;
-        public int trace_count
-        {
-            // Always counts the traces list, so the value follows the list rather than any stored
-            // number. LINQ throws if traces is null, as it is after the parameterless constructor
-            // until traces is set.
-            get { return (from x in traces select x).Count(); }
-            set { fTraceCount = value; }
-        }
-        public List<DFRconfig_Trace> traces { get; set; }
-
-        public DFRconfig_Graph() {}
-
-        public DFRconfig_Graph(Graph graph)
-        {
-            name = graph.name;
-            magnification = graph.magnification;
-            traces = new List<DFRconfig_Trace>();
-            // The loop is bounded by graph.trace_count rather than graph.traces, so traces must
-            // hold at least that many entries. display_mode is not copied because it is read back
-            // from scale.
-            for (int n = 0; n < graph.trace_count; n++)
-            {
-                DFRconfig_Trace sd = new DFRconfig_Trace
+                // Only the first tcf.boards programs are scanned for fault settings, whereas the
+                // CDC and PMU passes below walk every program in tcf.programs.
+                if (p.is_fault)
                 {
-                    channel_id = graph.traces[n].channel_id,
-                    color = graph.traces[n].color,
-                    height = graph.traces[n].height,
-                    scale = graph.traces[n].scale
-                };
-                traces.Add(sd);
-            }
-        }
+                    // create a Fault_Program (TCF) object from the TCF_Program object
+                    Fault_Program fp = new Fault_Program(p, tcf.scan_rate);
 
-        // used when building the config from scratch
-        public DFRconfig_Graph(System_Configuration_File.SCF_File scf, int index)
-        {
-            name = scf.graph_names[index].name;
-            // graph_names and graphs are read with the same index, so both lists must hold an
-            // entry at that position.
-            magnification = scf.graphs[index].magnification;
-            traces = new List<DFRconfig_Trace>();
-            // The loop runs to the SCF trace_count, so the SCF traces list needs at least that
-            // many entries.
-            for (int n = 0; n < scf.graphs[index].trace_count; n++)
+                    // create fault processor (TCF) object
+                    DFRconfig_Fault_Processor ftp = new DFRconfig_Fault_Processor(fp, information.number_of_analogs);
+
+                    // add fault processor(s)
+                    fault_processors.Add(ftp);
+
+                    // for this program, filter the signals in the SCF
+                    List<SCF_ChannelDefinition> program_scf_subset = scf.GetSignalListForProgram(p.index, true);
+
+                    // Every fault program contributes its own signals, so a channel shared by two
+                    // fault programs is added once per program.
+                    foreach (SCF_ChannelDefinition s in program_scf_subset)
+                    {
+                        // add analog signals and fault processor analog triggers
+                        if (s.is_analog)
+                        {
+                            // add analog signal
+                            DFRconfig_Analog_Signal analog_s = new DFRconfig_Analog_Signal(s);
+
+                            // add trigger to the analog signal object
+                            analog_s.trigger = new DFRconfig_Analog_Trigger(s, fp, scf);
+                            analog_signals.Add(analog_s);
+
+                            // adjust pre-calibrated dead band values
+                            if (analog_s.channel_number == ftp.frequency_trigger.channel_number)
+                            {
+                                // The stored upper dead band is divided by 5.0 /
+                                // secondary_max_value and rounded to one decimal. For example,
+                                // with secondary_max_value 120 the divisor is about 0.0417, so a
+                                // stored value of 2.5 becomes 60.0. A secondary_max_value of zero
+                                // makes the divisor infinite and the result zero.
+                                ftp.frequency_trigger.dead_band_upper_limit =
+                                    Math.Round(ftp.frequency_trigger.dead_band_upper_limit / (5.0 / analog_s.secondary_max_value), 1);
+                            }
+                        }
+
+                        // add digital groups and fault processor digital triggers
+                        if (s.is_digital)
+                        {
+                            // add digital group (new)
+                            DFRconfig_Digital_Group digital_g = new DFRconfig_Digital_Group(s, fp);
+                            // A group read without a name gets a numbered default, such as
+                            // "Digital Group 3", so every group has a non-empty identifier.
+                            if (String.IsNullOrEmpty(digital_g.identifier))
+                            {
+                                digital_g.identifier = String.Format("Digital Group {0}", digital_g.group_number);
+                            }
+                            digital_groups.Add(digital_g);
+
+                            // add digital signals
+                            for (ushort m = 0x8000; m > 0; m >>= 1)
+                            {
+                                // The mask walks from bit 15 (0x8000) down to bit 0, so each
+                                // digital channel always yields exactly 16 signals, added in
+                                // most-significant-bit-first order. The loop ends when the shift
+                                // turns 0x0001 into zero.
+                                SCF_DigitalInputDefinition dispos = scf.GetDiscreteDigitalInput(s.channel_id, m);
+                                DFRconfig_Digital_Signal digital_s = new DFRconfig_Digital_Signal(s, dispos, fp);
+                                digital_signals.Add(digital_s);
+                            }
+                        }
+
+                    }
+                }
+            }
+
+            graphs = new List<DFRconfig_Graph>();
+            // Exactly 11 graphs are always created, indexed 0 to 10, whatever the SCF holds.
+            for (int n = 0; n < 11; ++n)
             {
-                DFRconfig_Trace sd = new DFRconfig_Trace
+                graphs.Add( new DFRconfig_Graph(scf, n) );
+            }
+
+            // Only the first continuous program is used; every path through its body leaves the
+            // loop with break.
+            cdc_processor = null;
+            foreach (TCF_Program p in tcf.programs)
+            {
+                if (p.is_continuous)
                 {
-                    channel_id = scf.graphs[index].traces[n].channel_id,
-                    color = scf.graphs[index].traces[n].color,
-                    height = scf.graphs[index].traces[n].height,
-                    scale = scf.graphs[index].traces[n].scale
-                };
-                traces.Add(sd);
+                    // Without a valid CCF, a processor is still built from the program, using a
+                    // fixed CCF output rate of 60. The calculation lists stay null in that case.
+                    if (ccf.is_valid == false)
+                    {
+                        // CDC program without a CCF file, probably can't happen, but handle it
+                        CDC_Program cdc_default = new CDC_Program(p, scf.collection_info.output_rate, (ushort)60);
+                        cdc_processor = new DFRconfig_CDC_Processor(cdc_default);
+                        break;
+                    }
+                    
+                    // valid CDC program + CCF file
+                    CDC_Program cdc = new CDC_Program(p, scf.collection_info.output_rate, ccf.collection_info.output_rate);
+                    cdc_processor = new DFRconfig_CDC_Processor(cdc);
+
+                    // For a program that cannot be represented, cdc_processor is kept, but
+                    // cdc_analog_calcs and cdc_digital_events stay null, so consumers must allow
+                    // null lists.
+                    if (cdc.valid == false)
+                    {
+                        // CDC program unsupported for DDR
+                        break;
+                    }
+
+                    // create output channel list
+                    cdc_analog_calcs = new List<DFRconfig_CDC_Analog_Calc>();
+                    cdc_digital_events = new List<DFRconfig_CDC_Digital_Event>();
+
+                    // create analog list from CCF+SCF (A-channels without special functions)
+                    // create digital list from DCF+SCF ("D-channels" with special functions - trigger, filter)
+                    foreach (CDC_Program.CDC_Calc c in cdc.calculations)
+                    {
+                        // Each calculation is looked up in the SCF and the CCF by the same
+                        // collection order index; cases that rebuild or replace cdc_channel rely
+                        // on these two lookups lining up.
+                        SCF_ChannelDefinition scf_channel = scf.GetSignalByCollectionOrderIndex(c.collection_order_index);
+                        SCF_ChannelDefinition cdc_channel = ccf.GetSignalByCollectionOrderIndex(c.collection_order_index);
+
+                        switch (c.action)
+                        {
+                            // The digital group is derived from the 1-based IRIG-B channel in
+                            // groups of 16, so channels 1–16 give group 1 and channel 17 gives
+                            // group 2.
+                            case 0xFBC5:
+                                // IRIG-B 
+                                DFRconfig_CDC_Digital_Event d1 = new DFRconfig_CDC_Digital_Event
+                                {
+                                    event_id = scf_channel.channel_id,
+                                    digital_group = 1 + ((information.irigb_channel - 1) / 16),
+                                    description = "IRIG-B Time Code"
+                                };
+                                cdc_digital_events.Add(d1);
+                                break;
+
+                            case 0xFA2C:
+                                // Diff/Switch filtered relay bit
+                                bool b = new ushort[] { 19, 51, 83, 115 }.Contains(scf_channel.channel_id);
+                                if (!b)
+                                {
+                                    DFRconfig_Digital_Group relay_group = digital_groups.Find(
+                                        delegate (DFRconfig_Digital_Group s) { return s.channel_id == scf_channel.channel_id; }
+                                    );
+                                    int irigb_group = 1 + ((information.irigb_channel - 1) / 16);
+                                    // A relay bit in the same group as IRIG-B is skipped, so that
+                                    // group is never listed twice alongside the IRIG-B event.
+                                    if (relay_group != null && relay_group.group_number != irigb_group)
+                                    {
+                                        cdc_digital_events.Add(new DFRconfig_CDC_Digital_Event(cdc_channel, relay_group.group_number));
+                                    }
+                                }
+                                break;
+
+                            // Each action code maps to one or two calculations. Two-output codes
+                            // add the first calculation on the matched CCF channel, then fetch a
+                            // second CCF channel whose id combines a fixed high byte with the
+                            // collection order index in the low bits, and add the second
+                            // calculation on it.
+                            case 0xFA41:
+                                // instananeous DC
+                                cdc_analog_calcs.Add(new DFRconfig_CDC_Analog_Calc(cdc_channel, scf_channel.channel_number, CDC.Calc.direct_current));
+                                break;
+                            
+                            case 0xFA54:
+                                // single phasor 
+                                cdc_analog_calcs.Add(new DFRconfig_CDC_Analog_Calc(cdc_channel, scf_channel.channel_number, CDC.Calc.phasor));
+                                break;
+
+                            case 0xFA51:
+                                // sequencer 
+                                cdc_analog_calcs.Add(new DFRconfig_CDC_Analog_Calc(cdc_channel, scf_channel.channel_number, CDC.Calc.positive_sequence));
+                                break;
+                            
+                            case 0xFA4A:
+                                // instantaneous RMS 
+                                cdc_analog_calcs.Add(new DFRconfig_CDC_Analog_Calc(cdc_channel, scf_channel.channel_number, CDC.Calc.magnitude));
+                                break;
+
+                            case 0xFA47:
+                                // three phase RMS average 
+                                cdc_analog_calcs.Add(new DFRconfig_CDC_Analog_Calc(cdc_channel, scf_channel.channel_number, CDC.Calc.magnitude3));
+                                break;
+                            
+                            case 0xFA73:
+                                // single phase frequency 
+                                cdc_analog_calcs.Add(new DFRconfig_CDC_Analog_Calc(cdc_channel, scf_channel.channel_number, CDC.Calc.frequency));
+                                break;
+
+                            case 0xFA66:
+                                // enhanced three phase frequency 
+                                cdc_analog_calcs.Add(new DFRconfig_CDC_Analog_Calc(cdc_channel, scf_channel.channel_number, CDC.Calc.frequency3));
+                                break;
+                            
+                            case 0xFACC:
+                                // instantaneous complex power 
+                                cdc_analog_calcs.Add(new DFRconfig_CDC_Analog_Calc(cdc_channel, scf_channel.channel_number, CDC.Calc.power));
+                                break;
+
+                            case 0xFAAF:
+                                // enhanced three phase complex power 
+                                if (cdc_channel == null)
+                                {
+                                    // When no CCF channel sits at the SCF index, the three-phase
+                                    // power signal is found through the I/V pair instead, and
+                                    // scf_channel is re-read at that signal's index so that the
+                                    // channel number matches the CCF signal.
+                                    cdc_channel = ccf.GetAssociated3PowerSignal(scf_channel.iv_pair);
+                                    scf_channel = scf.GetSignalByCollectionOrderIndex(cdc_channel.dmaOrder());
+                                }
+                                cdc_analog_calcs.Add(new DFRconfig_CDC_Analog_Calc(cdc_channel, scf_channel.channel_number, CDC.Calc.power3));
+                                break;
+                            
+                            case 0xFAAC:
+                                // enhanced three phase complex power 
+                                if (cdc_channel == null)
+                                {
+                                    cdc_channel = ccf.GetAssociated3PowerSignal(scf_channel.iv_pair);
+                                    scf_channel = scf.GetSignalByCollectionOrderIndex(cdc_channel.dmaOrder());
+                                }
+                                cdc_analog_calcs.Add(new DFRconfig_CDC_Analog_Calc(cdc_channel, scf_channel.channel_number, CDC.Calc.power3));
+                                break;
+                            
+                            case 0xFA6C:
+                                // instantaneous complex power with phasor 
+                                cdc_analog_calcs.Add(new DFRconfig_CDC_Analog_Calc(cdc_channel, scf_channel.channel_number, CDC.Calc.phasor));
+                                // The second output is addressed by channel id rather than by
+                                // collection order. Here 0x0200 is ORed with the index, so an
+                                // index of 5 gives id 0x0205.
+                                cdc_channel = ccf.GetSignalByChannelID((ushort)(0x0200 | scf_channel.collection_order_index));
+                                cdc_analog_calcs.Add(new DFRconfig_CDC_Analog_Calc(cdc_channel, scf_channel.channel_number, CDC.Calc.frequency));
+                                break;
+
+                            case 0xFA5E:
+                                // instantaneous complex power with filtered RMS 
+                                cdc_analog_calcs.Add(new DFRconfig_CDC_Analog_Calc(cdc_channel, scf_channel.channel_number, CDC.Calc.magnitude));
+                                cdc_channel = ccf.GetSignalByChannelID((ushort)(0x0200 | scf_channel.collection_order_index));
+                                cdc_analog_calcs.Add(new DFRconfig_CDC_Analog_Calc(cdc_channel, scf_channel.channel_number, CDC.Calc.frequency));
+                                break;
+
+                            case 0xFA6A:
+                                // instantaneous complex power with sequence and frequency 
+                                cdc_analog_calcs.Add(new DFRconfig_CDC_Analog_Calc(cdc_channel, scf_channel.channel_number, CDC.Calc.positive_sequence));
+                                // The base is 0xA00 here, while other cases use 0x0200, 0x0300 and
+                                // 0x0B00; each action reads its second output from its own id
+                                // range.
+                                cdc_channel = ccf.GetSignalByChannelID((ushort)(0xA00 | scf_channel.collection_order_index));
+                                cdc_analog_calcs.Add(new DFRconfig_CDC_Analog_Calc(cdc_channel, scf_channel.channel_number, CDC.Calc.frequency3));
+                                break;
+
+                            case 0xFA5C:
+                                // instantaneous complex power with filtered rms and frequency 
+                                cdc_analog_calcs.Add(new DFRconfig_CDC_Analog_Calc(cdc_channel, scf_channel.channel_number, CDC.Calc.magnitude3));
+                                cdc_channel = ccf.GetSignalByChannelID((ushort)(0xA00 | scf_channel.collection_order_index));
+                                cdc_analog_calcs.Add(new DFRconfig_CDC_Analog_Calc(cdc_channel, scf_channel.channel_number, CDC.Calc.frequency3));
+                                break;
+                            
+                            case 0xFAC5:
+                                // three phase phasor with enhanced three phase complex power
+                                cdc_analog_calcs.Add(new DFRconfig_CDC_Analog_Calc(cdc_channel, scf_channel.channel_number, CDC.Calc.phasor));
+                                cdc_channel = ccf.GetSignalByChannelID((ushort)(0x300 | scf_channel.collection_order_index));
+                                cdc_analog_calcs.Add(new DFRconfig_CDC_Analog_Calc(cdc_channel, scf_channel.channel_number, CDC.Calc.power));
+                                break;
+
+                            case 0xFAB8:
+                                // three phase filtered RMS with enhanced three phase complex power
+                                cdc_analog_calcs.Add(new DFRconfig_CDC_Analog_Calc(cdc_channel, scf_channel.channel_number, CDC.Calc.magnitude));
+                                cdc_channel = ccf.GetSignalByChannelID((ushort)(0x0300 | scf_channel.collection_order_index));
+                                cdc_analog_calcs.Add(new DFRconfig_CDC_Analog_Calc(cdc_channel, scf_channel.channel_number, CDC.Calc.power));
+                                break;
+
+                            case 0xFAB6:
+                                // average RMS with enhanced three phase complex power
+                                cdc_analog_calcs.Add(new DFRconfig_CDC_Analog_Calc(cdc_channel, scf_channel.channel_number, CDC.Calc.magnitude3));
+                                cdc_channel = ccf.GetSignalByChannelID((ushort)(0x0B00 | scf_channel.collection_order_index));
+                                cdc_analog_calcs.Add(new DFRconfig_CDC_Analog_Calc(cdc_channel, scf_channel.channel_number, CDC.Calc.power3));
+                                break;
+
+                            case 0xFAB3:
+                                // average rms with enhanced three phase complex power 
+                                if (cdc_channel == null)
+                                {
+                                    cdc_channel = ccf.GetAssociated3PowerSignal(scf_channel.iv_pair);
+                                    scf_channel = scf.GetSignalByCollectionOrderIndex(cdc_channel.dmaOrder());
+                                }
+                                cdc_analog_calcs.Add(new DFRconfig_CDC_Analog_Calc(cdc_channel, scf_channel.channel_number, CDC.Calc.magnitude3));
+                                // The id uses the index of scf_channel after any reassignment
+                                // above, so when the I/V-pair fallback ran it is the index of the
+                                // associated power signal.
+                                cdc_channel = ccf.GetSignalByChannelID((ushort)(0x0B00 | scf_channel.collection_order_index));
+                                cdc_analog_calcs.Add(new DFRconfig_CDC_Analog_Calc(cdc_channel, scf_channel.channel_number, CDC.Calc.power3));
+                                break;
+
+                            case 0xFAC3:
+                                // sequence vectors with enhanced three phase complex power
+                                if (cdc_channel == null)
+                                {
+                                    cdc_channel = ccf.GetAssociated3PowerSignal(scf_channel.iv_pair);
+                                    scf_channel = scf.GetSignalByCollectionOrderIndex(cdc_channel.dmaOrder());
+                                }
+                                cdc_analog_calcs.Add(new DFRconfig_CDC_Analog_Calc(cdc_channel, scf_channel.channel_number, CDC.Calc.positive_sequence));
+                                cdc_channel = ccf.GetSignalByChannelID((ushort)(0x0B00 | scf_channel.collection_order_index));
+                                cdc_analog_calcs.Add(new DFRconfig_CDC_Analog_Calc(cdc_channel, scf_channel.channel_number, CDC.Calc.power3));
+                                break;
+
+                            case 0xFAC0:
+                                // sequence vectors with enhanced three phase complex power [average rms]
+                                if (cdc_channel == null)
+                                {
+                                    cdc_channel = ccf.GetAssociated3PowerSignal(scf_channel.iv_pair);
+                                    scf_channel = scf.GetSignalByCollectionOrderIndex(cdc_channel.dmaOrder());
+                                }
+                                cdc_analog_calcs.Add(new DFRconfig_CDC_Analog_Calc(cdc_channel, scf_channel.channel_number, CDC.Calc.positive_sequence));
+                                cdc_channel = ccf.GetSignalByChannelID((ushort)(0x0B00 | scf_channel.collection_order_index));
+                                cdc_analog_calcs.Add(new DFRconfig_CDC_Analog_Calc(cdc_channel, scf_channel.channel_number, CDC.Calc.power3));
+                                break;
+
+                            default:
+                                // Any action code not listed stops the whole conversion, so
+                                // supporting a new code requires a case here.
+                                throw new Exception("DFRconfig(scf, tcf, ccf) found an usupported action");
+                        }
+                    }
+
+                    // sort the lists before leaving scope
+                    cdc_analog_calcs.Sort(delegate (DFRconfig_CDC_Analog_Calc x, DFRconfig_CDC_Analog_Calc y) 
+                        { return x.calculation_id.CompareTo(y.calculation_id); });
+                    cdc_digital_events.Sort(delegate (DFRconfig_CDC_Digital_Event x, DFRconfig_CDC_Digital_Event y)
+                        { return x.digital_group.CompareTo(y.digital_group); });
+
+                    break;
+                }
+            }
+
+            // Only the first PMU program is used, and the loop leaves after it.
+            pmu_processor = null;
+            foreach(TCF_Program p in tcf.programs)
+            {
+                if (p.is_pmu)
+                {
+                    // create processing program
+                    PMU_Program pmu = new PMU_Program(p);
+
+                    // create output object
+                    pmu_processor = new DFRconfig_PMU_Processor(pmu);
+
+                    // add/fix analog input adjustments
+                    foreach (PMU_Analog_Signal p_s in pmu.analog_signals)
+                    {
+                        // get the the signal
+                        SCF_ChannelDefinition scf_channel = scf.GetSignalByCollectionOrderIndex(p_s.channel_index);
+                        DFRconfig_Analog_Signal c_s = analog_signals.Find(delegate (DFRconfig_Analog_Signal s) { return s.channel_number == scf_channel.channel_number; });
+
+                        // fix the adjustments
+                        c_s.time_delay = Math.Round(p_s.time_delay / 4096.0, 6);
+                        c_s.adc_scale = Math.Round(p_s.adc_scale / 4096.0, 6);
+                        c_s.adc_offset = Math.Round(1000.0 * p_s.adc_offset / 4096.0, 6);
+                        c_s.phase_angle_adj = Math.Round((p_s.angle_base - 0.5) / 174.532925, 2);
+                    }
+
+                    foreach(PMU_Unused_Channel p_u in pmu.unused_channels)
+                    {
+                        // get the the unused signal
+                        SCF_ChannelDefinition scf_channel = scf.GetSignalByCollectionOrderIndex(p_u.channel_index);
+                        // Unused channels may be digital or missing from the SCF; only analog ones
+                        // carry adjustments across.
+                        if (scf_channel != null && scf_channel.is_analog)
+                        {
+                            // if an analog signal was not collected, but used for adjustment, apply the adjustment to the
+                            // analog signal object (unused channels are not saved to the configuration file)
+                            DFRconfig_Analog_Signal c_s = analog_signals.Find(delegate (DFRconfig_Analog_Signal s) { return s.channel_number == scf_channel.channel_number; });
+
+                            // fix the adjustments
+                            c_s.time_delay = Math.Round(p_u.time_delay / 4096.0, 6);
+                            c_s.adc_scale = Math.Round(p_u.adc_scale / 4096.0, 6);
+                            c_s.adc_offset = Math.Round(1000.0 * p_u.adc_offset / 4096.0, 6);
+                            c_s.phase_angle_adj = Math.Round((p_u.angle_base - 0.5) / 174.532925, 2);
+                        }
+                    }
+
+                    // Returning here ends the constructor. It is the last step, so skipping the
+                    // PMU calc lists only leaves them null.
+                    if (ccf.is_valid == false)
+                    {
+                        // without the CCF file, there is nothing more to do
+                        return;
+                    }
+
+                    // create the PMU processor/calc assignments
+                    pmu_analog_calcs = new List<DFRconfig_PMU_Analog_Calc>();
+                    
+                    // add the frequency calcs
+                    foreach(SCF_ChannelDefinition s in ccf.frequency_list)
+                    {
+                        SCF_ChannelDefinition scf_channel = scf.GetSignalByCollectionOrderIndex(s.dmaOrder());
+                        pmu_analog_calcs.Add(new DFRconfig_PMU_Analog_Calc(s, scf_channel.channel_number, PMU.Calc.frequency));
+                    }
+                    // add the phasor calcs
+                    foreach (SCF_ChannelDefinition s in ccf.phasor_list)
+                    {
+                        SCF_ChannelDefinition scf_channel = scf.GetSignalByCollectionOrderIndex(s.dmaOrder());
+                        pmu_analog_calcs.Add(new DFRconfig_PMU_Analog_Calc(s, scf_channel.channel_number, PMU.Calc.phasor));
+                    }
+                    // add the direct calcs
+                    foreach (SCF_ChannelDefinition s in ccf.dc_list)
+                    {
+                        SCF_ChannelDefinition scf_channel = scf.GetSignalByCollectionOrderIndex(s.dmaOrder());
+                        pmu_analog_calcs.Add(new DFRconfig_PMU_Analog_Calc(s, scf_channel.channel_number, PMU.Calc.direct));
+                    }
+
+                    // add the digital calcs
+                    pmu_digital_events = new List<DFRconfig_PMU_Digital_Event>();
+
+                    // add the event calcs using the digital/relay bit channel id
+                    foreach (SCF_ChannelDefinition event_signal in ccf.event_list)
+                    {
+                        // PMU event signals
+                        SCF_ChannelDefinition scf_channel = scf.GetSignalByCollectionOrderIndex(event_signal.dmaOrder());
+
+                        // PMU event signals are single bits in a digital input group
+                        DFRconfig_Digital_Group existing_group = digital_groups.Find(
+                            delegate (DFRconfig_Digital_Group s) { return s.channel_id == scf_channel.channel_id; }
+                            );
+
+                        // An event whose channel matches no digital group is dropped silently.
+                        if(existing_group != null)
+                        {
+                            pmu_digital_events.Add(new DFRconfig_PMU_Digital_Event(event_signal, existing_group.group_number));
+                        }
+                    }
+
+                    // sort all the digit/analog lists by index
+                    pmu_analog_calcs.Sort(delegate (DFRconfig_PMU_Analog_Calc x, DFRconfig_PMU_Analog_Calc y) 
+                        { return x.calculation_id.CompareTo(y.calculation_id); });
+
+                    pmu_digital_events.Sort(delegate (DFRconfig_PMU_Digital_Event x, DFRconfig_PMU_Digital_Event y)
+                        { return x.digital_group.CompareTo(y.digital_group); });
+
+                    break;
+                }
             }
         }
+        #endregion
     }
-
-    #endregion
-
+    
 }
