@@ -92,7 +92,7 @@ namespace DFR_Configuration_Editor.Model
                 int collectionOrderValue = scf.collection_info.collection_order[defaultIrigOffsetIndex];
                 // An odd offset selects the high byte, so the mask is shifted up 8 bits. For
                 // example, offset 5 with mask 0x04 gives 0x0400.
-                int irigMask = (int)((tcf.recorder_info.irigb_offset & 0x01) > 0 ? (tcf.recorder_info.irigb_mask << 8) : tcf.recorder_info.irigb_mask);
+                int irigMask = (tcf.recorder_info.irigb_offset & 0x01) > 0 ? (tcf.recorder_info.irigb_mask << 8) : tcf.recorder_info.irigb_mask;
                 foreach (System_Configuration_File.SCF_DigitalInputDefinition sci in scf.digital_inputs)
                 {
                     // The first digital input on the same collected channel with exactly this mask

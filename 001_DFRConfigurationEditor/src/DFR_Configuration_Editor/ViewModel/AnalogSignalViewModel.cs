@@ -255,7 +255,7 @@ namespace DFR_Configuration_Editor.ViewModel
                 // channels show Amps and all others Volts.
                 return !(current_cell.IsValid)
                     ? "horses"
-                    : ((SignalType)(current_cell.Item as AnalogSignal).signalType == SignalType.AC_Current)
+                    : ((current_cell.Item as AnalogSignal).signalType == SignalType.AC_Current)
                       ? "Amps"
                       : "Volts";
             }

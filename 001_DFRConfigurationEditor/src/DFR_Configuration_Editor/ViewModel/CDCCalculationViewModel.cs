@@ -502,7 +502,7 @@ namespace DFR_Configuration_Editor.ViewModel
                         destination.identifier = "I-" + calc.description;
                         // The second channel of a pair (imaginary part, Q or time) has the
                         // PMU.Imaginary bit OR'ed into its id.
-                        ccf.AddCalculation(num1++, (ushort)(calc.calculation_id | (int)PMU.Imaginary), destination);
+                        ccf.AddCalculation(num1++, (ushort)(calc.calculation_id | PMU.Imaginary), destination);
                         cdc.dispatch_out.Add(new cdc_action_t { action = (ushort)cdc_subroutine_t.sPositive_Phasor, data_ptr = data_ptr });
                         cdc.dispatch_data.Add(null);
                         break;
@@ -533,14 +533,14 @@ namespace DFR_Configuration_Editor.ViewModel
                         destination.graph_units = "MVars";
                         destination.graph_label = "q" + signal.graph_label;
                         destination.identifier = "Q-" + calc.description;
-                        ccf.AddCalculation(num1++, (ushort)(calc.calculation_id | (int)PMU.Imaginary), destination);
-                        cdc.dispatch_out.Add(new cdc_action_t { action = (ushort)cdc_action_t.PMU_PROCESS_PQ, data_ptr = data_ptr });
+                        ccf.AddCalculation(num1++, (ushort)(calc.calculation_id | PMU.Imaginary), destination);
+                        cdc.dispatch_out.Add(new cdc_action_t { action = cdc_action_t.PMU_PROCESS_PQ, data_ptr = data_ptr });
                         SCF_ChannelDefinition channelDefinition1 = scf.GetSignalByIVPairAndPhase(4, calc.iv_pair, calc.phase);
                         // This angle is the phase shift between the IRIG-B channel and the voltage
                         // channel. It is their channel-number difference times 2π·line_frequency /
                         // output_rate / software_divisor. Its cosine and sine are stored in Q15
                         // format.
-                        double a = (double)((int)irigb.channel_number - (int)channelDefinition1.channel_number) * 2.0 * Math.PI * (double)scf.collection_info.line_frequency / (double)scf.collection_info.output_rate / (double)software_divisor;
+                        double a = (double)(irigb.channel_number - channelDefinition1.channel_number) * 2.0 * Math.PI * (double)scf.collection_info.line_frequency / (double)scf.collection_info.output_rate / (double)software_divisor;
                         ushort num2 = (ushort)(32768.0 * Math.Cos(a) + 0.5);
                         ushort num3 = (ushort)(32768.0 * Math.Sin(a) + 0.5);
                         // A rounded value of 32768 does not fit the Q15 range, so it is clamped to
@@ -569,7 +569,7 @@ namespace DFR_Configuration_Editor.ViewModel
                         destination.graph_label = "~" + signal.graph_label;
                         destination.identifier = "^-" + calc.description;
                         ccf.AddCalculation(num1++, (ushort)calc.calculation_id, destination);
-                        cdc.dispatch_out.Add(new cdc_action_t { action = (ushort)cdc_action_t.PMU_PROCESS_M3, data_ptr = data_ptr });
+                        cdc.dispatch_out.Add(new cdc_action_t { action = cdc_action_t.PMU_PROCESS_M3, data_ptr = data_ptr });
                         cdc_sPositive_t sPositiveData = new cdc_sPositive_t { dsp_aRawData = data_ptr, PPhasor = data_ptr1 };
                         data_ptr1 += phasor_size;
                         cdc.dispatch_data.Add(sPositiveData);
@@ -582,8 +582,8 @@ namespace DFR_Configuration_Editor.ViewModel
                         ccf.AddCalculation(num1++, (ushort)calc.calculation_id, destination);
                         destination.graph_label = "i" + signal.graph_label;
                         destination.identifier = "I-" + calc.description;
-                        ccf.AddCalculation(num1++, (ushort)(calc.calculation_id | (int)PMU.Imaginary), destination);
-                        cdc.dispatch_out.Add(new cdc_action_t { action = (ushort)cdc_action_t.PMU_PROCESS_P3, data_ptr = data_ptr });
+                        ccf.AddCalculation(num1++, (ushort)(calc.calculation_id | PMU.Imaginary), destination);
+                        cdc.dispatch_out.Add(new cdc_action_t { action = cdc_action_t.PMU_PROCESS_P3, data_ptr = data_ptr });
                         cdc_sPositive_t sPositiveData2 = new cdc_sPositive_t { dsp_aRawData = data_ptr, PPhasor = data_ptr1 };
                         data_ptr1 += phasor_size;
                         cdc.dispatch_data.Add(sPositiveData2);
@@ -595,7 +595,7 @@ namespace DFR_Configuration_Editor.ViewModel
                         destination.graph_label = "w" + signal.graph_label;
                         destination.identifier = "W-" + calc.description;
                         ccf.AddCalculation(num1++, (ushort)calc.calculation_id, destination);
-                        cdc.dispatch_out.Add(new cdc_action_t { action = (ushort)cdc_action_t.PMU_PROCESS_Freq3, data_ptr = data_ptr });
+                        cdc.dispatch_out.Add(new cdc_action_t { action = cdc_action_t.PMU_PROCESS_Freq3, data_ptr = data_ptr });
                         cdc_freq3_t frequency3Data = new cdc_freq3_t { dsp_aRawData = data_ptr };
                         frequency3Data.freq.aData = data_ptr1;
                         data_ptr1 += phasor_size;
@@ -615,10 +615,10 @@ namespace DFR_Configuration_Editor.ViewModel
                         destination.graph_units = "MVars";
                         destination.graph_label = "q" + signal.graph_label;
                         destination.identifier = "Q-" + calc.description;
-                        ccf.AddCalculation(num1++, (ushort)(calc.calculation_id | (int)PMU.Imaginary), destination);
-                        cdc.dispatch_out.Add(new cdc_action_t { action = (ushort)cdc_action_t.PMU_PROCESS_P33, data_ptr = data_ptr });
+                        ccf.AddCalculation(num1++, (ushort)(calc.calculation_id | PMU.Imaginary), destination);
+                        cdc.dispatch_out.Add(new cdc_action_t { action = cdc_action_t.PMU_PROCESS_P33, data_ptr = data_ptr });
                         SCF_ChannelDefinition channelDefinition2 = scf.GetSignalByIVPairAndPhase(4, calc.iv_pair, 'A');
-                        double b = (double)((int)irigb.channel_number - (int)channelDefinition2.channel_number) * 2.0 * Math.PI * (double)scf.collection_info.line_frequency / (double)scf.collection_info.output_rate / (double)software_divisor;
+                        double b = (double)(irigb.channel_number - channelDefinition2.channel_number) * 2.0 * Math.PI * (double)scf.collection_info.line_frequency / (double)scf.collection_info.output_rate / (double)software_divisor;
                         ushort num4 = (ushort)(32768.0 * Math.Cos(b) + 0.5);
                         ushort num5 = (ushort)(32768.0 * Math.Sin(b) + 0.5);
                         if ((int)num4 == 32768) {
@@ -665,7 +665,7 @@ namespace DFR_Configuration_Editor.ViewModel
                     ccf.AddCalculation(num1++, (ushort)evt.event_id, destination);
                     destination.graph_label = "t" + signal.graph_label;
                     destination.identifier = "T-" + evt.description;
-                    ccf.AddCalculation(num1++, (ushort)(evt.event_id | (int)PMU.Imaginary), destination);
+                    ccf.AddCalculation(num1++, (ushort)(evt.event_id | PMU.Imaginary), destination);
                     ccf.AddDiscreteDigitals((ushort)evt.event_id, scf.GetDiscreteDigitalInputs(signal.channel_id));
                     cdc.dispatch_out.Add(new cdc_action_t { action = (ushort)cdc_subroutine_t.sSplitTimeStamp, data_ptr = tickcounts });
                     cdc.dispatch_data.Add(null);
@@ -682,7 +682,7 @@ namespace DFR_Configuration_Editor.ViewModel
             cdc.dispatch_out.Add(new cdc_action_t { action = (ushort)cdc_subroutine_t.sSplitTimeStamp, data_ptr = residueCounts });
             cdc.dispatch_data.Add(null);
             // The program ends by jumping back to the main dispatch start.
-            cdc.dispatch_out.Add(new cdc_action_t { action = (ushort)cdc_subroutine_t.return_to_main, data_ptr = (ushort)cdc.tcf_prog.program.gseg.disp_start });
+            cdc.dispatch_out.Add(new cdc_action_t { action = (ushort)cdc_subroutine_t.return_to_main, data_ptr = cdc.tcf_prog.program.gseg.disp_start });
             cdc.dispatch_data.Add(null);
             // This drops the extra leading slot added before the channel loop, so index i again
             // matches collection order i.
