@@ -458,7 +458,7 @@ namespace DFR_Configuration_Editor.ViewModel
             ushort residueCounts = (ushort)(tickcounts + tickspercycle - channel_count * tickcounts);
             // CCF indices 0 and 1 hold the key word and kcounter, so calculated channels start at
             // index 2.
-            int num1 = 2;
+            int ccf_idx = 2;
             // Calculations are emitted in descending calculation kind and then descending channel
             // number. The dispatch_out order and the CCF index order both follow this sort.
             foreach (CDCCalculation calc in calcs.OrderByDescending(x => x.calc).ThenByDescending(x => x.signal.channel_number)) {
@@ -477,7 +477,7 @@ namespace DFR_Configuration_Editor.ViewModel
                         destination.flags = 3;
                         destination.graph_label = "d" + signal.graph_label;
                         destination.identifier = "D-" + calc.description;
-                        ccf.AddCalculation(num1++, (ushort)calc.calculation_id, destination);
+                        ccf.AddCalculation(ccf_idx++, (ushort)calc.calculation_id, destination);
                         cdc.dispatch_out.Add(new cdc_action_t { action = (ushort)cdc_subroutine_t.sSum, data_ptr = data_ptr });
                         cdc.dispatch_data.Add(null);
                         break;
@@ -486,7 +486,7 @@ namespace DFR_Configuration_Editor.ViewModel
                         destination.flags = 3;
                         destination.graph_label = "~" + signal.graph_label;
                         destination.identifier = "^-" + calc.description;
-                        ccf.AddCalculation(num1++, (ushort)calc.calculation_id, destination);
+                        ccf.AddCalculation(ccf_idx++, (ushort)calc.calculation_id, destination);
                         cdc.dispatch_out.Add(new cdc_action_t { action = (ushort)cdc_subroutine_t.sPositive_Magnitude, data_ptr = data_ptr });
                         cdc.dispatch_data.Add(null);
                         break;
@@ -497,12 +497,12 @@ namespace DFR_Configuration_Editor.ViewModel
                         destination.calc_and_ivpair += 64;
                         destination.graph_label = "r" + signal.graph_label;
                         destination.identifier = "R-" + calc.description;
-                        ccf.AddCalculation(num1++, (ushort)calc.calculation_id, destination);
+                        ccf.AddCalculation(ccf_idx++, (ushort)calc.calculation_id, destination);
                         destination.graph_label = "i" + signal.graph_label;
                         destination.identifier = "I-" + calc.description;
                         // The second channel of a pair (imaginary part, Q or time) has the
                         // PMU.Imaginary bit OR'ed into its id.
-                        ccf.AddCalculation(num1++, (ushort)(calc.calculation_id | PMU.Imaginary), destination);
+                        ccf.AddCalculation(ccf_idx++, (ushort)(calc.calculation_id | PMU.Imaginary), destination);
                         cdc.dispatch_out.Add(new cdc_action_t { action = (ushort)cdc_subroutine_t.sPositive_Phasor, data_ptr = data_ptr });
                         cdc.dispatch_data.Add(null);
                         break;
@@ -512,7 +512,7 @@ namespace DFR_Configuration_Editor.ViewModel
                         destination.graph_units = "mHz";
                         destination.graph_label = "w" + signal.graph_label;
                         destination.identifier = "W-" + calc.description;
-                        ccf.AddCalculation(num1++, (ushort)calc.calculation_id, destination);
+                        ccf.AddCalculation(ccf_idx++, (ushort)calc.calculation_id, destination);
                         cdc.dispatch_out.Add(new cdc_action_t { action = (ushort)cdc_subroutine_t.sPositive_Frequency, data_ptr = data_ptr });
                         cdc_freq_t freqData = new cdc_freq_t {
                             aData = data_ptr,
@@ -529,35 +529,35 @@ namespace DFR_Configuration_Editor.ViewModel
                         destination.graph_units = "MWatts";
                         destination.graph_label = "p" + signal.graph_label;
                         destination.identifier = "P-" + calc.description;
-                        ccf.AddCalculation(num1++, (ushort)calc.calculation_id, destination);
+                        ccf.AddCalculation(ccf_idx++, (ushort)calc.calculation_id, destination);
                         destination.graph_units = "MVars";
                         destination.graph_label = "q" + signal.graph_label;
                         destination.identifier = "Q-" + calc.description;
-                        ccf.AddCalculation(num1++, (ushort)(calc.calculation_id | PMU.Imaginary), destination);
+                        ccf.AddCalculation(ccf_idx++, (ushort)(calc.calculation_id | PMU.Imaginary), destination);
                         cdc.dispatch_out.Add(new cdc_action_t { action = cdc_action_t.PMU_PROCESS_PQ, data_ptr = data_ptr });
                         SCF_ChannelDefinition channelDefinition1 = scf.GetSignalByIVPairAndPhase(4, calc.iv_pair, calc.phase);
                         // This angle is the phase shift between the IRIG-B channel and the voltage
                         // channel. It is their channel-number difference times 2π·line_frequency /
                         // output_rate / software_divisor. Its cosine and sine are stored in Q15
                         // format.
-                        double a = (double)(irigb.channel_number - channelDefinition1.channel_number) * 2.0 * Math.PI * (double)scf.collection_info.line_frequency / (double)scf.collection_info.output_rate / (double)software_divisor;
-                        ushort num2 = (ushort)(32768.0 * Math.Cos(a) + 0.5);
-                        ushort num3 = (ushort)(32768.0 * Math.Sin(a) + 0.5);
+                        double angle = (double)(irigb.channel_number - channelDefinition1.channel_number) * 2.0 * Math.PI * (double)scf.collection_info.line_frequency / (double)scf.collection_info.output_rate / (double)software_divisor;
+                        ushort cosine = (ushort)(32768.0 * Math.Cos(angle) + 0.5);
+                        ushort sine = (ushort)(32768.0 * Math.Sin(angle) + 0.5);
                         // A rounded value of 32768 does not fit the Q15 range, so it is clamped to
                         // 32767 and the other component is forced to zero.
-                        if ((int)num2 == 32768) {
-                            num2 = 32767;
-                            num3 = 0;
+                        if ((int)cosine == 32768) {
+                            cosine = 32767;
+                            sine = 0;
                         }
-                        if ((int)num3 == 32768) {
-                            num3 = 32767;
-                            num2 = 0;
+                        if ((int)sine == 32768) {
+                            sine = 32767;
+                            cosine = 0;
                         }
                         cdc_power_t powerData = new cdc_power_t {
                             dsp_atI = data_ptr,
                             dsp_atV = (ushort)((int)cdc.dispatch_in[channelDefinition1.collection_order_index].data_ptr + (int)eventsSize),
-                            cosine = num2,
-                            sine = num3,
+                            cosine = cosine,
+                            sine = sine,
                             dsp_atXpower = data_ptr1
                         };
                         data_ptr1 += (ushort)(Marshal.SizeOf(typeof(cdc_Xpower_t)) / 2);
@@ -568,7 +568,7 @@ namespace DFR_Configuration_Editor.ViewModel
                         destination.flags = 3;
                         destination.graph_label = "~" + signal.graph_label;
                         destination.identifier = "^-" + calc.description;
-                        ccf.AddCalculation(num1++, (ushort)calc.calculation_id, destination);
+                        ccf.AddCalculation(ccf_idx++, (ushort)calc.calculation_id, destination);
                         cdc.dispatch_out.Add(new cdc_action_t { action = cdc_action_t.PMU_PROCESS_M3, data_ptr = data_ptr });
                         cdc_sPositive_t sPositiveData = new cdc_sPositive_t { dsp_aRawData = data_ptr, PPhasor = data_ptr1 };
                         data_ptr1 += phasor_size;
@@ -579,10 +579,10 @@ namespace DFR_Configuration_Editor.ViewModel
                         destination.calc_and_ivpair += 64;
                         destination.graph_label = "r" + signal.graph_label;
                         destination.identifier = "R-" + calc.description;
-                        ccf.AddCalculation(num1++, (ushort)calc.calculation_id, destination);
+                        ccf.AddCalculation(ccf_idx++, (ushort)calc.calculation_id, destination);
                         destination.graph_label = "i" + signal.graph_label;
                         destination.identifier = "I-" + calc.description;
-                        ccf.AddCalculation(num1++, (ushort)(calc.calculation_id | PMU.Imaginary), destination);
+                        ccf.AddCalculation(ccf_idx++, (ushort)(calc.calculation_id | PMU.Imaginary), destination);
                         cdc.dispatch_out.Add(new cdc_action_t { action = cdc_action_t.PMU_PROCESS_P3, data_ptr = data_ptr });
                         cdc_sPositive_t sPositiveData2 = new cdc_sPositive_t { dsp_aRawData = data_ptr, PPhasor = data_ptr1 };
                         data_ptr1 += phasor_size;
@@ -594,7 +594,7 @@ namespace DFR_Configuration_Editor.ViewModel
                         destination.graph_units = "mHz";
                         destination.graph_label = "w" + signal.graph_label;
                         destination.identifier = "W-" + calc.description;
-                        ccf.AddCalculation(num1++, (ushort)calc.calculation_id, destination);
+                        ccf.AddCalculation(ccf_idx++, (ushort)calc.calculation_id, destination);
                         cdc.dispatch_out.Add(new cdc_action_t { action = cdc_action_t.PMU_PROCESS_Freq3, data_ptr = data_ptr });
                         cdc_freq3_t frequency3Data = new cdc_freq3_t { dsp_aRawData = data_ptr };
                         frequency3Data.freq.aData = data_ptr1;
@@ -611,23 +611,23 @@ namespace DFR_Configuration_Editor.ViewModel
                         destination.graph_units = "MWatts";
                         destination.graph_label = "p" + signal.graph_label;
                         destination.identifier = "P-" + calc.description;
-                        ccf.AddCalculation(num1++, (ushort)calc.calculation_id, destination);
+                        ccf.AddCalculation(ccf_idx++, (ushort)calc.calculation_id, destination);
                         destination.graph_units = "MVars";
                         destination.graph_label = "q" + signal.graph_label;
                         destination.identifier = "Q-" + calc.description;
-                        ccf.AddCalculation(num1++, (ushort)(calc.calculation_id | PMU.Imaginary), destination);
+                        ccf.AddCalculation(ccf_idx++, (ushort)(calc.calculation_id | PMU.Imaginary), destination);
                         cdc.dispatch_out.Add(new cdc_action_t { action = cdc_action_t.PMU_PROCESS_P33, data_ptr = data_ptr });
                         SCF_ChannelDefinition channelDefinition2 = scf.GetSignalByIVPairAndPhase(4, calc.iv_pair, 'A');
-                        double b = (double)(irigb.channel_number - channelDefinition2.channel_number) * 2.0 * Math.PI * (double)scf.collection_info.line_frequency / (double)scf.collection_info.output_rate / (double)software_divisor;
-                        ushort num4 = (ushort)(32768.0 * Math.Cos(b) + 0.5);
-                        ushort num5 = (ushort)(32768.0 * Math.Sin(b) + 0.5);
-                        if ((int)num4 == 32768) {
-                            num4 = 32767;
-                            num5 = 0;
+                        double angle3 = (double)(irigb.channel_number - channelDefinition2.channel_number) * 2.0 * Math.PI * (double)scf.collection_info.line_frequency / (double)scf.collection_info.output_rate / (double)software_divisor;
+                        ushort cosine3 = (ushort)(32768.0 * Math.Cos(angle3) + 0.5);
+                        ushort sine3 = (ushort)(32768.0 * Math.Sin(angle3) + 0.5);
+                        if ((int)cosine3 == 32768) {
+                            cosine3 = 32767;
+                            sine3 = 0;
                         }
-                        if ((int)num5 == 32768) {
-                            num5 = 32767;
-                            num4 = 0;
+                        if ((int)sine3 == 32768) {
+                            sine3 = 32767;
+                            cosine3 = 0;
                         }
                         cdc_power33_t PI33Data = new cdc_power33_t();
                         PI33Data.dsp_aVolts3.dsp_aRawData = (ushort)((int)cdc.dispatch_in[channelDefinition2.collection_order_index].data_ptr + (int)eventsSize);
@@ -639,8 +639,8 @@ namespace DFR_Configuration_Editor.ViewModel
                         // The power step reads the voltage from the phasor just produced by the
                         // voltage stage, not from the raw input.
                         PI33Data.power3.power.dsp_atV = PI33Data.dsp_aVolts3.PPhasor;
-                        PI33Data.power3.power.cosine = num4;
-                        PI33Data.power3.power.sine = num5;
+                        PI33Data.power3.power.cosine = cosine3;
+                        PI33Data.power3.power.sine = sine3;
                         PI33Data.power3.power.dsp_atXpower = data_ptr1;
                         data_ptr1 += (ushort)(Marshal.SizeOf(typeof(cdc_Xpower_t)) / 2);
                         cdc.dispatch_data.Add(PI33Data);
@@ -662,10 +662,10 @@ namespace DFR_Configuration_Editor.ViewModel
                     SCF_ChannelDefinition destination = new SCF_ChannelDefinition(signal);
                     destination.graph_label = "e" + signal.graph_label;
                     destination.identifier = "E-" + evt.description;
-                    ccf.AddCalculation(num1++, (ushort)evt.event_id, destination);
+                    ccf.AddCalculation(ccf_idx++, (ushort)evt.event_id, destination);
                     destination.graph_label = "t" + signal.graph_label;
                     destination.identifier = "T-" + evt.description;
-                    ccf.AddCalculation(num1++, (ushort)(evt.event_id | PMU.Imaginary), destination);
+                    ccf.AddCalculation(ccf_idx++, (ushort)(evt.event_id | PMU.Imaginary), destination);
                     ccf.AddDiscreteDigitals((ushort)evt.event_id, scf.GetDiscreteDigitalInputs(signal.channel_id));
                     cdc.dispatch_out.Add(new cdc_action_t { action = (ushort)cdc_subroutine_t.sSplitTimeStamp, data_ptr = tickcounts });
                     cdc.dispatch_data.Add(null);
@@ -675,8 +675,8 @@ namespace DFR_Configuration_Editor.ViewModel
                 data_ptr += digital_size;
             }
             // The TIMEWORD key follows the last channel, and its byte offset is twice its index.
-            ccf.AddKeyParameter(num1, 126, 16, "TIMEWORD", "Condensed IRIG Signal");
-            ccf.configuration_info.irigb_offset = (ushort)(2 * num1);
+            ccf.AddKeyParameter(ccf_idx, 126, 16, "TIMEWORD", "Condensed IRIG Signal");
+            ccf.configuration_info.irigb_offset = (ushort)(2 * ccf_idx);
             // The +2 accounts for the key word and kcounter entries.
             ccf.collection_info.channel_count = (ushort)(channel_count + 2);
             cdc.dispatch_out.Add(new cdc_action_t { action = (ushort)cdc_subroutine_t.sSplitTimeStamp, data_ptr = residueCounts });
