@@ -699,9 +699,9 @@ namespace DFR_Configuration_Editor.ViewModel
             // Next time CollectionChanged fires (if it does) it will remove these event handlers
             AnalogSignals.Clear(); // <-- needs to exist for Analog TTs!
 
-            SCF_File x = new SCF_File(Properties.number_of_analogs);
+            SCF_File scf = new SCF_File(Properties.number_of_analogs);
 
-            foreach(SCF_ChannelDefinition ch in x.analog_signals)
+            foreach(SCF_ChannelDefinition ch in scf.analog_signals)
             {
                 AnalogSignal signal = new AnalogSignal
                 {
@@ -962,7 +962,7 @@ namespace DFR_Configuration_Editor.ViewModel
         public void SetNumberOfSignals()
         {
             int number_of_analogs = Properties.number_of_analogs;
-            SCF_File x = new SCF_File(Properties.number_of_analogs);
+            SCF_File scf = new SCF_File(Properties.number_of_analogs);
             // Trimming removes channels from the end, and the CollectionChanged handler unhooks
             // their events.
             while (AnalogSignals.Count > number_of_analogs)
@@ -973,7 +973,7 @@ namespace DFR_Configuration_Editor.ViewModel
             {
                 // New channels take the default definition at the next index, so channel N gets
                 // the Nth default.
-                SCF_ChannelDefinition ch = x.analog_signals[AnalogSignals.Count];
+                SCF_ChannelDefinition ch = scf.analog_signals[AnalogSignals.Count];
                 AnalogSignal signal = new AnalogSignal
                 {
                     channel_number = ch.channel_number,
@@ -1004,7 +1004,7 @@ namespace DFR_Configuration_Editor.ViewModel
                 // Collection order is recomputed for every channel after a resize, since the
                 // default layout for the new analog count can reorder existing channels. The
                 // channel numbers are 1-based, hence the minus one.
-                signal.collection_order = x.analog_signals[signal.channel_number - 1].collection_order_index;
+                signal.collection_order = scf.analog_signals[signal.channel_number - 1].collection_order_index;
             }
             // A resize can't be undone, so history recorded before it is dropped.
             ViewModelStack.ClearUndoRedo();
