@@ -253,7 +253,7 @@ namespace Trigger_Configuration_File
         {
             // Program 5 type with fault timing copied from program 0 so this program records the
             // same window.
-            tcf.tcf_binary.program[index].prog_type = 5;
+            tcf.tcf_binary.program[index].prog_type = ProgType.CONTINUOUS;
             tcf.tcf_binary.program[index].boards = tcf.boards;
             tcf.tcf_binary.program[index].prefault = tcf.tcf_binary.program[0].prefault;    // Same as program 0.
             tcf.tcf_binary.program[index].postfault = tcf.tcf_binary.program[0].postfault;

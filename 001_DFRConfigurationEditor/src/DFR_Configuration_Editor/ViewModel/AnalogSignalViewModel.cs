@@ -801,7 +801,7 @@ namespace DFR_Configuration_Editor.ViewModel
             {
                 SCF_ChannelDefinition ch = scf.GetSignalByCollectionOrderIndex(signal.collection_order);
                 // The flag is always 1 for every analog channel.
-                ch.flags = 1; // use NIDAQ
+                ch.flags = SCF_ChannelDefinition.FlagBits.Analog; // use NIDAQ
                 ch.identifier = signal.identifier;
                 ch.graph_label = signal.graph_label;
                 ch.graph_units = signal.graph_units;

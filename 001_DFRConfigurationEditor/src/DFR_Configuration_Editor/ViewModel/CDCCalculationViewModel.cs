@@ -357,7 +357,7 @@ namespace DFR_Configuration_Editor.ViewModel
                         data_ptr += phasor_size;
                         // Single-phase power pairs the current with the voltage of the same IV
                         // pair and phase, and that voltage channel gets the next phasor block.
-                        SCF_ChannelDefinition signal = scf.GetSignalByIVPairAndPhase(4, calc.signal.iv_pair, calc.phase);
+                        SCF_ChannelDefinition signal = scf.GetSignalByIVPairAndPhase(SCF_ChannelDefinition.PowerFlagBits.VoltsPN, calc.signal.iv_pair, calc.phase);
                         cdc.dispatch_in[signal.collection_order_index] = new cdc_action_t { action = (ushort)cdc_completion_t.FREQ_sPositive_60, data_ptr = data_ptr };
                         break;
 
@@ -383,19 +383,19 @@ namespace DFR_Configuration_Editor.ViewModel
                     case CDC.Calc.power3: {
                             cdc.dispatch_in[calc.signal.collection_order] = new cdc_action_t { action = (ushort)cdc_completion_t.FREQ_sPositive_60, data_ptr = data_ptr };
                             data_ptr += phasor_size;
-                            SCF_ChannelDefinition voltage = scf.GetSignalByIVPairAndPhase(4, calc.signal.iv_pair, 'A');
+                            SCF_ChannelDefinition voltage = scf.GetSignalByIVPairAndPhase(SCF_ChannelDefinition.PowerFlagBits.VoltsPN, calc.signal.iv_pair, 'A');
                             cdc.dispatch_in[voltage.collection_order_index] = new cdc_action_t { action = (ushort)cdc_completion_t.FREQ_sPositive_60, data_ptr = data_ptr };
                             data_ptr += phasor_size;
-                            SCF_ChannelDefinition current = scf.GetSignalByGroupAndPhase(0, calc.signal_group, 'B');
+                            SCF_ChannelDefinition current = scf.GetSignalByGroupAndPhase(SCF_ChannelDefinition.PowerFlagBits.AmpsAC, calc.signal_group, 'B');
                             cdc.dispatch_in[current.collection_order_index] = new cdc_action_t { action = (ushort)cdc_completion_t.FREQ_sPositive_60, data_ptr = data_ptr };
                             data_ptr += phasor_size;
-                            voltage = scf.GetSignalByIVPairAndPhase(4, current.iv_pair, 'B');
+                            voltage = scf.GetSignalByIVPairAndPhase(SCF_ChannelDefinition.PowerFlagBits.VoltsPN, current.iv_pair, 'B');
                             cdc.dispatch_in[voltage.collection_order_index] = new cdc_action_t { action = (ushort)cdc_completion_t.FREQ_sPositive_60, data_ptr = data_ptr };
                             data_ptr += phasor_size;
-                            current = scf.GetSignalByGroupAndPhase(0, calc.signal_group, 'C');
+                            current = scf.GetSignalByGroupAndPhase(SCF_ChannelDefinition.PowerFlagBits.AmpsAC, calc.signal_group, 'C');
                             cdc.dispatch_in[current.collection_order_index] = new cdc_action_t { action = (ushort)cdc_completion_t.FREQ_sPositive_60, data_ptr = data_ptr };
                             data_ptr += phasor_size;
-                            voltage = scf.GetSignalByIVPairAndPhase(4, current.iv_pair, 'C');
+                            voltage = scf.GetSignalByIVPairAndPhase(SCF_ChannelDefinition.PowerFlagBits.VoltsPN, current.iv_pair, 'C');
                             cdc.dispatch_in[voltage.collection_order_index] = new cdc_action_t { action = (ushort)cdc_completion_t.FREQ_sPositive_60, data_ptr = data_ptr };
                         }
                         break;
@@ -474,7 +474,7 @@ namespace DFR_Configuration_Editor.ViewModel
                 data_ptr = (ushort)(cdc.dispatch_in[calc.signal.collection_order].data_ptr + eventsSize);
                 switch (calc.calc) {
                     case CDC.Calc.direct_current:
-                        destination.flags = 3;
+                        destination.flags = SCF_ChannelDefinition.FlagBits.Magnitude;
                         destination.graph_label = "d" + signal.graph_label;
                         destination.identifier = "D-" + calc.description;
                         ccf.AddCalculation(ccf_idx++, (ushort)calc.calculation_id, destination);
@@ -483,7 +483,7 @@ namespace DFR_Configuration_Editor.ViewModel
                         break;
 
                     case CDC.Calc.magnitude:
-                        destination.flags = 3;
+                        destination.flags = SCF_ChannelDefinition.FlagBits.Magnitude;
                         destination.graph_label = "~" + signal.graph_label;
                         destination.identifier = "^-" + calc.description;
                         ccf.AddCalculation(ccf_idx++, (ushort)calc.calculation_id, destination);
@@ -535,7 +535,7 @@ namespace DFR_Configuration_Editor.ViewModel
                         destination.identifier = "Q-" + calc.description;
                         ccf.AddCalculation(ccf_idx++, (ushort)(calc.calculation_id | PMU.Imaginary), destination);
                         cdc.dispatch_out.Add(new cdc_action_t { action = cdc_action_t.PMU_PROCESS_PQ, data_ptr = data_ptr });
-                        SCF_ChannelDefinition channelDefinition1 = scf.GetSignalByIVPairAndPhase(4, calc.iv_pair, calc.phase);
+                        SCF_ChannelDefinition channelDefinition1 = scf.GetSignalByIVPairAndPhase(SCF_ChannelDefinition.PowerFlagBits.VoltsPN, calc.iv_pair, calc.phase);
                         // This angle is the phase shift between the IRIG-B channel and the voltage
                         // channel. It is their channel-number difference times 2π·line_frequency /
                         // output_rate / software_divisor. Its cosine and sine are stored in Q15
@@ -565,7 +565,7 @@ namespace DFR_Configuration_Editor.ViewModel
                         break;
 
                     case CDC.Calc.magnitude3:
-                        destination.flags = 3;
+                        destination.flags = SCF_ChannelDefinition.FlagBits.Magnitude;
                         destination.graph_label = "~" + signal.graph_label;
                         destination.identifier = "^-" + calc.description;
                         ccf.AddCalculation(ccf_idx++, (ushort)calc.calculation_id, destination);
@@ -617,7 +617,7 @@ namespace DFR_Configuration_Editor.ViewModel
                         destination.identifier = "Q-" + calc.description;
                         ccf.AddCalculation(ccf_idx++, (ushort)(calc.calculation_id | PMU.Imaginary), destination);
                         cdc.dispatch_out.Add(new cdc_action_t { action = cdc_action_t.PMU_PROCESS_P33, data_ptr = data_ptr });
-                        SCF_ChannelDefinition channelDefinition2 = scf.GetSignalByIVPairAndPhase(4, calc.iv_pair, 'A');
+                        SCF_ChannelDefinition channelDefinition2 = scf.GetSignalByIVPairAndPhase(SCF_ChannelDefinition.PowerFlagBits.VoltsPN, calc.iv_pair, 'A');
                         double angle3 = (double)(irigb.channel_number - channelDefinition2.channel_number) * 2.0 * Math.PI * (double)scf.collection_info.line_frequency / (double)scf.collection_info.output_rate / (double)software_divisor;
                         ushort cosine3 = (ushort)(32768.0 * Math.Cos(angle3) + 0.5);
                         ushort sine3 = (ushort)(32768.0 * Math.Sin(angle3) + 0.5);

@@ -225,7 +225,7 @@ namespace DFR_Configuration_Editor.ViewModel
         /// </summary>
         public CDC_Program Export( TCF_File tcf )
         {
-            tcf.programs[tcf.boards - 1].prog_type = 5;
+            tcf.programs[tcf.boards - 1].prog_type = ProgType.CONTINUOUS;
             CDC_Program prog = new CDC_Program( tcf.programs[tcf.boards - 1] );
             // The fault timing and board count are copied from the file header into the program so
             // both agree.

@@ -190,7 +190,7 @@ namespace DFR_Configuration_Editor.ViewModel
             pmu.program.maxfault = tcf.tcf_binary.program[0].maxfault;
             pmu.program.boards = tcf.boards;
             pmu.program.cminus1 = tcf.cminus1;
-            pmu.program.prog_type = 32;
+            pmu.program.prog_type = Trigger_Configuration_File.ProgType.PMU;
             pmu.program.output_width = output_width;
 
             pmu.irigb_offset = (byte)(tcf.recorder_info.irigb_offset / 2);
