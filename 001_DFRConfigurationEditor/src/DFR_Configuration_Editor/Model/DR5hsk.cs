@@ -48,7 +48,7 @@ namespace DFR_Configuration_Editor.Model
             /// <summary>
             /// The board's frequency trigger (FREQ_TEST).
             /// </summary>
-            Post_Freq = 13
+            Post_Freq = (byte)Analog.TriggerType.FREQ_TEST
         };
     }
 }

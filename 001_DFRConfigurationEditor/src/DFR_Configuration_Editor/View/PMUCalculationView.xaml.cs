@@ -337,7 +337,7 @@ namespace DFR_Configuration_Editor.View {
                     // generate unique descriptions
                     newdescription = newdescription.TrimEnd(new[] { '*' });
                     foreach (PMUCalculation obj in lvPMUCalcs.SelectedItems) {
-                        string fulldescription = newdescription + (obj.signal.signalType == 0 ? "I" : "V") + obj.phase;
+                        string fulldescription = newdescription + (obj.signal.signalType == Analog.SignalType.AC_Current ? "I" : "V") + obj.phase;
                         obj.description = fulldescription;
                     }
                 }

@@ -268,7 +268,7 @@ namespace DFR_Configuration_Editor.ViewModel {
                 program.frequency_left_shift = (ushort)p.frequency_left_shift;
                 // The trigger type is written as fixed values, not taken from the processor.
                 // dead_band_upper_limit and channel_number are not exported here.
-                program.SetFreqTrigger_Type(181, 0);
+                program.SetFreqTrigger_Type((byte)Analog.TriggerType.FREQ_OFF, 0);
                 program.SetFreqTrigger_OperationLimit(p.op_limit);
                 program.SetFreqTrigger_RecloseHoldOff(p.reclose_holdoff);
                 program.SetFreqTrigger_Deviation(p.frequency_deviation);
