@@ -9,7 +9,7 @@ namespace System_Configuration_File {
         public string name {
             // Drops a leading word character and dash from the title, so "A-Feeder" shows as
             // "Feeder".
-            get { string temp = Regex.Replace(new string(graph_name.title).Split('\0')[0], @"^\w-", ""); return temp; }
+            get { return Regex.Replace(new string(graph_name.title).Split('\0')[0], @"^\w-", ""); }
             set {
                 // Stored in this object's own copy of the struct only.
                 graph_name.title = System.Text.Encoding.ASCII.GetChars(System.Text.Encoding.ASCII.GetBytes(value.PadRight(80, '\0')));

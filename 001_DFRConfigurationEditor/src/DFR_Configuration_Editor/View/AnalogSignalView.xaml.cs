@@ -338,8 +338,7 @@ namespace DFR_Configuration_Editor.View
 
         private void lvAnalogs_CellEditEnding(object sender, DataGridCellEditEndingEventArgs e)
         {
-            var editAction = e.EditAction;
-            if (editAction.Equals(DataGridEditAction.Cancel))
+            if (e.EditAction.Equals(DataGridEditAction.Cancel))
             {
                 return;
             }

@@ -272,8 +272,7 @@ namespace DFR_Configuration_Editor.View
 
         private void lvDigitals_CellEditEnding(object sender, DataGridCellEditEndingEventArgs e)
         {
-            var test = e.EditAction;
-            if (test.Equals(DataGridEditAction.Cancel))
+            if (e.EditAction.Equals(DataGridEditAction.Cancel))
                 return;
             if (lvDigitals.SelectedItems.Count < 1)        
                 return;
