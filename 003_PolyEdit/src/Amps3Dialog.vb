@@ -318,7 +318,7 @@ Public Class Amps3Dialog
             Exponent = CType(Exponent, UInt32) And &HFUI
             ' The mantissa keeps only bits 4 to 14, so the low 4 bits of the rounded mantissa are
             ' lost. This is why the Leave handlers redisplay the stored value.
-            Mantissa = (CType(Mantissa, UInt32) And &H7FF0) Or Exponent
+            Mantissa = (Mantissa And &H7FF0) Or Exponent
             Return Mantissa
         Catch ex As Exception
             sw.WriteLine(Now.ToString + " Trigger2FunnyFloatAmps3 Exception:" & ex.Message)
@@ -384,7 +384,7 @@ Public Class Amps3Dialog
             If Amps3opLimiterTxtBox.Text = "" Then Exit Function
             Dim sngTemp As Double
             sngTemp = CType(Amps3opLimiterTxtBox.Text, Single)
-            TempDispatX.OpLim0 = CountMake(CType(sngTemp, Double))
+            TempDispatX.OpLim0 = CountMake(sngTemp)
             TempDispatX.OpLim = TempDispatX.OpLim0
             If sngTemp < 0.000001 Then
                 Return True

@@ -100,9 +100,9 @@ Public Class AmpsDialog
 	Function ReverseSetStructFold(ByVal trigger_table_index As Short)
 		Try
 			StructureFolder(trigger_table_index, 0) = amp1.amps_one.Flt_Code
-			StructureFolder(trigger_table_index, 1) = CShort(amp1.amps_one.Value.real)
-			StructureFolder(trigger_table_index, 2) = CShort(amp1.amps_one.Value.imag)
-			StructureFolder(trigger_table_index, 3) = CShort(amp1.i1test.highi.level)
+			StructureFolder(trigger_table_index, 1) = amp1.amps_one.Value.real
+			StructureFolder(trigger_table_index, 2) = amp1.amps_one.Value.imag
+			StructureFolder(trigger_table_index, 3) = amp1.i1test.highi.level
 			StructureFolder(trigger_table_index, 4) = amp1.i1test.highi.Count.Fbase
 			StructureFolder(trigger_table_index, 5) = amp1.i1test.highi.Count.Fcount
 

@@ -111,9 +111,9 @@ Public Class DcVoltsx
             Dim result As Single = 0
             If user_counts Then
                 If display_triggers_in_secondary_units = False Then
-                    result = CSng((user_counts * 10) / (65536 * dataDescriptor.sigrec(sig_index).vdata.asets.calib))
+                    result = (user_counts * 10) / (65536 * dataDescriptor.sigrec(sig_index).vdata.asets.calib)
                 Else
-                    result = CSng((user_counts * 10) / (65536 * dataDescriptor.sigrec(sig_index).vdata.asets.secondary))
+                    result = (user_counts * 10) / (65536 * dataDescriptor.sigrec(sig_index).vdata.asets.secondary)
                 End If
                 Counts2ValueVoltsx = result
             End If
@@ -249,7 +249,7 @@ Public Class DcVoltsx
             InputOverTriggerMinDuration()
             InputOpLimiter()
             Dim index As Integer = 0
-            index = CType(PolyEditMainFrm.EditAnalogTriggerInfoUserCtl1.AnalogTriggerLV.SelectedIndices.Item(0), Integer)
+            index = PolyEditMainFrm.EditAnalogTriggerInfoUserCtl1.AnalogTriggerLV.SelectedIndices.Item(0)
 
             With PolyEditMainFrm.EditAnalogTriggerInfoUserCtl1.AnalogTriggerLV.Items(index)
                 .SubItems(4).Text = CountExtract(TempDispatX.OpLim)
@@ -337,7 +337,7 @@ Public Class DcVoltsx
             DcxVolt.DCxhigh.level = Value2CountsVoltsx(result_over, iSigi_index)
             ' The over level is stored as an offset above the under level, not as an absolute
             ' count. Every display adds the two back together.
-            DcxVolt.DCxhigh.level = CType(DcxVolt.DCxhigh.level - DcxVolt.DCxlow.level, Short)
+            DcxVolt.DCxhigh.level = DcxVolt.DCxhigh.level - DcxVolt.DCxlow.level
 
         Catch ex As Exception
             sw.WriteLine(Now.ToString & " InputUnderTrigger Exception:" & ex.Message)
@@ -401,7 +401,7 @@ Public Class DcVoltsx
             DcxVolt.DCxlow.level = Value2CountsVoltsx(result_under, iSigi_index)
             ' The absolute over level is converted back to an offset from the under level,
             ' matching the stored layout.
-            DcxVolt.DCxhigh.level = CType(DcxVolt.DCxhigh.level - DcxVolt.DCxlow.level, Short)
+            DcxVolt.DCxhigh.level = DcxVolt.DCxhigh.level - DcxVolt.DCxlow.level
 
         Catch ex As Exception
             sw.WriteLine(Now.ToString & " InputOverTrigger Exception:" & ex.Message)
@@ -463,7 +463,7 @@ Public Class DcVoltsx
             ' A negative under level goes through Short2UShort so its bit pattern is kept. A
             ' direct conversion of a negative Short to UInt16 throws OverflowException.
             If DcxVolt.DCxlow.level < 0 Then
-                StructureFolder(trigger_table_index, 4) = CType(Short2UShort(DcxVolt.DCxlow.level), UInt16)
+                StructureFolder(trigger_table_index, 4) = Short2UShort(DcxVolt.DCxlow.level)
             Else
                 StructureFolder(trigger_table_index, 4) = CType(DcxVolt.DCxlow.level, UInt16)
             End If

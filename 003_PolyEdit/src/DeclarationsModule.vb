@@ -712,7 +712,7 @@ Module DeclarationsModule
     ''' of 0 returns 0, and a count from 8 to 30 keeps every bit left after the shift.
     ''' </summary>
     Public Function GetBitsAsByte(ByVal b As Byte, ByVal offset As Short, ByVal count As Short) As Byte
-        Dim byteTemp As Byte = CByte(b >> (offset And 7))
+        Dim byteTemp As Byte = b >> (offset And 7)
         byteTemp = CByte(byteTemp And ((1 << count) - 1))
         Return (byteTemp)
     End Function

@@ -134,7 +134,7 @@ Partial Public Class EditAnalogTriggerInfoUserCtl
             ' 46 is the period and 8 is backspace; every other key is rejected. Char.IsDigit also
             ' accepts non-ASCII decimal digits, and periods are not counted, so "1..2" gets
             ' through. Parsing the text must cope with both.
-            If Char.IsDigit(CType(e.KeyChar, Char)) Or Asc(CType(e.KeyChar, Char)) = 46 Or Asc(CType(e.KeyChar, Char)) = 8 Then
+            If Char.IsDigit(e.KeyChar) Or Asc(e.KeyChar) = 46 Or Asc(e.KeyChar) = 8 Then
                 e.Handled = False
             Else
                 e.Handled = True
@@ -154,7 +154,7 @@ Partial Public Class EditAnalogTriggerInfoUserCtl
                 Exit Sub
             End If
 
-            If Char.IsDigit(CType(e.KeyChar, Char)) Or Asc(CType(e.KeyChar, Char)) = 46 Or Asc(CType(e.KeyChar, Char)) = 8 Then
+            If Char.IsDigit(e.KeyChar) Or Asc(e.KeyChar) = 46 Or Asc(e.KeyChar) = 8 Then
                 e.Handled = False
             Else
                 e.Handled = True
@@ -170,7 +170,7 @@ Partial Public Class EditAnalogTriggerInfoUserCtl
                 Exit Sub
             End If
 
-            If Char.IsDigit(CType(e.KeyChar, Char)) Or Asc(CType(e.KeyChar, Char)) = 46 Or Asc(CType(e.KeyChar, Char)) = 8 Then
+            If Char.IsDigit(e.KeyChar) Or Asc(e.KeyChar) = 46 Or Asc(e.KeyChar) = 8 Then
                 e.Handled = False
             Else
                 e.Handled = True
@@ -189,7 +189,7 @@ Partial Public Class EditAnalogTriggerInfoUserCtl
                 Exit Sub
             End If
 
-            If Char.IsDigit(CType(e.KeyChar, Char)) Or Asc(CType(e.KeyChar, Char)) = 46 Or Asc(CType(e.KeyChar, Char)) = 8 Then
+            If Char.IsDigit(e.KeyChar) Or Asc(e.KeyChar) = 46 Or Asc(e.KeyChar) = 8 Then
                 e.Handled = False
             Else
                 e.Handled = True
@@ -206,7 +206,7 @@ Partial Public Class EditAnalogTriggerInfoUserCtl
                 Exit Sub
             End If
 
-            If Char.IsDigit(CType(e.KeyChar, Char)) Or Asc(CType(e.KeyChar, Char)) = 46 Or Asc(CType(e.KeyChar, Char)) = 8 Then
+            If Char.IsDigit(e.KeyChar) Or Asc(e.KeyChar) = 46 Or Asc(e.KeyChar) = 8 Then
                 e.Handled = False
             Else
                 e.Handled = True
@@ -222,7 +222,7 @@ Partial Public Class EditAnalogTriggerInfoUserCtl
                 Exit Sub
             End If
 
-            If Char.IsDigit(CType(e.KeyChar, Char)) Or Asc(CType(e.KeyChar, Char)) = 46 Or Asc(CType(e.KeyChar, Char)) = 8 Then
+            If Char.IsDigit(e.KeyChar) Or Asc(e.KeyChar) = 46 Or Asc(e.KeyChar) = 8 Then
                 e.Handled = False
             Else
                 e.Handled = True
@@ -240,7 +240,7 @@ Partial Public Class EditAnalogTriggerInfoUserCtl
                 Exit Sub
             End If
 
-            If Char.IsDigit(CType(e.KeyChar, Char)) Or Asc(CType(e.KeyChar, Char)) = 46 Or Asc(CType(e.KeyChar, Char)) = 8 Then
+            If Char.IsDigit(e.KeyChar) Or Asc(e.KeyChar) = 46 Or Asc(e.KeyChar) = 8 Then
                 e.Handled = False
             Else
                 e.Handled = True
@@ -257,7 +257,7 @@ Partial Public Class EditAnalogTriggerInfoUserCtl
                 Exit Sub
             End If
 
-            If Char.IsDigit(CType(e.KeyChar, Char)) Or Asc(CType(e.KeyChar, Char)) = 46 Or Asc(CType(e.KeyChar, Char)) = 8 Then
+            If Char.IsDigit(e.KeyChar) Or Asc(e.KeyChar) = 46 Or Asc(e.KeyChar) = 8 Then
                 e.Handled = False
             Else
                 e.Handled = True
@@ -274,7 +274,7 @@ Partial Public Class EditAnalogTriggerInfoUserCtl
                 Exit Sub
             End If
 
-            If Char.IsDigit(CType(e.KeyChar, Char)) Or Asc(CType(e.KeyChar, Char)) = 46 Or Asc(CType(e.KeyChar, Char)) = 8 Then
+            If Char.IsDigit(e.KeyChar) Or Asc(e.KeyChar) = 46 Or Asc(e.KeyChar) = 8 Then
                 e.Handled = False
             Else
                 e.Handled = True
@@ -291,7 +291,7 @@ Partial Public Class EditAnalogTriggerInfoUserCtl
                 Exit Sub
             End If
 
-            If Char.IsDigit(CType(e.KeyChar, Char)) Or Asc(CType(e.KeyChar, Char)) = 46 Or Asc(CType(e.KeyChar, Char)) = 8 Then
+            If Char.IsDigit(e.KeyChar) Or Asc(e.KeyChar) = 46 Or Asc(e.KeyChar) = 8 Then
                 e.Handled = False
             Else
                 e.Handled = True
@@ -308,7 +308,7 @@ Partial Public Class EditAnalogTriggerInfoUserCtl
                 Exit Sub
             End If
 
-            If Char.IsDigit(CType(e.KeyChar, Char)) Or Asc(CType(e.KeyChar, Char)) = 46 Or Asc(CType(e.KeyChar, Char)) = 8 Then
+            If Char.IsDigit(e.KeyChar) Or Asc(e.KeyChar) = 46 Or Asc(e.KeyChar) = 8 Then
                 e.Handled = False
             Else
                 e.Handled = True
@@ -325,7 +325,7 @@ Partial Public Class EditAnalogTriggerInfoUserCtl
                 Exit Sub
             End If
 
-            If Char.IsDigit(CType(e.KeyChar, Char)) Or Asc(CType(e.KeyChar, Char)) = 46 Or Asc(CType(e.KeyChar, Char)) = 8 Then
+            If Char.IsDigit(e.KeyChar) Or Asc(e.KeyChar) = 46 Or Asc(e.KeyChar) = 8 Then
                 e.Handled = False
             Else
                 e.Handled = True
@@ -342,7 +342,7 @@ Partial Public Class EditAnalogTriggerInfoUserCtl
                 Exit Sub
             End If
 
-            If Char.IsDigit(CType(e.KeyChar, Char)) Or Asc(CType(e.KeyChar, Char)) = 46 Or Asc(CType(e.KeyChar, Char)) = 8 Then
+            If Char.IsDigit(e.KeyChar) Or Asc(e.KeyChar) = 46 Or Asc(e.KeyChar) = 8 Then
                 e.Handled = False
             Else
                 e.Handled = True
@@ -359,7 +359,7 @@ Partial Public Class EditAnalogTriggerInfoUserCtl
                 Exit Sub
             End If
 
-            If Char.IsDigit(CType(e.KeyChar, Char)) Or Asc(CType(e.KeyChar, Char)) = 46 Or Asc(CType(e.KeyChar, Char)) = 8 Then
+            If Char.IsDigit(e.KeyChar) Or Asc(e.KeyChar) = 46 Or Asc(e.KeyChar) = 8 Then
                 e.Handled = False
             Else
                 e.Handled = True
@@ -376,7 +376,7 @@ Partial Public Class EditAnalogTriggerInfoUserCtl
                 Exit Sub
             End If
 
-            If Char.IsDigit(CType(e.KeyChar, Char)) Or Asc(CType(e.KeyChar, Char)) = 46 Or Asc(CType(e.KeyChar, Char)) = 8 Then
+            If Char.IsDigit(e.KeyChar) Or Asc(e.KeyChar) = 46 Or Asc(e.KeyChar) = 8 Then
                 e.Handled = False
             Else
                 e.Handled = True
@@ -393,7 +393,7 @@ Partial Public Class EditAnalogTriggerInfoUserCtl
                 Exit Sub
             End If
 
-            If Char.IsDigit(CType(e.KeyChar, Char)) Or Asc(CType(e.KeyChar, Char)) = 46 Or Asc(CType(e.KeyChar, Char)) = 8 Then
+            If Char.IsDigit(e.KeyChar) Or Asc(e.KeyChar) = 46 Or Asc(e.KeyChar) = 8 Then
                 e.Handled = False
             Else
                 e.Handled = True
@@ -409,7 +409,7 @@ Partial Public Class EditAnalogTriggerInfoUserCtl
                 Exit Sub
             End If
 
-            If Char.IsDigit(CType(e.KeyChar, Char)) Or Asc(CType(e.KeyChar, Char)) = 46 Or Asc(CType(e.KeyChar, Char)) = 8 Then
+            If Char.IsDigit(e.KeyChar) Or Asc(e.KeyChar) = 46 Or Asc(e.KeyChar) = 8 Then
                 e.Handled = False
             Else
                 e.Handled = True
@@ -429,7 +429,7 @@ Partial Public Class EditAnalogTriggerInfoUserCtl
             End If
 
             ' Group numbers go through the same filter, so a period is accepted here too.
-            If Char.IsDigit(CType(e.KeyChar, Char)) Or Asc(CType(e.KeyChar, Char)) = 46 Or Asc(CType(e.KeyChar, Char)) = 8 Then
+            If Char.IsDigit(e.KeyChar) Or Asc(e.KeyChar) = 46 Or Asc(e.KeyChar) = 8 Then
                 e.Handled = False
             Else
                 e.Handled = True

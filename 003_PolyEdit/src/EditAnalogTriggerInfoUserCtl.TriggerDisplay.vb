@@ -188,7 +188,7 @@ DisplayDBULExit:
                 freqlim = freqlim * savedickscanrate
                 freqlim = freqlim / TWO_PI
                 shift = CType(thelim And &HF, UInt16)
-                slope.lng = CType(thelim And &HFFF0, Integer)
+                slope.lng = thelim And &HFFF0
 
                 Do While (shift)
                     shift = CType(shift - 1, UInt16)

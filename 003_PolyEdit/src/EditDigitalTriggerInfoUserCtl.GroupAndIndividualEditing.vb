@@ -409,10 +409,10 @@ Partial Public Class EditDigitalTriggerInfoUserCtl
             ' example, Normals &H0005 with mask &H0004 and an even option becomes &H0001. Options
             ' 1, 3, 5 and 7 set the bit when it is clear. Option -1 flips nothing.
             If (Not (maskedNormals = 0.0) And (TriggerOption = 0 Or TriggerOption = 2 Or TriggerOption = 4 Or TriggerOption = 6)) Then
-                adidge.Normals = CType(normals Xor mask, UShort)
+                adidge.Normals = normals Xor mask
 
             ElseIf (maskedNormals = 0.0 And (TriggerOption = 1 Or TriggerOption = 3 Or TriggerOption = 5 Or TriggerOption = 7)) Then
-                adidge.Normals = CType(normals Xor mask, UShort)
+                adidge.Normals = normals Xor mask
             End If
 
             'The following code updates the Dig listview with new information.

@@ -282,16 +282,16 @@ Partial Public Class EditDigitalTriggerInfoUserCtl
         Try
             If sender Is Nothing Then
                 Exit Sub
-            ElseIf CType(CType(sender, TabControl).SelectedTab, System.Windows.Forms.TabPage) Is DigTrigInfoTab Then
+            ElseIf CType(sender, TabControl).SelectedTab Is DigTrigInfoTab Then
                 ' no code for this page
-            ElseIf CType(CType(sender, TabControl).SelectedTab, System.Windows.Forms.TabPage) Is EdGroupTriginfoTab Then
+            ElseIf CType(sender, TabControl).SelectedTab Is EdGroupTriginfoTab Then
                 ' The group and individual editors read item 0 of the selection, so a first item
                 ' is selected when there is none.
                 If (DigitalLV.SelectedIndices.Count = 0) Then
                     DigitalLV.SelectedIndices.Add(0)
                 End If
                 Call EditGroupTrigger()
-            ElseIf CType(CType(sender, TabControl).SelectedTab, System.Windows.Forms.TabPage) Is EdIndividualDigTrigInfoTab Then
+            ElseIf CType(sender, TabControl).SelectedTab Is EdIndividualDigTrigInfoTab Then
                 If (DigitalLV1.SelectedIndices.Count = 0) Then
                     DigitalLV1.SelectedIndices.Add(0)
                 End If

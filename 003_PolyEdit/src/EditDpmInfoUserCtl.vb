@@ -90,7 +90,7 @@ Public Class EditDpmInfoUserCtl
         Dim d01 As Double
 
         Try
-            d01 = CDbl(FltDegLocs.COSLIM / f32k)
+            d01 = FltDegLocs.COSLIM / f32k
             ' This is the inverse of InputCOSLIM: the register holds the square of the fraction
             ' times f32k, so the percentage is the square root times 100. Example: a stored 0.25 *
             ' f32k shows as 50.00.

@@ -146,7 +146,7 @@ Partial Public Class EditRecordInfoUserCtl
                                 Dim trigAction As UShort = UiTriggerAction
                                 Select Case trigAction
                                     Case 2
-                                        StructureFolder(adx, 6) = CUShort(TCFReaderModule.CountMake(TCFReaderModule.CountExtract(StructureFolder(adx, 6))))
+                                        StructureFolder(adx, 6) = TCFReaderModule.CountMake(TCFReaderModule.CountExtract(StructureFolder(adx, 6)))
                                         StructureFolder(adx, 7) = StructureFolder(adx, 6)
                                     Case Else
                                         ' Actions 7, 8 and 14 also enter later blocks. Their slots
@@ -478,7 +478,7 @@ Partial Public Class EditRecordInfoUserCtl
                     i -= CUShort(1)
                     temp.lng <<= &H1S
                 End While
-                temp.lng = CInt(temp.lng / CDbl(&H1 << CInt(FltDegLocs.Fshift + 1)))
+                temp.lng = CInt(temp.lng / CDbl(&H1 << (FltDegLocs.Fshift + 1)))
                 temp.lng = j.lng - temp.lng
 
                 polarity = temp.lng / 4294967296.0#

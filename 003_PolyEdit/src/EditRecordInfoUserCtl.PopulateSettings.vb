@@ -220,9 +220,9 @@ Partial Public Class EditRecordInfoUserCtl
             IRIGOffsetTextBox.Text = CType(TCF.recorder.irigb.ost, Int16)
             IRIGMaskTextBox.Text = CType(TCF.recorder.irigb.msk, Int16)
             ScfTime.Text = TCF.recorder.SCF_Time
-            SamplePerSecond.Text = CType(TCF.recorder.RTC_Sample_rate, UInt16)
-            RTCCableDelay.Text = CType(TCF.recorder.RTC_Cable_delay, UInt16)
-            RTCGlitchCounter.Text = CType(TCF.recorder.RTC_Glitch_cntr, UInt16)
+            SamplePerSecond.Text = TCF.recorder.RTC_Sample_rate
+            RTCCableDelay.Text = TCF.recorder.RTC_Cable_delay
+            RTCGlitchCounter.Text = TCF.recorder.RTC_Glitch_cntr
             RTCIrigbOut.Text = CType(TCF.recorder.RTC_Irigb_out_shift, Int16)
 
             ' Bit 15 of rte gives the sign, and bit 1 of call_and_time picks FAST. The four

@@ -318,7 +318,7 @@ Module TCFReaderModule
                 ' The digital of entry n is stored one slot earlier. VB widens Elem - 1 to
                 ' Integer, so entry 0 gives -1 And 15 = 15 and wraps to the last slot.
                 DigitalPlace(((Elem - 1) And 15)) = DigTranslate(TempWord And 3)
-                RealAnaOrder(Elem) = AnaTranslate(CType(TempWord >> 4, UShort))
+                RealAnaOrder(Elem) = AnaTranslate(TempWord >> 4)
                 Bottom = CType(Elem + 1, UShort)
 
                 DigChannel = CType(TempWord And 15, UShort)
@@ -856,7 +856,7 @@ Module TCFReaderModule
 
             ' Without a type 1 or 2 board, the board searches below would never end, so the
             ' routine stops here after the reset.
-            If CType(iNumFaults + iNumFreqs, Short) = 0 Then Exit Function
+            If (iNumFaults + iNumFreqs) = 0 Then Exit Function
 
             ' VB / divides in floating point, and CType to Short rounds half to even. So ccnt 50
             ' over 3 boards gives 16.67 and becomes 17, and 33 over 2 gives 16.5 and becomes 16.
@@ -902,7 +902,7 @@ Module TCFReaderModule
                         ' uiThisDPM. It points at this channel's board here, so each fault-board
                         ' channel re-reads that board's folders.
                         UndoDspStruct()
-                        SmallFolderIndex = ScreenLineToTriggerLine(CType(AccessArrayIndex, Short))
+                        SmallFolderIndex = ScreenLineToTriggerLine(AccessArrayIndex)
                         Mdpm(uiThisDPM).FolderIndex(AccessArrayIndex) = SmallFolderIndex
                         IsaDispatchx(TdispatX(SmallFolderIndex, 0S))
                         Mdpm(uiThisDPM).TriggerType(AccessArrayIndex) = CType(UiTriggerAction, Short)
@@ -1027,7 +1027,7 @@ Module TCFReaderModule
                 Mdpm(ClosestFolder).PosnInTypeOrder(AccessArrayIndex) = CType(EntryCount + 1, Short)
                 ' Type 4 marks a single digital input; the scanned channels carry sigrec flags 0,
                 ' 1 or 2.
-                Mdpm(ClosestFolder).ChannelType(AccessArrayIndex) = CType(4S, Short)
+                Mdpm(ClosestFolder).ChannelType(AccessArrayIndex) = 4S
                 EntryCount += 1
                 AccessArrayIndex += 1S
             Next
@@ -1063,7 +1063,7 @@ Module TCFReaderModule
                         ' Frequency lookups stop at index 6, so only the first six actions can
                         ' match. No match leaves UiTriggerAction at 6 and returns 0.
                         If UiTriggerAction = 6US Then IsaDispatchx = DispattrT : Exit Function
-                        Checkitem = CType(FreqActionList(UiTriggerAction) Or 64000US, UShort)
+                        Checkitem = FreqActionList(UiTriggerAction) Or 64000US
                         If Checkitem = TestStruct.Action Then Exit Do
                         UiTriggerAction += 1US
                     Loop Until UiTriggerAction > 14US
@@ -1073,7 +1073,7 @@ Module TCFReaderModule
 
                     For UiTriggerAction = 0US To 14US  ' FLTS Only
                         Checkitem = FltActionList(UiTriggerAction)
-                        Checkitem = CType(Checkitem Or 64000US, UShort)
+                        Checkitem = Checkitem Or 64000US
                         If Checkitem = TestStruct.Action Then Exit For
                     Next UiTriggerAction
                     ' On fault boards, a miss leaves UiTriggerAction at 15 and returns 0. A hit
@@ -1089,7 +1089,7 @@ Module TCFReaderModule
                 Case &H8US
                     For UiTriggerAction = 0US To 14US
                         If UiTriggerAction = 1 And TestStruct.DataBase < 1536US Then
-                            UiTriggerAction = CType(UiTriggerAction + 1US, UShort)
+                            UiTriggerAction = UiTriggerAction + 1US
                             Checkitem = ImpActionList(UiTriggerAction) Or 64000US
                         End If
                     Next UiTriggerAction
@@ -1310,12 +1310,12 @@ Module TCFReaderModule
             ' 6. The new type is written back into TCF, so a second call on the same board starts
             ' from the rewritten prog_index.
             If TCF.dsp(CType(uiThisDPM, Integer)).dpm_addr And &H400 Then
-                CouplingVar = CType(TCF.dsp(CType(uiThisDPM, Integer)).dpm_addr And (Not &H400US), UShort)
+                CouplingVar = TCF.dsp(CType(uiThisDPM, Integer)).dpm_addr And (Not &H400US)
                 For dpmSub = 0US To 7US
                     If (TCF.dsp(dpmSub).dpm_addr And &HFF00US) <> (CouplingVar And &HFF00US) AndAlso dpmSub = 8US Then Exit For
                 Next
                 If DspType <> 0US Then
-                    DspType = CType(DspType Or &H4US, UShort)
+                    DspType = DspType Or &H4US
                     Dtype(CType(uiThisDPM, Integer)) = CType(DspType, Short)
                     TCF.dsp(CType(uiThisDPM, Integer)).prog_index = Convert.ToByte(DspType)
                     SecondProcessor = 1
@@ -1342,20 +1342,20 @@ Module TCFReaderModule
             ' = &H640 gives a start index of 64.
             If DspType And &H8US Then	'For action records:
                 Xseg = &H600US
-                DispStartAddress = CType(TCF.dsp(CType(uiThisDPM, Integer)).gseg(4) - &H600US, UShort)  'Set global start address register
+                DispStartAddress = TCF.dsp(CType(uiThisDPM, Integer)).gseg(4) - &H600US  'Set global start address register
                 For dpmSub = 0 To 14
                     Words2Move(dpmSub) = ImpWords2Move(dpmSub)
                 Next
             ElseIf DspType And &H2US Then
                 Xseg = &H600US
-                DispStartAddress = CType(TCF.dsp(CType(uiThisDPM, Integer)).gseg(4) - &H600US, UShort) 'Set global start address register
+                DispStartAddress = TCF.dsp(CType(uiThisDPM, Integer)).gseg(4) - &H600US 'Set global start address register
                 For dpmSub = 0 To 14
                     If dpmSub >= FrqWords2Move.Length Then Exit For
                     Words2Move(dpmSub) = FrqWords2Move(dpmSub)
                 Next
             ElseIf DspType And &H1US Then
                 Xseg = &H600US
-                DispStartAddress = CType(TCF.dsp(CType(uiThisDPM, Integer)).gseg(4) - &H600US, UShort)  'Set global start address register
+                DispStartAddress = TCF.dsp(CType(uiThisDPM, Integer)).gseg(4) - &H600US  'Set global start address register
                 For dpmSub = 0 To 14
                     Words2Move(dpmSub) = FltWords2Move(dpmSub)
                 Next
@@ -1371,9 +1371,9 @@ Module TCFReaderModule
                 ' Example: xseg(dpmSub) = &H700 gives RestartAddress 256, and xseg(256) = &H680
                 ' gives DispatchListAddress 128. A zero there ends the whole routine with False.
                 If UiTriggerAction = 0US Then
-                    RestartAddress = CType(TCF.dsp(CType(uiThisDPM, Integer)).xseg(dpmSub) - Xseg, UShort)
+                    RestartAddress = TCF.dsp(CType(uiThisDPM, Integer)).xseg(dpmSub) - Xseg
                     If TCF.dsp(CType(uiThisDPM, Integer)).xseg(RestartAddress) > 0US Then
-                        DispatchListAddress = CType(TCF.dsp(CType(uiThisDPM, Integer)).xseg(RestartAddress) - Xseg, UShort)
+                        DispatchListAddress = TCF.dsp(CType(uiThisDPM, Integer)).xseg(RestartAddress) - Xseg
                         Exit For
                     End If
                     Exit Function
@@ -1392,11 +1392,11 @@ Module TCFReaderModule
                 ' words, and entries start one past it. For example, a head at 128 puts the
                 ' entries from 134.
                 flt_freq_ops.Dispatx1.DataBase = TCF.dsp(CType(uiThisDPM, Integer)).xseg(CType(DispatchListAddress, Integer))
-                flt_freq_ops.Dispatx1.Action = TCF.dsp(CType(uiThisDPM, Integer)).xseg(CType(DispatchListAddress + 1S, Integer))
-                flt_freq_ops.BlockX = TCF.dsp(CType(uiThisDPM, Integer)).xseg(CType(DispatchListAddress + 2S, Integer))
-                flt_freq_ops.BlockY = TCF.dsp(CType(uiThisDPM, Integer)).xseg(CType(DispatchListAddress + 3S, Integer))
-                flt_freq_ops.OpLim0 = TCF.dsp(CType(uiThisDPM, Integer)).xseg(CType(DispatchListAddress + 4S, Integer))
-                flt_freq_ops.OpLim = TCF.dsp(CType(uiThisDPM, Integer)).xseg(CType(DispatchListAddress + 5S, Integer))
+                flt_freq_ops.Dispatx1.Action = TCF.dsp(CType(uiThisDPM, Integer)).xseg(DispatchListAddress + 1S)
+                flt_freq_ops.BlockX = TCF.dsp(CType(uiThisDPM, Integer)).xseg(DispatchListAddress + 2S)
+                flt_freq_ops.BlockY = TCF.dsp(CType(uiThisDPM, Integer)).xseg(DispatchListAddress + 3S)
+                flt_freq_ops.OpLim0 = TCF.dsp(CType(uiThisDPM, Integer)).xseg(DispatchListAddress + 4S)
+                flt_freq_ops.OpLim = TCF.dsp(CType(uiThisDPM, Integer)).xseg(DispatchListAddress + 5S)
 
                 DispatchListAddress = CType(DispatchListAddress + (dpmSub - 1S), UShort)
 
@@ -1419,7 +1419,7 @@ Module TCFReaderModule
                 flt_freq_data.Flimit.Count.Fbase = TCF.dsp(CType(uiThisDPM, Integer)).xseg(CType(fr_loc + 10, UShort))
                 flt_freq_data.Flimit.Count.Fcount = TCF.dsp(CType(uiThisDPM, Integer)).xseg(CType(fr_loc + 11, UShort))
 
-                dpmSub = CType(DispatchListAddress + 1US, UShort)
+                dpmSub = DispatchListAddress + 1US
                 SSindex = 0US
             End If
             ' One pass per dispatch entry. The entry is copied into a SmallFolder row and its data
@@ -1428,7 +1428,7 @@ Module TCFReaderModule
             Do While dpmSub < TCF.dsp(CType(uiThisDPM, Integer)).xseg.Length
                 OtherIndex = CType(2US + IsaDispatchx(SetXSegMemory(CType(uiThisDPM, Integer), dpmSub)), UShort)
                 ' Original problem
-                SmallFolder(SSindex, 9) = CType(dpmSub + Xseg, UShort)
+                SmallFolder(SSindex, 9) = dpmSub + Xseg
                 ' END OF Original problem
                 ActionStorage = TCF.dsp(CType(uiThisDPM, Integer)).xseg(CType(dpmSub, Integer))
                 ' Column 10 keeps the data block's original DSP address. RedoDspStruct matches
@@ -1442,7 +1442,7 @@ Module TCFReaderModule
                 ' The data block is copied only for a nonzero action whose DataBase lies inside
                 ' xseg's DSP range, Xseg to Xseg + 512.
                 If UiTriggerAction And (ActionStorage >= Xseg) And (ActionStorage <= Xseg + TCF.dsp(0).xseg.Length) Then
-                    ActionStorage = CType(ActionStorage - Xseg, UShort)
+                    ActionStorage = ActionStorage - Xseg
                     SavedAction = UiTriggerAction
                     ISAE = "0"c
                     ' For fault actions 3 and 12, and frequency actions 5 and 2 below, the block's
@@ -1488,7 +1488,7 @@ Module TCFReaderModule
                     If DspType And &H8 And (UiTriggerAction = 4) Then
 
                         SetstructureFolder(CType(SSindex, UInteger), 0)
-                        ActionStorage = CType(imp_amperage_ptr.Findt - Xseg, UShort)
+                        ActionStorage = imp_amperage_ptr.Findt - Xseg
                         Setxsegmem(CType(uiThisDPM, Integer), ActionStorage)
 
                         imp_amperage_ptr.TrigStuff.Cosine = trigno_ptr.Cosine
@@ -1526,10 +1526,10 @@ Module TCFReaderModule
     Private Function Setxsegmem(ByVal uiiThisDPM As Integer, ByVal databaseadd As UInteger)
         Try
             If TCF.dsp Is Nothing Then Exit Function
-            trigno_ptr.Cosine = TCF.dsp(CType(uiiThisDPM, Integer)).xseg(CType(databaseadd, Integer))
-            trigno_ptr.Sine = TCF.dsp(CType(uiiThisDPM, Integer)).xseg(CType(databaseadd + 1, Integer))
-            trigno_ptr.MinVolt = TCF.dsp(CType(uiiThisDPM, Integer)).xseg(CType(databaseadd + 2, Integer))
-            trigno_ptr.MinAmps = TCF.dsp(CType(uiiThisDPM, Integer)).xseg(CType(databaseadd + 3, Integer))
+            trigno_ptr.Cosine = TCF.dsp(uiiThisDPM).xseg(CType(databaseadd, Integer))
+            trigno_ptr.Sine = TCF.dsp(uiiThisDPM).xseg(CType(databaseadd + 1, Integer))
+            trigno_ptr.MinVolt = TCF.dsp(uiiThisDPM).xseg(CType(databaseadd + 2, Integer))
+            trigno_ptr.MinAmps = TCF.dsp(uiiThisDPM).xseg(CType(databaseadd + 3, Integer))
 
         Catch ex As Exception
             sw.WriteLine(Now.ToString & " Setxsegmem Exception: " & ex.Message)
@@ -1544,30 +1544,30 @@ Module TCFReaderModule
     Public Function SetstructureFolder(ByVal whtline As UInteger, ByVal secindx As Integer)
         Try
             imp_amperage_ptr.Findv = StructureFolder(CType(whtline, Integer), secindx)
-            imp_amperage_ptr.Findt = CType(StructureFolder(CType(whtline, Integer), secindx + 1), UShort)
+            imp_amperage_ptr.Findt = StructureFolder(CType(whtline, Integer), secindx + 1)
             imp_amperage_ptr.Lvalue.real = CType(StructureFolder(CType(whtline, Integer), secindx + 2), Short)
             imp_amperage_ptr.Lvalue.imag = CType(StructureFolder(CType(whtline, Integer), secindx + 3), Short)
-            imp_amperage_ptr.Yr = CType(StructureFolder(CType(whtline, Integer), secindx + 4), UShort)
-            imp_amperage_ptr.Yr2 = CType(StructureFolder(CType(whtline, Integer), secindx + 5), UShort)
-            imp_amperage_ptr.Yi = CType(StructureFolder(CType(whtline, Integer), secindx + 6), UShort)
-            imp_amperage_ptr.Yi2 = CType(StructureFolder(CType(whtline, Integer), secindx + 7), UShort)
+            imp_amperage_ptr.Yr = StructureFolder(CType(whtline, Integer), secindx + 4)
+            imp_amperage_ptr.Yr2 = StructureFolder(CType(whtline, Integer), secindx + 5)
+            imp_amperage_ptr.Yi = StructureFolder(CType(whtline, Integer), secindx + 6)
+            imp_amperage_ptr.Yi2 = StructureFolder(CType(whtline, Integer), secindx + 7)
             imp_amperage_ptr.Yband1 = CType(StructureFolder(CType(whtline, Integer), secindx + 8), Short)
             imp_amperage_ptr.Yband2 = CType(StructureFolder(CType(whtline, Integer), secindx + 9), Short)
-            imp_amperage_ptr.YCount.Sbase = CType(StructureFolder(CType(whtline, Integer), secindx + 10), UShort)
-            imp_amperage_ptr.YCount.Scount = CType(StructureFolder(CType(whtline, Integer), secindx + 11), UShort)
-            imp_amperage_ptr.YCount.ShySter = CType(StructureFolder(CType(whtline, Integer), secindx + 12), UShort)
-            imp_amperage_ptr.Power = CType(StructureFolder(CType(whtline, Integer), secindx + 13), UShort)
-            imp_amperage_ptr.Power2 = CType(StructureFolder(CType(whtline, Integer), secindx + 14), UShort)
-            imp_amperage_ptr.Plim = CType(StructureFolder(CType(whtline, Integer), secindx + 15), UShort)
-            imp_amperage_ptr.PCount.Sbase = CType(StructureFolder(CType(whtline, Integer), secindx + 16), UShort)
-            imp_amperage_ptr.PCount.Scount = CType(StructureFolder(CType(whtline, Integer), secindx + 17), UShort)
-            imp_amperage_ptr.PCount.ShySter = CType(StructureFolder(CType(whtline, Integer), secindx + 18), UShort)
-            imp_amperage_ptr.Vars = CType(StructureFolder(CType(whtline, Integer), secindx + 19), UShort)
-            imp_amperage_ptr.Vars2 = CType(StructureFolder(CType(whtline, Integer), secindx + 20), UShort)
-            imp_amperage_ptr.Vlim = CType(StructureFolder(CType(whtline, Integer), secindx + 21), UShort)
-            imp_amperage_ptr.VCount.Sbase = CType(StructureFolder(CType(whtline, Integer), secindx + 22), UShort)
-            imp_amperage_ptr.VCount.Scount = CType(StructureFolder(CType(whtline, Integer), secindx + 23), UShort)
-            imp_amperage_ptr.VCount.ShySter = CType(StructureFolder(CType(whtline, Integer), secindx + 24), UShort)
+            imp_amperage_ptr.YCount.Sbase = StructureFolder(CType(whtline, Integer), secindx + 10)
+            imp_amperage_ptr.YCount.Scount = StructureFolder(CType(whtline, Integer), secindx + 11)
+            imp_amperage_ptr.YCount.ShySter = StructureFolder(CType(whtline, Integer), secindx + 12)
+            imp_amperage_ptr.Power = StructureFolder(CType(whtline, Integer), secindx + 13)
+            imp_amperage_ptr.Power2 = StructureFolder(CType(whtline, Integer), secindx + 14)
+            imp_amperage_ptr.Plim = StructureFolder(CType(whtline, Integer), secindx + 15)
+            imp_amperage_ptr.PCount.Sbase = StructureFolder(CType(whtline, Integer), secindx + 16)
+            imp_amperage_ptr.PCount.Scount = StructureFolder(CType(whtline, Integer), secindx + 17)
+            imp_amperage_ptr.PCount.ShySter = StructureFolder(CType(whtline, Integer), secindx + 18)
+            imp_amperage_ptr.Vars = StructureFolder(CType(whtline, Integer), secindx + 19)
+            imp_amperage_ptr.Vars2 = StructureFolder(CType(whtline, Integer), secindx + 20)
+            imp_amperage_ptr.Vlim = StructureFolder(CType(whtline, Integer), secindx + 21)
+            imp_amperage_ptr.VCount.Sbase = StructureFolder(CType(whtline, Integer), secindx + 22)
+            imp_amperage_ptr.VCount.Scount = StructureFolder(CType(whtline, Integer), secindx + 23)
+            imp_amperage_ptr.VCount.ShySter = StructureFolder(CType(whtline, Integer), secindx + 24)
             imp_amperage_ptr.TrigStuff.Cosine = StructureFolder(CType(whtline, Integer), secindx + 25)
             imp_amperage_ptr.TrigStuff.Sine = StructureFolder(CType(whtline, Integer), secindx + 26)
             imp_amperage_ptr.TrigStuff.MinVolt = StructureFolder(CType(whtline, Integer), secindx + 27)
@@ -1916,7 +1916,7 @@ Module TCFReaderModule
                 TdispatX(CType(LocalFaultsUsed, Short), 0)
                 IsaDispatchx(TempDispatX.Dispatx1)
                 If DspType = &H1US Then TempCycles = FltActionCycles(UiTriggerAction)
-                CyclesOfTime = CType(CyclesOfTime + TempCycles, UShort)
+                CyclesOfTime = CyclesOfTime + TempCycles
             Next LocalFaultsUsed
             If DspType = 1 AndAlso flt_freq_ops.Dispatx1.Action = 64013 Then CyclesOfTime += 110US
 
@@ -1994,7 +1994,7 @@ Module TCFReaderModule
         Dim TempOne As UShort = 257US
         Dim TempTwo As UShort = 0US
         Try
-            TempTwo = CType(TwistedDsp(channel_num) + uiThisDPM * 32US, UShort)
+            TempTwo = TwistedDsp(channel_num) + uiThisDPM * 32US
             For uiTemp = 0US To 127US
                 If dataDescriptor.sigrec Is Nothing Then Exit Function
                 If dataDescriptor.sigrec(uiTemp).chanl = TempTwo Then
@@ -2056,7 +2056,7 @@ Module TCFReaderModule
 
                     ' Every copied block gets a new DSP address, data_base_address + Xseg, and the
                     ' entry's DataBase in SmallFolder is rewritten to match.
-                    TempDispatX.Dispatx1.DataBase = CType(data_base_address + Xseg, UShort)
+                    TempDispatX.Dispatx1.DataBase = data_base_address + Xseg
                     SmallFolder(index, 0) = TempDispatX.Dispatx1.DataBase
 
                     'Checking for Impedance Volts
@@ -2101,7 +2101,7 @@ Module TCFReaderModule
                                     If (dataDescriptor.sigrec(UntwistDsp(secondIndex)).pwr_flags And 3) = 2 Then ActionOutput = 3US
                                     If ActionOutput Then
                                         TempDispatX.Dispatx1.Action = &HFBF0US
-                                        TempDispatX.Dispatx1.DataBase = CType(data_base_address + &H600US + ActionOutput, UShort)
+                                        TempDispatX.Dispatx1.DataBase = data_base_address + &H600US + ActionOutput
                                         SmallFolder(secondIndex, 0) = TempDispatX.Dispatx1.DataBase
                                         SmallFolder(secondIndex, 1) = TempDispatX.Dispatx1.Action
                                     End If
@@ -2157,7 +2157,7 @@ Module TCFReaderModule
                 ' we only have one fault and one frequency(That'll change) flt_freq_data is a structure that's copied 
                 ' into DSP space at flt_freq_ops.dispatx1.database. We can put a 1536 + data_base_address here because
                 ' the below fields are not pointers that have to be converted. 
-                flt_freq_ops.Dispatx1.DataBase = CType(data_base_address + &H600US, UShort)
+                flt_freq_ops.Dispatx1.DataBase = data_base_address + &H600US
                 ' flt_freq_data is written as 12 words right after the blocks.
                 ' flt_freq_ops.DataBase is set to its DSP address so that the list head points at
                 ' it.
@@ -2167,7 +2167,7 @@ Module TCFReaderModule
                 data_base_address += 1US
                 TCF.dsp(uiThisDPM).xseg(data_base_address) = CType(flt_freq_data.DeadFreq, UShort)
                 data_base_address += 1US
-                TCF.dsp(uiThisDPM).xseg(data_base_address) = CType(flt_freq_data.Fact.Fbase, UShort)
+                TCF.dsp(uiThisDPM).xseg(data_base_address) = flt_freq_data.Fact.Fbase
                 data_base_address += 1US
                 TCF.dsp(uiThisDPM).xseg(data_base_address) = flt_freq_data.Fact.Fcount
                 data_base_address += 1US
@@ -2262,7 +2262,7 @@ Module TCFReaderModule
                                 TempIndex = TempIndex Or &B1000000
                             End If
                             TempIndex = TempIndex Or &HC000
-                            StructureFolder(index, 0) = CType(TempIndex, UShort)
+                            StructureFolder(index, 0) = TempIndex
                         End If
                     End If
                 Next
@@ -2273,7 +2273,7 @@ Module TCFReaderModule
                 ' &H61. An action 2 or 10 entry that IsaDispatchx reports with extra words
                 ' overrides them with its block address plus 2: odd TwistedDsp goes into gseg(6),
                 ' even into gseg(8). The last such entry wins.
-                TCF.dsp(uiThisDPM).gseg(4) = CType(DispStartAddress + &H600US, UShort)
+                TCF.dsp(uiThisDPM).gseg(4) = DispStartAddress + &H600US
                 TCF.dsp(uiThisDPM).gseg(6) = &H61US '      OFFSET FOR POS LOW FLTS RESULTS
                 TCF.dsp(uiThisDPM).gseg(8) = &H61US '      OFFSET FOR NEG HIGH FLTS RESULTS
 
@@ -2288,7 +2288,7 @@ Module TCFReaderModule
                 Next
             ElseIf DspType = 3 Or DspType = 2 Then
                 ' Frequency boards default gseg(6) and gseg(8) to &H62.
-                TCF.dsp(uiThisDPM).gseg(4) = CType(DispStartAddress + Xseg, UShort)
+                TCF.dsp(uiThisDPM).gseg(4) = DispStartAddress + Xseg
                 If DspType = 2 Then
                     TCF.dsp(uiThisDPM).gseg(6) = &H62US
                     TCF.dsp(uiThisDPM).gseg(8) = &H62US
@@ -2318,11 +2318,11 @@ Module TCFReaderModule
             Next
             ' After the loop, index equals WordsScanned, so this rewrites the last row's DataBase
             ' in SmallFolder only. The final xseg word holds DispatchListAddress + Xseg.
-            TempDispatX.Dispatx1.DataBase = CType(data_base_address + Xseg, UShort)
+            TempDispatX.Dispatx1.DataBase = data_base_address + Xseg
             SmallFolder(index - 1, 0) = TempDispatX.Dispatx1.DataBase
 
             ' Original problem
-            TCF.dsp(uiThisDPM).xseg(data_base_address) = CType(DispatchListAddress + Xseg, UShort)
+            TCF.dsp(uiThisDPM).xseg(data_base_address) = DispatchListAddress + Xseg
             ' END OF Original problem
 
         Catch ex As Exception
@@ -2752,11 +2752,11 @@ Module TCFReaderModule
         Try
             ' double to cplx
             If FltDegLocs.Freq1 > Short.MaxValue Then
-                temp1.imag = CType(UShort2Short(FltDegLocs.Freq1), Short)
+                temp1.imag = UShort2Short(FltDegLocs.Freq1)
             Else : temp1.imag = CType(FltDegLocs.Freq1, Short)
             End If
             If FltDegLocs.Freq2 > Short.MaxValue Then
-                temp1.real = CType(UShort2Short(FltDegLocs.Freq2), Short)
+                temp1.real = UShort2Short(FltDegLocs.Freq2)
             Else : temp1.real = CType(FltDegLocs.Freq2, Short)
             End If
             If temp1.lng Then
@@ -2782,8 +2782,8 @@ Module TCFReaderModule
                     temp4.lng >>= 1
                     shift += 1S
                 Loop
-                temp4.lng = CType(temp4.lng And (&HFFFF - &HF), Integer)
-                temp4.lng = CType(temp4.lng Or CType(shift And &HF, Integer), Integer)
+                temp4.lng = temp4.lng And (&HFFFF - &HF)
+                temp4.lng = temp4.lng Or (shift And &HF)
                 Return (CType(temp4.lng, UShort))
 
             End If

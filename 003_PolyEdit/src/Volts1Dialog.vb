@@ -417,7 +417,7 @@ Public Class Volts1Dialog
             If (fabs(show_time) < 0.000001) Then
                 lvItem.SubItems(4).Text = "DISABLED"
             Else
-                lvItem.SubItems(4).Text = CStr((show_time.ToString("0.00")))
+                lvItem.SubItems(4).Text = show_time.ToString("0.00")
             End If
 
             ' The dispatch entry and the trigger fields are written separately. ReverseVolts1 does
@@ -870,7 +870,7 @@ Public Class Volts1Dialog
                 ' with DialogResult.No.
                 doitanyway = CShort(MessageBox.Show("Setting the OpLimit to zero disabled this trigger. Do you want to continue?", "Disable Trigger", MessageBoxButtons.YesNo, MessageBoxIcon.Exclamation))
                 If doitanyway = DialogResult.No Then
-                    TempDispatX.OpLim0 = CUShort(opval)
+                    TempDispatX.OpLim0 = opval
                 Else
                 End If
             End If

@@ -254,8 +254,8 @@ Public Class Volts1xDialog
         Try
 
             Dim hexval As UShort
-            hexval = eunits2hexVolts1x1(value, CType(sig_index, UShort))
-            d_to_ui_to_dVolts1x1 = hex2eunitsVolts1x1(CType(hexval, UShort), sig_index)
+            hexval = eunits2hexVolts1x1(value, sig_index)
+            d_to_ui_to_dVolts1x1 = hex2eunitsVolts1x1(hexval, sig_index)
         Catch Excp As Exception
             sw.WriteLine(Now.ToString & " d_to_ui_to_dVolts1x1 Exception: " & Excp.Message)
         End Try
@@ -346,18 +346,18 @@ Public Class Volts1xDialog
     Public Function Volts1xRestoreOriginalDataValues()
 
         Try
-            avolts_1x.volts_one.Flt_Code = CType(volts1xtemp_value(0), UShort)
+            avolts_1x.volts_one.Flt_Code = volts1xtemp_value(0)
             avolts_1x.volts_one.Value.real = CType(volts1xtemp_value(1), Short)
             avolts_1x.volts_one.Value.imag = CType(volts1xtemp_value(2), Short)
             avolts_1x.v1test.dv_factor = CType(volts1xtemp_value(3), Short)
             avolts_1x.v1test.deadvolts = CType(volts1xtemp_value(4), Short)
             avolts_1x.v1test.dv_accum11 = volts1xtemp_value(5)
             avolts_1x.v1test.dv_accum12 = volts1xtemp_value(6)
-            avolts_1x.v1test.Vact.Fbase = CType(volts1xtemp_value(7), UShort)
-            avolts_1x.v1test.Vact.Fcount = CType(volts1xtemp_value(8), UShort)
+            avolts_1x.v1test.Vact.Fbase = volts1xtemp_value(7)
+            avolts_1x.v1test.Vact.Fcount = volts1xtemp_value(8)
             avolts_1x.v1test.low_volt = CType(volts1xtemp_value(9), Short)
-            avolts_1x.v1test.low_count.Fbase = CType(volts1xtemp_value(10), UShort)
-            avolts_1x.v1test.low_count.Fcount = CType(volts1xtemp_value(11), UShort)
+            avolts_1x.v1test.low_count.Fbase = volts1xtemp_value(10)
+            avolts_1x.v1test.low_count.Fcount = volts1xtemp_value(11)
             avolts_1x.v1test.hi_volt = CType(volts1xtemp_value(12), Short)
             TempDispatX.OpLim0 = volts1xtemp_value(13)
 
