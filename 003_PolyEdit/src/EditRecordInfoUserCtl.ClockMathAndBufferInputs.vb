@@ -422,7 +422,7 @@ Partial Public Class EditRecordInfoUserCtl
                 ' The slowdown is stored after passing through BitReversalModule.RotateNum. The
                 ' scan rate line below applies RotateNum again when reading it back. Text that
                 ' does not convert to a byte throws here and is only logged.
-                TCF.dsp(first_ForF_board).slowdown = Convert.ToByte(BitReversalModule.RotateNum(CByte(SoftWareTextBox.Text)))
+                TCF.dsp(first_ForF_board).slowdown = BitReversalModule.RotateNum(CByte(SoftWareTextBox.Text))
                 NewSpd = HostSpeed  'HostSpeed gets lost in the translations of ;
                 'changing the slowdown ,HostSpeed changed for the cause ;
                 'maybe it should be undone when the cancel button is selected;
@@ -438,7 +438,7 @@ Partial Public Class EditRecordInfoUserCtl
                 Dim ScanInt As Int16
                 ' Scan rate = clock / jumper / slowdown. Example: 6,000,000 / 100 / 10 = 6000. A
                 ' result above 32767 cannot fit the Short and throws.
-                ScanInt = CShort(TCFReaderModule.GetClockSpeed() / TCF.dsp(0).info.one.jumper / BitReversalModule.RotateNum(Convert.ToByte(TCF.dsp(0).slowdown)))
+                ScanInt = CShort(TCFReaderModule.GetClockSpeed() / TCF.dsp(0).info.one.jumper / BitReversalModule.RotateNum(TCF.dsp(0).slowdown))
                 ScanRateTextBox.Text = CStr(Math.Ceiling(ScanInt))
 
             End If

@@ -72,9 +72,7 @@ Partial Public Class EditRecordInfoUserCtl
             ' StoreRatesandspeedOriginalDataValues are not run.
             If TCF.dsp Is Nothing Then Exit Function
 
-            ' Convert.ToByte throws OverflowException for a slowdown above 255. The catch below
-            ' logs it, and every field after this point keeps its previous content.
-            Dim slowdown As Integer = RotateNum(Convert.ToByte(TCF.dsp(0).slowdown))
+            Dim slowdown As Integer = RotateNum(TCF.dsp(0).slowdown)
             SoftWareTextBox.Text = slowdown
 
             Dim hardware As Integer

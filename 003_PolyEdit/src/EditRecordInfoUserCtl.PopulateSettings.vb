@@ -125,7 +125,7 @@ Partial Public Class EditRecordInfoUserCtl
             If TCF.recorder.overview_set < Short.MinValue Or TCF.recorder.overview_set > Short.MaxValue Then
                 OverViewTextBox.Text = Abs(UShort2Short(TCF.recorder.overview_set))
             Else
-                OverViewTextBox.Text = ToInt16(Abs(TCF.recorder.overview_set))
+                OverViewTextBox.Text = Abs(TCF.recorder.overview_set)
             End If
 
             If TCF.recorder.overview_compression = 0 Then

@@ -44,7 +44,7 @@ Partial Public Class EditRecordInfoUserCtl
             ScanRateTextBox.Text = Math.Ceiling(GetClockSpeed() / TCF.dsp(0).info.one.jumper / RotateNum(TCF.dsp(first_ForF_board).slowdown))
             ' The box is refilled from dsp(0).slowdown rather than from the typed text. When
             ' first_ForF_board is 0, this echoes the value just stored.
-            SoftWareTextBox.Text = RotateNum(Convert.ToByte(TCF.dsp(0).slowdown))
+            SoftWareTextBox.Text = RotateNum(TCF.dsp(0).slowdown)
         Catch ex As Exception
             sw.WriteLine(Now.ToString + " SoftWareTextBox_Leave exception" + ex.Message)
         End Try

@@ -444,7 +444,7 @@ Module TCFReaderModule
                 tempFreq = CType(DSPscanrate / BTempone, UShort)
             End If
             If dataDescriptor.o_data.rate <> tempFreq Then
-                dataDescriptor.o_data.rate = Convert.ToUInt16(tempFreq)
+                dataDescriptor.o_data.rate = tempFreq
             End If
 
             SavedRate = DSPscanrate
