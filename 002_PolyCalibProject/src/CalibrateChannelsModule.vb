@@ -859,7 +859,7 @@ Module CalibrateChannelsModule
                     lvItem.SubItems.Add(wFactor.ToString("0.0"))
 
                     szUnits = ""
-                    For k = 0 To CInt(dataDescriptor.sigrec(j).vdata.asets.gunits.Length - 1)
+                    For k = 0 To dataDescriptor.sigrec(j).vdata.asets.gunits.Length - 1
                         szUnits += Tempgraphunits(j, k)
                     Next
                     lvItem.SubItems.Add(szUnits)
