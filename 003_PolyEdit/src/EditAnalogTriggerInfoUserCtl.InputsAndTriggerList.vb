@@ -196,7 +196,7 @@ Partial Public Class EditAnalogTriggerInfoUserCtl
 
             ' Without program types the index has already moved, but the page is not redrawn.
             If hardware.BoardProgramType Is Nothing Then Exit Sub
-            If hardware.BoardProgramType(iCurrentDPM) = 1 Then
+            If hardware.BoardProgramType(iCurrentDPM) = BoardProgrammingEnumeration.TCF Then
                 FinishBoardInfo()
             End If
 

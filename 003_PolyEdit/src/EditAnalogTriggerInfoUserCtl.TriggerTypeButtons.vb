@@ -42,7 +42,7 @@ Partial Public Class EditAnalogTriggerInfoUserCtl
             End If
 
             ' Only boards whose program type is 1 need FinishBoardInfo before redisplay.
-            If hardware.BoardProgramType(iCurrentDPM) = 1 Then
+            If hardware.BoardProgramType(iCurrentDPM) = BoardProgrammingEnumeration.TCF Then
                 FinishBoardInfo()
 
             End If

@@ -152,7 +152,7 @@ Public Class EditChannelInfoUserCtl
             If hardware.BoardProgramType Is Nothing Then Return
             ' Boards with BoardProgramType 1 go through FinishBoardInfo before the lists are
             ' rebuilt.
-            If hardware.BoardProgramType(iCurrentDPM) = 1 Then
+            If hardware.BoardProgramType(iCurrentDPM) = BoardProgrammingEnumeration.TCF Then
                 FinishBoardInfo()
             End If
 
@@ -669,7 +669,7 @@ Public Class EditChannelInfoUserCtl
                 iCurrentDPM = 0
             End If
             If hardware.BoardProgramType Is Nothing Then Return
-            If hardware.BoardProgramType(iCurrentDPM) = 1 Then
+            If hardware.BoardProgramType(iCurrentDPM) = BoardProgrammingEnumeration.TCF Then
                 FinishBoardInfo()
             End If
             PopulateAnalogDigitalChannelNames()

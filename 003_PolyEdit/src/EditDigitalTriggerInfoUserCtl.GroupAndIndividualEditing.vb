@@ -20,7 +20,7 @@ Partial Public Class EditDigitalTriggerInfoUserCtl
 
             ' Only boards whose program type is 1 get FinishBoardInfo before the labels are
             ' rebuilt.
-            If (hardware.BoardProgramType(iCurrentDPM) = 1) Then
+            If (hardware.BoardProgramType(iCurrentDPM) = BoardProgrammingEnumeration.TCF) Then
                 FinishBoardInfo()
             End If
 

@@ -557,7 +557,7 @@ Partial Public Class EditDigitalTriggerInfoUserCtl
             If hardware.BoardProgramType Is Nothing Then : Exit Sub : End If
             ' Only boards with program type 1 go through FinishBoardInfo before the list is
             ' rebuilt.
-            If hardware.BoardProgramType(iCurrentDPM) = 1 Then
+            If hardware.BoardProgramType(iCurrentDPM) = BoardProgrammingEnumeration.TCF Then
                 FinishBoardInfo()
             End If
             PopulateDigitalTriggerglabel()

@@ -182,7 +182,7 @@ Public Class EditDpmInfoUserCtl
                 Exit Sub
             Else
                 ' FinishBoardInfo runs only for boards whose program type is 1.
-                If hardware.BoardProgramType(iCurrentDPM) = 1 Then
+                If hardware.BoardProgramType(iCurrentDPM) = BoardProgrammingEnumeration.TCF Then
                     FinishBoardInfo()
                 End If
             End If
@@ -318,7 +318,7 @@ Public Class EditDpmInfoUserCtl
             If hardware.BoardProgramType Is Nothing Then
                 Exit Sub
             Else
-                If hardware.BoardProgramType(iCurrentDPM) = 1 Then
+                If hardware.BoardProgramType(iCurrentDPM) = BoardProgrammingEnumeration.TCF Then
                     FinishBoardInfo()
                 End If
             End If
@@ -389,7 +389,7 @@ Public Class EditDpmInfoUserCtl
 
             saveflag = True
             ' Only boards of program type 1 refresh the channel list and clear DpmFlag.
-            If hardware.BoardProgramType(iCurrentDPM) = 1 Then
+            If hardware.BoardProgramType(iCurrentDPM) = BoardProgrammingEnumeration.TCF Then
                 PolyEditMainFrm.DisplayAllChannelsPerDPM()
                 DpmFlag = False
             End If

@@ -80,7 +80,7 @@ Partial Public Class EditRecordInfoUserCtl
 
             ' Editing is offered only when the board program type is 1. Any other value shows the
             ' message and returns to the main frame with the DPM buttons visible.
-            If DeclarationsModule.hardware.BoardProgramType(iCurrentDPM) <> 1 Then
+            If DeclarationsModule.hardware.BoardProgramType(iCurrentDPM) <> BoardProgrammingEnumeration.TCF Then
                 MsgBox("Edit DPM Info is not available for CONTINUOUS DATA DPM BOARDS")
                 PolyEditMainFrm.DisableUserControl()
                 PolyEditMainFrm.SetDPMBtnVisibility(True)

@@ -104,7 +104,7 @@ Public Class PolyEditMainFrm
                 Exit Sub
             End If
             'Inlink 4 scf
-            If hardware.BoardProgramType(iCurrentDPM) <> 1 Then
+            If hardware.BoardProgramType(iCurrentDPM) <> BoardProgrammingEnumeration.TCF Then
                 MsgBox("Edit DPM Info is not available for CONTINUOUS DATA DPM BOARDS")
                 Exit Sub
             End If
@@ -614,7 +614,7 @@ Public Class PolyEditMainFrm
             HmLSelectedIndex = selectedindex
 
             ' Fault boards run FinishBoardInfo before their Mdpm entries are read below.
-            If hardware.BoardProgramType(iCurrentDPM) = 1 Then
+            If hardware.BoardProgramType(iCurrentDPM) = BoardProgrammingEnumeration.TCF Then
                 FinishBoardInfo()
             End If
 
@@ -751,7 +751,7 @@ Public Class PolyEditMainFrm
                 Return Nothing
             End If
 
-            If hardware.BoardProgramType(iCurrentDPM) = 1 Then
+            If hardware.BoardProgramType(iCurrentDPM) = BoardProgrammingEnumeration.TCF Then
                 FinishBoardInfo()
             End If
 
@@ -763,22 +763,22 @@ Public Class PolyEditMainFrm
 
             ' The board number shown is 1-based. For example, iCurrentDPM 2 shows "<station> 3 -
             ' FAULT DPM". Types 1, 2, 5 and 255 are fault, frequency, CDC and oscillator boards.
-            If hardware.BoardProgramType(iCurrentDPM) = 1 Then
+            If hardware.BoardProgramType(iCurrentDPM) = BoardProgrammingEnumeration.TCF Then
                 StationNameTxt.Text = StationNameTxt.Text & " " & (iCurrentDPM + 1).ToString
                 StationNameTxt.Text &= " - FAULT DPM"
-            ElseIf hardware.BoardProgramType(iCurrentDPM) = 2 Then
+            ElseIf hardware.BoardProgramType(iCurrentDPM) = BoardProgrammingEnumeration.TCF1 Then
                 StationNameTxt.Text = StationNameTxt.Text & " " & (iCurrentDPM + 1).ToString
                 StationNameTxt.Text &= " - FREQUENCY  DPM"
-            ElseIf hardware.BoardProgramType(iCurrentDPM) = 5 Then
+            ElseIf hardware.BoardProgramType(iCurrentDPM) = CDC_DPM Then
                 StationNameTxt.Text = StationNameTxt.Text & " " & (iCurrentDPM + 1).ToString
                 StationNameTxt.Text &= " - CDC DPM"
-            ElseIf hardware.BoardProgramType(iCurrentDPM) = 255 Then
+            ElseIf hardware.BoardProgramType(iCurrentDPM) = OSCILLATOR_DPM Then
                 StationNameTxt.Text = StationNameTxt.Text & " " & (iCurrentDPM + 1).ToString
                 StationNameTxt.Text &= " - OSCILLATOR DPM"
             End If
             HomeListView.Items.Clear()
             ' Only fault boards (type 1) list channels; other types show just the station label.
-            If hardware.BoardProgramType(iCurrentDPM) = 1 Then
+            If hardware.BoardProgramType(iCurrentDPM) = BoardProgrammingEnumeration.TCF Then
                 DisplayAllChannelsPerDPM()
             End If
 
@@ -855,7 +855,7 @@ Public Class PolyEditMainFrm
             If hardware.BoardProgramType Is Nothing Then
                 Exit Function
             End If
-            If hardware.BoardProgramType(iCurrentDPM) <> 1 Then
+            If hardware.BoardProgramType(iCurrentDPM) <> BoardProgrammingEnumeration.TCF Then
                 Exit Function
             End If
             Select Case hardware.BoardProgramType(iCurrentDPM)

@@ -269,7 +269,7 @@ Module TCFReaderModule
             ' first_ForF_board equals the board count, not -1. For example, three boards of types
             ' 3, 4, 3 give 3.
             For TempIndex = 0 To still_need_pointer - 1
-                If hardware.BoardProgramType(TempIndex) = 1 Or hardware.BoardProgramType(TempIndex) = 2 Then Exit For
+                If hardware.BoardProgramType(TempIndex) = BoardProgrammingEnumeration.TCF Or hardware.BoardProgramType(TempIndex) = BoardProgrammingEnumeration.TCF1 Then Exit For
             Next
             first_ForF_board = CType(TempIndex, Short)
 
@@ -877,7 +877,7 @@ Module TCFReaderModule
             ' each time the rotation returns to first_ForF_board. Example with types 1, 3, 2: the
             ' channels go to board 0 slot 0, board 2 slot 0, board 0 slot 1, then board 2 slot 1.
             For ChnlNum = 0 To dataDescriptor.o_data.ccnt - 1
-                Do While Not (hardware.BoardProgramType(uiThisDPM) = 1 Or hardware.BoardProgramType(uiThisDPM) = 2)
+                Do While Not (hardware.BoardProgramType(uiThisDPM) = BoardProgrammingEnumeration.TCF Or hardware.BoardProgramType(uiThisDPM) = BoardProgrammingEnumeration.TCF1)
                     uiThisDPM += 1
                     If uiThisDPM = ToatalBoardCount Then
                         uiThisDPM = 0
@@ -897,7 +897,7 @@ Module TCFReaderModule
                 Dim SmallFolderIndex As Short
                 If dataDescriptor.sigrec(HoldSignalOrder).flags = 1 Or dataDescriptor.sigrec(HoldSignalOrder).flags = 0 Then
                     '                   Fault Channel or Digital channel trigger
-                    If hardware.BoardProgramType(uiThisDPM) = 1 Then
+                    If hardware.BoardProgramType(uiThisDPM) = BoardProgrammingEnumeration.TCF Then
                         ' UndoDspStruct and ScreenLineToTriggerLine work on the module-level
                         ' uiThisDPM. It points at this channel's board here, so each fault-board
                         ' channel re-reads that board's folders.
@@ -919,7 +919,7 @@ Module TCFReaderModule
                     End If
                 End If
                 uiThisDPM += 1
-                Do While Not (hardware.BoardProgramType(uiThisDPM) = 1 Or hardware.BoardProgramType(uiThisDPM) = 2)
+                Do While Not (hardware.BoardProgramType(uiThisDPM) = BoardProgrammingEnumeration.TCF Or hardware.BoardProgramType(uiThisDPM) = BoardProgrammingEnumeration.TCF1)
                     uiThisDPM += 1
                     If uiThisDPM >= ToatalBoardCount Then uiThisDPM = 0
                 Loop
@@ -930,7 +930,7 @@ Module TCFReaderModule
 
             ' For Faults mostly that aren't already in the Ftable...
             For index = 0 To ToatalBoardCount - 1
-                If hardware.BoardProgramType(index) = 1 Or hardware.BoardProgramType(index) = 2 Then
+                If hardware.BoardProgramType(index) = BoardProgrammingEnumeration.TCF Or hardware.BoardProgramType(index) = BoardProgrammingEnumeration.TCF1 Then
                     FirstSig = 0S
                     ThirdSig = 0S
                     SecondSig = 0S
@@ -967,25 +967,25 @@ Module TCFReaderModule
                     Select Case CType(digindex / 32, Short)
                         Case 0
                             For index = 0 To ToatalBoardCount - 1
-                                If hardware.BoardProgramType(index) = 1 Or hardware.BoardProgramType(index) = 2 Then Exit For
+                                If hardware.BoardProgramType(index) = BoardProgrammingEnumeration.TCF Or hardware.BoardProgramType(index) = BoardProgrammingEnumeration.TCF1 Then Exit For
                             Next
                             ClosestFolder = index
                             First = CType(index, Short)
                         Case 1
                             For index = First + 1 To ToatalBoardCount - 1
-                                If hardware.BoardProgramType(index) = 1 Or hardware.BoardProgramType(index) = 2 Then Exit For
+                                If hardware.BoardProgramType(index) = BoardProgrammingEnumeration.TCF Or hardware.BoardProgramType(index) = BoardProgrammingEnumeration.TCF1 Then Exit For
                             Next
                             ClosestFolder = index
                             Second = CType(index, Short)
                         Case 2
                             For index = Second + 1 To ToatalBoardCount - 1
-                                If hardware.BoardProgramType(index) = 1 Or hardware.BoardProgramType(index) = 2 Then Exit For
+                                If hardware.BoardProgramType(index) = BoardProgrammingEnumeration.TCF Or hardware.BoardProgramType(index) = BoardProgrammingEnumeration.TCF1 Then Exit For
                             Next
                             ClosestFolder = index
                             Third = CType(index, Short)
                         Case 3
                             For index = Third + 1 To ToatalBoardCount - 1
-                                If hardware.BoardProgramType(index) = 1 Or hardware.BoardProgramType(index) = 2 Then Exit For
+                                If hardware.BoardProgramType(index) = BoardProgrammingEnumeration.TCF Or hardware.BoardProgramType(index) = BoardProgrammingEnumeration.TCF1 Then Exit For
                             Next
                             ClosestFolder = index
                             Fourth = CType(index, Short)
@@ -1021,7 +1021,7 @@ Module TCFReaderModule
 
                 ' This test reads the board left in uiThisDPM by the channel loop above, not
                 ' ClosestFolder.
-                If hardware.BoardProgramType(uiThisDPM) = 1 Then
+                If hardware.BoardProgramType(uiThisDPM) = BoardProgrammingEnumeration.TCF Then
                     Mdpm(ClosestFolder).TriggerType(AccessArrayIndex) = Mdpm(ClosestFolder).TriggerType(MatchIndex)
                 End If
                 Mdpm(ClosestFolder).PosnInTypeOrder(AccessArrayIndex) = CType(EntryCount + 1, Short)
