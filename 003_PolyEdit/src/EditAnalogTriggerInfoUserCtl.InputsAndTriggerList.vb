@@ -220,7 +220,7 @@ Partial Public Class EditAnalogTriggerInfoUserCtl
             ' the same filter, so row n maps back to the nth such channel; both filters must stay
             ' the same.
             For i = 0 To Boundary - 1
-                If Mdpm(iCurrentDPM).ChannelType(i) = 1 Then
+                If Mdpm(iCurrentDPM).ChannelType(i) = ANALOGFLAG Then
                     DisplayOneListBoxLine(i)
                     num_of_triggers += 1
                 End If
@@ -611,7 +611,7 @@ Partial Public Class EditAnalogTriggerInfoUserCtl
 
             For i = 0 To Boundary - 1
                 If Mdpm Is Nothing Then Exit Try
-                If Mdpm(iCurrentDPM).ChannelType(i) = 1 Then
+                If Mdpm(iCurrentDPM).ChannelType(i) = ANALOGFLAG Then
                     count_of_triggers += 1
                     If count_of_triggers = this_index Then Return i
                 End If

@@ -39,7 +39,7 @@ Public Class EditChannelInfoUserCtl
                 GraphLabelTextBox.Text = New String(dataDescriptor.sigrec(sig_index).glable)
                 GUnitsTxtBox.Text = New String(dataDescriptor.sigrec(sig_index).vdata.asets.gunits)
                 ' Graph units apply only to ChannelType 1 channels; the box is hidden for others.
-                If Mdpm(iCurrentDPM).ChannelType(this_index) = 1 Then
+                If Mdpm(iCurrentDPM).ChannelType(this_index) = ANALOGFLAG Then
                     GUnitsTxtBox.Visible = True
                     GunitsLbl.Visible = True
                 Else
@@ -110,7 +110,7 @@ Public Class EditChannelInfoUserCtl
             For i = 0 To Boundary - 1
                 ' PosnInTypeOrder is 1-based and counted per channel type, and row numbers are
                 ' 0-based, so row 0 matches the ChannelType 1 channel whose position is 1.
-                If Mdpm(iCurrentDPM).ChannelType(i) = 1 AndAlso Mdpm(iCurrentDPM).PosnInTypeOrder(i) = (this_index + 1) Then
+                If Mdpm(iCurrentDPM).ChannelType(i) = ANALOGFLAG AndAlso Mdpm(iCurrentDPM).PosnInTypeOrder(i) = (this_index + 1) Then
                     dpm_index = i
                     Exit For
                 End If
@@ -317,7 +317,7 @@ Public Class EditChannelInfoUserCtl
                 InputDescriptionTextBox.Text = ChannelInfoLV.SelectedItems(0).Text
                 GraphLabelTextBox.Text = ChannelInfoLV.SelectedItems(0).SubItems(1).Text
                 GUnitsTxtBox.Text = ChannelInfoLV.SelectedItems(0).SubItems(2).Text
-                If Mdpm(iCurrentDPM).ChannelType(index) = 1 Then
+                If Mdpm(iCurrentDPM).ChannelType(index) = ANALOGFLAG Then
                     GUnitsTxtBox.Visible = True
                     GunitsLbl.Visible = True
                 Else
@@ -331,7 +331,7 @@ Public Class EditChannelInfoUserCtl
                 InputDescriptionTextBox.Text = ChannelInfoLV.SelectedItems(0).Text
                 GraphLabelTextBox.Text = ChannelInfoLV.SelectedItems(0).SubItems(1).Text
                 GUnitsTxtBox.Text = ChannelInfoLV.SelectedItems(0).SubItems(2).Text
-                If Mdpm(iCurrentDPM).ChannelType(index + 1) = 1 Then
+                If Mdpm(iCurrentDPM).ChannelType(index + 1) = ANALOGFLAG Then
                     GUnitsTxtBox.Visible = True
                     GunitsLbl.Visible = True
                 Else
@@ -375,7 +375,7 @@ Public Class EditChannelInfoUserCtl
                 InputDescriptionTextBox.Text = ChannelInfoLV.SelectedItems(0).Text
                 GraphLabelTextBox.Text = ChannelInfoLV.SelectedItems(0).SubItems(1).Text
                 GUnitsTxtBox.Text = ChannelInfoLV.SelectedItems(0).SubItems(2).Text
-                If Mdpm(iCurrentDPM).ChannelType(index - 1) = 1 Then
+                If Mdpm(iCurrentDPM).ChannelType(index - 1) = ANALOGFLAG Then
                     GUnitsTxtBox.Visible = True
                     GunitsLbl.Visible = True
                 Else
@@ -651,7 +651,7 @@ Public Class EditChannelInfoUserCtl
             Dim i As Short
             ' Only ChannelType 1 channels get a calibration row, in channel order.
             For i = 0 To Boundary - 1
-                If Mdpm(iCurrentDPM).ChannelType(i) = 1 Then
+                If Mdpm(iCurrentDPM).ChannelType(i) = ANALOGFLAG Then
                     DisplayAnalogChannelCalibration(i)
                     count += 1
                 End If

@@ -303,7 +303,7 @@ Partial Public Class EditDigitalTriggerInfoUserCtl
 
 
             For my_index = 0 To Boundary - 1
-                If (Mdpm(iCurrentDPM).ChannelType(my_index) = 0) Then
+                If (Mdpm(iCurrentDPM).ChannelType(my_index) = DIGGROUPFLAG) Then
                     If (Mdpm(iCurrentDPM).PosnInTypeOrder(my_index) = this_index + 1) Then
                         Return (my_index)
                     End If
@@ -384,7 +384,7 @@ Partial Public Class EditDigitalTriggerInfoUserCtl
                     If Mdpm Is Nothing Then
                         Exit Function
                     End If
-                    If (Mdpm(iCurrentDPM).ChannelType(row) = 0) Then
+                    If (Mdpm(iCurrentDPM).ChannelType(row) = DIGGROUPFLAG) Then
                         DisplayListView1(row)
                         group_list_pos = group_list_pos + 1
                     End If

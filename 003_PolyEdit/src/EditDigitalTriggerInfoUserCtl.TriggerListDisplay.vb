@@ -79,7 +79,7 @@ Partial Public Class EditDigitalTriggerInfoUserCtl
             If Boundary = 0 Then : Exit Function : End If
             For m = 0 To Boundary - 1
                 If Mdpm Is Nothing Then : Exit Function : End If
-                If Mdpm(iCurrentDPM).ChannelType(m) = 0 Then
+                If Mdpm(iCurrentDPM).ChannelType(m) = DIGGROUPFLAG Then
                     index = index + 1
                     If index = this_index Then EdListBoxIndexToMyDpmIndex = m : Exit Function
                 End If

@@ -618,7 +618,7 @@ Public Class PolyEditMainFrm
                 FinishBoardInfo()
             End If
 
-            If Mdpm(iCurrentDPM).ChannelType(selectedindex) = 1 Then
+            If Mdpm(iCurrentDPM).ChannelType(selectedindex) = ANALOGFLAG Then
                 'Analog Channel
                 Dim scanflag As Boolean = TestFloatForZero(DickScanRate)
                 savescanflag = TestFloatForZero(savedickscanrate)
@@ -662,7 +662,7 @@ Public Class PolyEditMainFrm
                     EditAnalogTriggerInfoUserCtl1.SetSelectedAnalogItemIndex(HomeListView.SelectedIndices(0))
                     EditAnalogTriggerInfoUserCtl1.PopUpAMPS3()
                 End If
-            ElseIf Mdpm(iCurrentDPM).ChannelType(selectedindex) = 0 Then
+            ElseIf Mdpm(iCurrentDPM).ChannelType(selectedindex) = DIGGROUPFLAG Then
                 'Digital Channel
                 ButtonColorEmpty()
                 ' The highlight and scrollbar change happen before the trigger type check. A
@@ -697,7 +697,7 @@ Public Class PolyEditMainFrm
                 End If
 
 
-            ElseIf Mdpm(iCurrentDPM).ChannelType(selectedindex) = 4 Then
+            ElseIf Mdpm(iCurrentDPM).ChannelType(selectedindex) = INDDIGFLAG Then
                 'Digital Frequency
                 linenum1 = selectedindex
                 ButtonColorEmpty()

@@ -895,7 +895,7 @@ Module TCFReaderModule
                 Mdpm(uiThisDPM).ChannelType(AccessArrayIndex) = CType(dataDescriptor.sigrec(HoldSignalOrder).flags, Short)
 
                 Dim SmallFolderIndex As Short
-                If dataDescriptor.sigrec(HoldSignalOrder).flags = 1 Or dataDescriptor.sigrec(HoldSignalOrder).flags = 0 Then
+                If dataDescriptor.sigrec(HoldSignalOrder).flags = ANALOGFLAG Or dataDescriptor.sigrec(HoldSignalOrder).flags = DIGGROUPFLAG Then
                     '                   Fault Channel or Digital channel trigger
                     If hardware.BoardProgramType(uiThisDPM) = BoardProgrammingEnumeration.TCF Then
                         ' UndoDspStruct and ScreenLineToTriggerLine work on the module-level
@@ -907,7 +907,7 @@ Module TCFReaderModule
                         IsaDispatchx(TdispatX(SmallFolderIndex, 0S))
                         Mdpm(uiThisDPM).TriggerType(AccessArrayIndex) = CType(UiTriggerAction, Short)
                     End If
-                    If dataDescriptor.sigrec(HoldSignalOrder).flags = 0 Then
+                    If dataDescriptor.sigrec(HoldSignalOrder).flags = DIGGROUPFLAG Then
                         ThisDcm += 1S
                         ' The first 1, 2 or 4 digital channels, matching iNumCounters, get 19 and
                         ' the rest get 35. With 3 counters, every one gets 35.
@@ -940,12 +940,12 @@ Module TCFReaderModule
                     ' PosnInTypeOrder is the 1-based rank of a slot among the slots of the same
                     ' type on that board. Example: types 1, 0, 1, 2 give ranks 1, 1, 2, 1.
                     For Chan As Integer = 0 To DpmBoundary
-                        If Mdpm(index).ChannelType(Chan) = 1 Then
+                        If Mdpm(index).ChannelType(Chan) = ANALOGFLAG Then
                             ' Analogs digitals counters analogs digitals etc... / analog or digital counters  digitals analogs...
                             FirstSig += 1S : Mdpm(index).PosnInTypeOrder(Chan) = FirstSig
-                        ElseIf Mdpm(index).ChannelType(Chan) = 0 Then
+                        ElseIf Mdpm(index).ChannelType(Chan) = DIGGROUPFLAG Then
                             SecondSig += 1S : Mdpm(index).PosnInTypeOrder(Chan) = SecondSig
-                        ElseIf Mdpm(index).ChannelType(Chan) = 2 Then
+                        ElseIf Mdpm(index).ChannelType(Chan) = COUNTERFLAG Then
                             ThirdSig += 1S : Mdpm(index).PosnInTypeOrder(Chan) = ThirdSig
                         End If
                     Next Chan
@@ -999,7 +999,7 @@ Module TCFReaderModule
                     FirstSig = CType(digindex / 16, Short)
                     ThirdSig = -1
                     For um As Integer = 0 To dataDescriptor.o_data.ccnt - 1
-                        If dataDescriptor.sigrec(um).flags = 0 Then
+                        If dataDescriptor.sigrec(um).flags = DIGGROUPFLAG Then
                             ThirdSig += 1S
                             If ThirdSig = FirstSig Then DigSigrecIndex = CType(um, Short) : Exit For
                         End If
@@ -1027,7 +1027,7 @@ Module TCFReaderModule
                 Mdpm(ClosestFolder).PosnInTypeOrder(AccessArrayIndex) = CType(EntryCount + 1, Short)
                 ' Type 4 marks a single digital input; the scanned channels carry sigrec flags 0,
                 ' 1 or 2.
-                Mdpm(ClosestFolder).ChannelType(AccessArrayIndex) = 4S
+                Mdpm(ClosestFolder).ChannelType(AccessArrayIndex) = INDDIGFLAG
                 EntryCount += 1
                 AccessArrayIndex += 1S
             Next
@@ -2256,7 +2256,7 @@ Module TCFReaderModule
                             TempIndex = TempIndex - 1
                             TempIndex = TempIndex And 15
                             TempIndex <<= 3
-                            If dataDescriptor.sigrec(UntwistDsp(index)).flags = 1 Then
+                            If dataDescriptor.sigrec(UntwistDsp(index)).flags = ANALOGFLAG Then
                                 TempIndex = TempIndex Or &B10000111
                             Else
                                 TempIndex = TempIndex Or &B1000000
