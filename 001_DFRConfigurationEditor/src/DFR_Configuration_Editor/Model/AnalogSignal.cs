@@ -275,13 +275,12 @@ namespace DFR_Configuration_Editor.Model
             get => fGroup;
             set
             {
-                if (fGroup == Math.Max(0, Math.Min(value, 15))) return;
-                PushUndoRedo(this, fGroup);
-
                 // Group is held to 0..15. Group 0 counts as ungrouped for three-phase triggers.
-                if (value < 0) fGroup = 0;
-                else if (value > 15) fGroup = 15;
-                else fGroup = value;
+                if (value < 0) value = 0;
+                else if (value > 15) value = 15;
+                if (fGroup == value) return;
+                PushUndoRedo(this, fGroup);
+                fGroup = value;
 
                 OnPropertyChanged();
                 // Checks again at once, since grouping rules depend on the current trigger.
@@ -350,13 +349,12 @@ namespace DFR_Configuration_Editor.Model
             get => fIVPair;
             set
             {
-                if (fIVPair == Math.Max(0, Math.Min(value, 63))) return;
-                PushUndoRedo(this, fIVPair);
-
                 // The current/voltage pair index is held to 0..63.
-                if (value < 0) fIVPair = 0;
-                else if (value > 63) fIVPair = 63;
-                else fIVPair = value;
+                if (value < 0) value = 0;
+                else if (value > 63) value = 63;
+                if (fIVPair == value) return;
+                PushUndoRedo(this, fIVPair);
+                fIVPair = value;
 
                 OnPropertyChanged();
             }

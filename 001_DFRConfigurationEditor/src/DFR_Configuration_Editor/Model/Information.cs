@@ -274,28 +274,24 @@ namespace DFR_Configuration_Editor.Model
             }
             set
             {
-                if (fSoftwareDiv == Math.Max(1, Math.Min(value, 255)))
-                {
-                    return;
-                }
-                // The undo entry is pushed before clamping, so it holds the old value. A request
-                // outside 1–255 is stored as the nearest limit.
-                PushUndoRedo(this, fSoftwareDiv, "software_divisor");
+                // A request outside 1–255 is stored as the nearest limit.
                 if (value < 1)
                 {
-                    fSoftwareDiv = 1;
+                    value = 1;
                 }
                 else
                 {
                     if (value > 255)
                     {
-                        fSoftwareDiv = 255;
-                    }
-                    else
-                    {
-                        fSoftwareDiv = value;
+                        value = 255;
                     }
                 }
+                if (fSoftwareDiv == value)
+                {
+                    return;
+                }
+                PushUndoRedo(this, fSoftwareDiv, "software_divisor");
+                fSoftwareDiv = value;
                 OnPropertyChanged("software_divisor");
                 OnPropertyChanged("bus_scan_rate");
                 // sample clock updated here to make sure it isn't undone

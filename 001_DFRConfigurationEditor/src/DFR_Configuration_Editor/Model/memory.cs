@@ -234,14 +234,13 @@ namespace DFR_Configuration_Editor.Model
             get { return fPreFaultBuffers; }
             set
             {
-                if (fPreFaultBuffers == Math.Max(0, Math.Min(value, 255))) return;
+                // Buffer counts are kept in 0..255.
+                if (value <= 0) value = 0; 
+                else if (value > 255) value = 255; 
+                if (fPreFaultBuffers == value) return;
 
                 PushUndoRedo(this, fPreFaultBuffers);
-
-                // Buffer counts are kept in 0..255.
-                if (value <= 0) fPreFaultBuffers = 0; 
-                else if (value > 255) fPreFaultBuffers = 255; 
-                else fPreFaultBuffers = value;
+                fPreFaultBuffers = value;
 
                 OnPropertyChanged();
                 OnPropertyChanged(nameof(prefault_warning));
@@ -287,13 +286,12 @@ namespace DFR_Configuration_Editor.Model
             get { return fPostFaultBuffers; }
             set
             {
-                if (fPostFaultBuffers == Math.Max(0, Math.Min(value, 255))) return;
+                if (value <= 0) value = 0;
+                else if (value > 255) value = 255;
+                if (fPostFaultBuffers == value) return;
 
                 PushUndoRedo(this, fPostFaultBuffers);
-
-                if (value <= 0) fPostFaultBuffers = 0;
-                else if (value > 255) fPostFaultBuffers = 255;
-                else fPostFaultBuffers = value;
+                fPostFaultBuffers = value;
 
                 OnPropertyChanged();
                 OnPropertyChanged(nameof(postfault_warning));
@@ -334,15 +332,14 @@ namespace DFR_Configuration_Editor.Model
             get { return fMinFaultBuffers; }
             set
             {
-                if (fMinFaultBuffers == (value <= 0 ? 0 : Math.Min(value, fMaxFaultBuffers))) return;
-
-                PushUndoRedo(this, fMinFaultBuffers);
-
                 // The minimum is capped at the current maximum, so set the maximum first when
                 // raising both.
-                if (value <= 0) fMinFaultBuffers = 0;
-                else if (value > fMaxFaultBuffers) fMinFaultBuffers = fMaxFaultBuffers;
-                else fMinFaultBuffers = value;
+                if (value <= 0) value = 0;
+                else if (value > fMaxFaultBuffers) value = fMaxFaultBuffers;
+                if (fMinFaultBuffers == value) return;
+
+                PushUndoRedo(this, fMinFaultBuffers);
+                fMinFaultBuffers = value;
 
                 OnPropertyChanged();
                 OnPropertyChanged(nameof(minfault_warning));
@@ -384,15 +381,14 @@ namespace DFR_Configuration_Editor.Model
             get { return fMaxFaultBuffers; }
             set
             {
-                if (fMaxFaultBuffers == (value < fMinFaultBuffers ? fMinFaultBuffers : Math.Min(value, 255))) return;
-
-                PushUndoRedo(this, fMaxFaultBuffers);
-
                 // The maximum is never below the minimum. That check comes first, so a minimum
                 // above 255 would win over the 255 cap.
-                if (value < fMinFaultBuffers) fMaxFaultBuffers = fMinFaultBuffers;
-                else if (value > 255) fMaxFaultBuffers = 255;
-                else fMaxFaultBuffers = value;
+                if (value < fMinFaultBuffers) value = fMinFaultBuffers;
+                else if (value > 255) value = 255;
+                if (fMaxFaultBuffers == value) return;
+
+                PushUndoRedo(this, fMaxFaultBuffers);
+                fMaxFaultBuffers = value;
 
                 OnPropertyChanged();
                 OnPropertyChanged(nameof(maxfault_cycles));
@@ -427,14 +423,13 @@ namespace DFR_Configuration_Editor.Model
             get { return fMinRecordRequired; }
             set
             {
-                // Exact double comparison of the value to be stored; any difference counts as an edit.
-                if (fMinRecordRequired == Math.Max(value, 0)) return;
+                // Negative input is stored as 0 and there is no upper limit.
+                if (value <= 0) value = 0;
+                // Exact double comparison; any different value counts as an edit.
+                if (fMinRecordRequired == value) return;
 
                 PushUndoRedo(this, fMinRecordRequired);
-
-                // Negative input is stored as 0 and there is no upper limit.
-                if (value <= 0) fMinRecordRequired = 0;
-                else fMinRecordRequired = value;
+                fMinRecordRequired = value;
 
                 OnPropertyChanged();
                 OnPropertyChanged(nameof(min_required_warning));
@@ -499,14 +494,13 @@ namespace DFR_Configuration_Editor.Model
             get { return fMemoryLimitBuffers; }
             set
             {
-                if (fMemoryLimitBuffers == Math.Max(0, Math.Min(value, 1024))) return;
+                // The limit is kept in 0..1024 buffers, which is 0..64 MiB.
+                if (value <= 0) value = 0;
+                else if (value > 1024) value = 1024;
+                if (fMemoryLimitBuffers == value) return;
 
                 PushUndoRedo(this, fMemoryLimitBuffers);
-
-                // The limit is kept in 0..1024 buffers, which is 0..64 MiB.
-                if (value <= 0) fMemoryLimitBuffers = 0;
-                else if (value > 1024) fMemoryLimitBuffers = 1024;
-                else fMemoryLimitBuffers = value;
+                fMemoryLimitBuffers = value;
 
                 OnPropertyChanged();
                 OnPropertyChanged(nameof(memory_limit_warning));
