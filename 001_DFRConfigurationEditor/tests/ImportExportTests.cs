@@ -100,6 +100,16 @@ namespace DFR_Configuration_Editor.Tests
             command.Execute(parameter);
         }
 
+        /// <summary>
+        /// New, which is offered in factory mode; factory mode is turned off again after it.
+        /// </summary>
+        void NewConfiguration()
+        {
+            editor.toggle_factory_mode.Execute(null);
+            editor.cmd_new_config.Execute(null);
+            editor.toggle_factory_mode.Execute(null);
+        }
+
         [Fact]
         public void LegacyPairsImportWithTheValuesPolyEditShowsAndExportThemAgain()
         {
@@ -135,9 +145,7 @@ namespace DFR_Configuration_Editor.Tests
         [Fact]
         public void NewConfigurationExportsAtItsScanRateAndStillExportsWithFewerAnalogs()
         {
-            editor.toggle_factory_mode.Execute(null);   // New is offered in factory mode
-            editor.cmd_new_config.Execute(null);
-            editor.toggle_factory_mode.Execute(null);
+            NewConfiguration();
             Information information = editor.recorderViewModel.information;
             string source = editor.memoryViewModel.memory.sample_clock_source;
             Do(editor.cmd_save_config, "NEW.DFRconfig", "SaveAs");
@@ -158,9 +166,7 @@ namespace DFR_Configuration_Editor.Tests
         [Fact]
         public void SyncClockSampleClockIsExportedWhenTheRecorderHasAnScm()
         {
-            editor.toggle_factory_mode.Execute(null);
-            editor.cmd_new_config.Execute(null);
-            editor.toggle_factory_mode.Execute(null);
+            NewConfiguration();
             editor.recorderViewModel.information.has_SCM = true;   // Memory then takes the SCM's clock
             editor.syncClockViewModel.sync_clock.sample_clock = 7680;
             Do(editor.cmd_save_config, "SCM.DFRconfig", "SaveAs");
@@ -172,9 +178,7 @@ namespace DFR_Configuration_Editor.Tests
         [Fact]
         public void PmuCalculationsExportAndOneOnAChannelThatIsNotThereIsLeftOutOnOpen()
         {
-            editor.toggle_factory_mode.Execute(null);
-            editor.cmd_new_config.Execute(null);
-            editor.toggle_factory_mode.Execute(null);
+            NewConfiguration();
             editor.recorderViewModel.information.ddr = Information.DDROption.PMU;
             DigitalSignal irigb = editor.digitalSignalViewModel.DigitalSignals[31];
             irigb.is_irigb = true;                              // on the Digital Inputs tab
