@@ -140,8 +140,7 @@ Partial Class OpenFileForm
         '
         'HelpProvider1
         '
-        Me.HelpProvider1.HelpNamespace = "C:\Users\Developer\Desktop\polycalb 02-12-2011(7.30pm)-FINAL\PolyCalib Project\POL" & _
-            "YCALIB HelpProject.chm"
+        Me.HelpProvider1.HelpNamespace = System.IO.Path.Combine(System.Windows.Forms.Application.StartupPath, "PolycalbHelp.chm")
         '
         'OpenFileForm
         '
