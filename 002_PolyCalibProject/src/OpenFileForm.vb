@@ -34,11 +34,13 @@ Public Class OpenFileForm
                 RecNameTxtBox.Text = RecordnameListBox.SelectedItem
                 ConfigFileTxtBox.Text = AllFileListbox.SelectedItem
             Else
+                selItem = Nothing
+                X01Rec = RecNameTxtBox.Text
                 Return
             End If
 
 
-            ' These are only set when at least one recorder file was found. The OK button relies
+            ' With no recorder file both were cleared above, so OK refuses. The OK button relies
             ' on selItem for its check.
             selItem = AllFileListbox.SelectedItem
             X01Rec = RecNameTxtBox.Text

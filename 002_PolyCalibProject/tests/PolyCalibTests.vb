@@ -116,6 +116,27 @@ Public Class PolyCalibTests
                                  "Calib Windows Application: Please Select Scf,Recorder  file"}, Ui.Messages)
                    Assert.False(Check_Flag)
                End Sub)
+        ' a click on an SCF with a record file, then on one without: OK loads neither
+        Dim dir = TestFiles.Make()
+        File.Copy(Path.Combine(dir, "test.scf"), Path.Combine(dir, "other.scf"))
+        Ui.Run(Sub()
+                   Ui.Expect(Sub(f)
+                                 Dim o = DirectCast(f, OpenFileForm)
+                                 o.FolderBrowser.SelectedPath = dir
+                                 o.SearchFolderButton.PerformClick()
+                                 For Each name In {"test.scf", "other.scf"}
+                                     o.AllFileListbox.SelectedItem = Path.Combine(dir, name)
+                                     GetType(OpenFileForm).GetMethod("AllFileListbox_MouseClick", Flags).Invoke(o, {o.AllFileListbox, New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0)})
+                                 Next
+                                 o.FileOKButton.PerformClick()
+                                 If o.Visible Then o.Close()
+                             End Sub, Sub(f) f.Close(), Ui.CloseMessage, Ui.CloseMessage)
+                   Main.Show()
+                   Main.OpenToolStripMenuItem.PerformClick()
+                   Assert.Equal({"Calib Windows Application: There are no Recorder Files,Please choose a different file or choose a different folder ",
+                                 "Calib Windows Application: Please Select Scf,Recorder  file"}, Ui.Messages)
+                   Assert.False(Check_Flag)
+               End Sub)
     End Sub
 
     <Fact>
