@@ -14,8 +14,8 @@ Module PolyCalibScfWriteModule
     Public Function WriteScf(ByVal scfName As String) As Boolean
 
         Dim k, cnt1, cnt2 As Integer
-        Dim FS As FileStream
-        Dim writer As BinaryWriter              ' for the file writer (used to write scf)
+        Dim FS As FileStream = Nothing
+        Dim writer As BinaryWriter = Nothing    ' for the file writer (used to write scf)
         Try
 
             ' An empty name returns False, and SaveSCF then shows its error message.
@@ -144,6 +144,11 @@ Module PolyCalibScfWriteModule
 
         Catch ex As Exception
             sw.WriteLine(Date.Now.ToString & ": writescf exception: " & ex.Message)
+            If writer IsNot Nothing Then
+                writer.Close()
+            ElseIf FS IsNot Nothing Then
+                FS.Close()
+            End If
             Return False
         End Try
 
