@@ -280,10 +280,10 @@ Module CalibrateChannelsModule
         '   stores the values of the signal in CC.F[].  (CC.F[] is the term
         '   f(t) in the Fourier analysis.)
         '}
+        Dim InFile As BinaryReader = Nothing
         Try
             Dim i, j As Integer
             Dim buff( 76) As Short
-            Dim InFile As BinaryReader
             Dim scan As Long
             Dim FaultStream As FileStream
             Dim scan_no, k_word As Integer
@@ -381,6 +381,7 @@ Module CalibrateChannelsModule
             Return 1
         Catch exc As Exception
             sw.WriteLine(Now.ToString + ": GetSignalData exception: " + exc.Message)
+            If InFile IsNot Nothing Then InFile.Close()
         End Try
 
     End Function

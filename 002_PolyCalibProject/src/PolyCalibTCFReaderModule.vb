@@ -5,6 +5,7 @@ Module PolyCalibTCFReaderModule
     Public Const _UNDEFINED_ As UInt16 = 9999
 
     Function ReadTcf(ByVal tcfName As String) As Boolean
+        Dim br As System.IO.BinaryReader = Nothing
         Try
             ' An empty or missing name fails without a log entry.
             If (tcfName Is Nothing) OrElse (tcfName = "") Then
@@ -19,7 +20,7 @@ Module PolyCalibTCFReaderModule
             End Try
             ' BinaryReader reads integers little-endian. A short file raises EndOfStreamException,
             ' which the outer Catch logs before returning False.
-            Dim br As New System.IO.BinaryReader(fs)
+            br = New System.IO.BinaryReader(fs)
             Dim ii As Integer
             Dim singlebyte(32) As Byte
 
@@ -127,6 +128,7 @@ Module PolyCalibTCFReaderModule
             Return True
         Catch e As Exception
             sw.WriteLine(Now.ToString + ": ReadTcf exception " + e.Message)
+            If br IsNot Nothing Then br.Close()
             Return False
         End Try
     End Function

@@ -33,7 +33,7 @@ Module TCFReaderModule
         ' BinaryReader reads multi-byte fields little-endian. A short file throws
         ' EndOfStreamException, which is logged, and the function returns False.
         Dim inputFile As System.IO.FileStream
-        Dim fileReader As System.IO.BinaryReader
+        Dim fileReader As System.IO.BinaryReader = Nothing
         Dim dspCount As Integer
         Dim intLoopIndex As Integer
         Try
@@ -179,6 +179,7 @@ Module TCFReaderModule
             Return (True)
         Catch ex As Exception
             sw.WriteLine(Now.ToString & " ReadTcf Exception: : " & ex.Message)
+            If fileReader IsNot Nothing Then fileReader.Close()
             Return False
         End Try
 
