@@ -1373,7 +1373,7 @@ Partial Module PolycalibDeclarationModule
             If (logFile = "") Then logFile = System.Environment.GetEnvironmentVariable("temp")
             If (logFile = "") Then logFile = System.Windows.Forms.Application.CommonAppDataPath()
             Dim filesinDir As String()
-            filesinDir = System.IO.Directory.GetFiles(logFile, "*.log", System.IO.SearchOption.TopDirectoryOnly)
+            filesinDir = System.IO.Directory.GetFiles(logFile, "Polycalb_Net*.log", System.IO.SearchOption.TopDirectoryOnly)
             Dim i As Integer
             For i = 0 To filesinDir.Length - 1
                 ' Each delete has its own Try, so a locked or protected file is skipped and the
