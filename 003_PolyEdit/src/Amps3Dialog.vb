@@ -313,6 +313,7 @@ Public Class Amps3Dialog
                 End If
                 Exponent = Exponent - 1
             End While
+            If Exponent = 0 Then Return 32767UI
             Mantissa = System.Math.Round(Fmantissa)
             Exponent = 16 - System.Math.Round(Exponent)
             Exponent = CType(Exponent, UInt32) And &HFUI
