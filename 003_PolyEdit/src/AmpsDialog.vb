@@ -349,6 +349,10 @@ Public Class AmpsDialog
                 End If
                 x = x - 1
             End While
+            If x = 0 Then
+                Trigger2FunnyFloatAmps1 = &H7FFF
+                Exit Function
+            End If
             Dim exp As UInt16 = CType((16 - CInt(x)), UInt16)
             exp = CType((exp And &HF), UInt16)
             ' The mantissa is masked to bits 4 to 14 and the exponent code fills the low 4 bits,
