@@ -378,7 +378,12 @@ Public Class DcVoltsx
             If result_over_txt < result_under Then
                 Exit Function
             End If
-            Dim ResultsOver As UInt16 = CType(Value2CountsVoltsx(result_over_txt, iSigi_index), UInt16)
+            Dim ResultsOver As UInt16
+            If Value2CountsVoltsx(result_over_txt, iSigi_index) < 0 Then
+                ResultsOver = Short2UShort(Value2CountsVoltsx(result_over_txt, iSigi_index))
+            Else
+                ResultsOver = CType(Value2CountsVoltsx(result_over_txt, iSigi_index), UInt16)
+            End If
             Dim ResultsUnder As UInt16
             If Value2CountsVoltsx(result_under, iSigi_index) < 0 Then
                 ResultsUnder = Short2UShort(Value2CountsVoltsx(result_under, iSigi_index))
@@ -586,7 +591,7 @@ Public Class DcVoltsx
             temp_value(1) = DcxVolt.DCxfct
             temp_value(2) = DcxVolt.DCxvalue11
             temp_value(3) = DcxVolt.DCxvalue12
-            temp_value(4) = CType(DcxVolt.DCxlow.level, UInt16)
+            temp_value(4) = Short2UShort(DcxVolt.DCxlow.level)
             temp_value(5) = DcxVolt.DCxlow.Count.Fbase
             temp_value(6) = DcxVolt.DCxlow.Count.Fcount
             temp_value(7) = CType(DcxVolt.DCxhigh.level, UInt16)
@@ -608,7 +613,7 @@ Public Class DcVoltsx
             DcxVolt.DCxfct = temp_value(1)
             DcxVolt.DCxvalue11 = temp_value(2)
             DcxVolt.DCxvalue12 = temp_value(3)
-            DcxVolt.DCxlow.level = CType(temp_value(4), Short)
+            DcxVolt.DCxlow.level = UShort2Short(temp_value(4))
             DcxVolt.DCxlow.Count.Fbase = temp_value(5)
             DcxVolt.DCxlow.Count.Fcount = temp_value(6)
             DcxVolt.DCxhigh.level = CType(temp_value(7), Short)
