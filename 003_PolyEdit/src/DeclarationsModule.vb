@@ -1092,10 +1092,10 @@ Module DeclarationsModule
             If logFile = "" Then
                 logFile = Windows.Forms.Application.CommonAppDataPath
             End If
-            ' Every top-level *.log file in the chosen directory is deleted before the new name is
-            ' picked. A file that is locked or denied is skipped, and the loop goes on with the
-            ' rest.
-            Dim files() As String = IO.Directory.GetFiles(logFile, "*.log", IO.SearchOption.TopDirectoryOnly)
+            ' Every top-level PolyEdit_Net*.log file in the chosen directory is deleted before the
+            ' new name is picked. A file that is locked or denied is skipped, and the loop goes on
+            ' with the rest.
+            Dim files() As String = IO.Directory.GetFiles(logFile, "PolyEdit_Net*.log", IO.SearchOption.TopDirectoryOnly)
             Dim attempt As String
             Dim i As Integer
             For i = 0 To files.Length - 1

@@ -11,7 +11,7 @@ Module Gui
 
     Public Sub Run(action As Action, Optional seconds As Integer = 60)
         If UiThread Is Nothing Then
-            ' The program puts its log (and clears *.log) in %tmp%: keep it in a folder of our own.
+            ' The program puts its log (and clears its old logs) in %tmp%: keep it in a folder of our own.
             Dim logDir = Path.Combine(Path.GetTempPath(), "polyedit-log")
             Directory.CreateDirectory(logDir)
             Environment.SetEnvironmentVariable("tmp", logDir)
