@@ -72,17 +72,21 @@ Public Class DigitalBlockingDialog
             DIG1Text.Text = Hex(TempDispatX.BlockX)
             Dig2Txt.Text = Hex(TempDispatX.BlockY)
             EditBlocLV.Items.Clear()
-            ' These 32 channel records, 19 through 50, become list items 0-31. Their order fixes
-            ' which bit each item controls.
+            ' The channel records from 19 up to the first empty one (-1), at most 50, become list
+            ' items 0-31. Their order fixes which bit each item controls.
             For ctr As Short = 19 To 50
                 indv_dig_index = Mdpm(iCurrentDPM).DigrecIndex(ctr)
+                If indv_dig_index = -1 Then Exit For
                 EditBlocLV.Items.Add(New String(dataDescriptor.digitalchannel(indv_dig_index).glabel))
             Next ctr
             DigitalBlockValueToSelectionList()
             ' Each selection added here raises SelectedIndexChanged, which rebuilds the block
-            ' words from the selection. The snapshot is taken after this, so it holds the rebuilt
-            ' values.
+            ' words from the selection, so the stored words are put back before the snapshot.
             TriggerSelectionListToBarCursor()
+            TempDispatX.BlockX = SmallFolder(dispatch_table_index, 2)
+            TempDispatX.BlockY = SmallFolder(dispatch_table_index, 3)
+            DIG1Text.Text = Hex(TempDispatX.BlockX)
+            Dig2Txt.Text = Hex(TempDispatX.BlockY)
             DigStoreOriginalDataValues()
         Catch ex As Exception
             sw.WriteLine(Now.ToString & " EditBlock exception: " & ex.Message)
@@ -136,7 +140,7 @@ Public Class DigitalBlockingDialog
     Public Function TriggerSelectionListToBarCursor()
         Try
             For ctr As Short = 0 To 31
-                If Digital_selected_index_buffer(ctr) Then EditBlocLV.SelectedIndices.Add(ctr)
+                If Digital_selected_index_buffer(ctr) AndAlso ctr < EditBlocLV.Items.Count Then EditBlocLV.SelectedIndices.Add(ctr)
             Next ctr
         Catch ex As Exception
             sw.WriteLine(Now.ToString & " TriggerSelectionListToBarCursor exception: " & ex.Message)
@@ -144,8 +148,8 @@ Public Class DigitalBlockingDialog
     End Function
 
     Private Sub EditBlockCancelBtn_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles EditBlockCancelBtn.Click
-        DigRestoreOriginalDataValues()
         If EditBlocLV.SelectedIndices.Count = 0 Then OnDigitalSelectClearListview()
+        DigRestoreOriginalDataValues()
         Me.Close()
     End Sub
 

@@ -447,6 +447,11 @@ Public Class PolyEditTests
                                              Enter(dg.WhileAbnormalTextBox, "20")
                                              Enter(dg.OpLimitTextBox, "30")
                                              dg.EditGroupTriggerApplyBtn.PerformClick()
+                                             Answering(Sub(d)
+                                                           CType(d, DigitalBlockingDialog).EditBlocLV.Items(1).Selected = True
+                                                           CType(d, DigitalBlockingDialog).EditBlocLV.Items(2).Selected = True
+                                                           Press(d, "Apply")
+                                                       End Sub, Sub() dg.EditDigitalBlockingButton.PerformClick())
                                              f.HomeListView.SelectedIndices.Clear()
                                              f.HomeListView.Items(20).Selected = True       ' Input 1: normal state 1
                                              DoubleClick(f.HomeListView)
@@ -462,8 +467,13 @@ Public Class PolyEditTests
                 MainForm().HomeListView.Items(3).Selected = True
                 DoubleClick(MainForm().HomeListView)
                 Assert.Equal("20.0", MainForm().EditDigitalTriggerInfoUserCtl1.WhileAbnormalTextBox.Text)
-                Dim blocking = Answering(Sub(d) d.Close(), Sub() MainForm().EditDigitalTriggerInfoUserCtl1.EditDigitalBlockingButton.PerformClick())
+                Dim rows As Integer() = Nothing
+                Dim blocking = Answering(Sub(d)
+                                             rows = CType(d, DigitalBlockingDialog).EditBlocLV.SelectedIndices.Cast(Of Integer).ToArray()
+                                             d.Close()
+                                         End Sub, Sub() MainForm().EditDigitalTriggerInfoUserCtl1.EditDigitalBlockingButton.PerformClick())
                 Assert.Equal("DigitalBlockingDialog", Assert.Single(blocking).Split(":"c)(0))
+                Assert.Equal({1, 2}, rows)                                     ' the saved blocking shows selected
             End Sub)
     End Sub
 
