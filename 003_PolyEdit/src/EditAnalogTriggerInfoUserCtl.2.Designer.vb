@@ -521,7 +521,7 @@ Partial Class EditAnalogTriggerInfoUserCtl
         '
         'EditAnalog
         '
-        Me.HelpProvider1.SetHelpKeyword(Me.EditAnalog, "EditAnalogTrigger")
+        Me.HelpProvider1.SetHelpKeyword(Me.EditAnalog, "EditAnalogTrigger.html")
         Me.HelpProvider1.SetHelpNavigator(Me.EditAnalog, System.Windows.Forms.HelpNavigator.Topic)
         Me.EditAnalog.Location = New System.Drawing.Point(438, 427)
         Me.EditAnalog.Name = "EditAnalog"
@@ -842,8 +842,7 @@ Partial Class EditAnalogTriggerInfoUserCtl
         '
         'HelpProvider1
         '
-        Me.HelpProvider1.HelpNamespace = "C:\Users\ExampleUser\Desktop\PolyEdit(14-12-2011)Final V Send to Client after modif" & _
-            "y(5.52pm)\PEdit Project\POLYEDIT Help.chm"
+        Me.HelpProvider1.HelpNamespace = System.IO.Path.Combine(System.Windows.Forms.Application.StartupPath, "POLYEDIT Help.chm")
         '
         'EditAnalogTriggerInfoUserCtl
         '
