@@ -194,8 +194,8 @@ Partial Public Class EditAnalogTriggerInfoUserCtl
             ' Stepping back from the first board wraps around to the last board.
             If iCurrentDPM = -1 Then iCurrentDPM = ToatalBoardCount - 1
 
-            ' Without program types the index has already moved, but the page is not redrawn.
-            If hardware.BoardProgramType Is Nothing Then Exit Sub
+            ' Without program types the page is redrawn for the moved index before returning.
+            If hardware.BoardProgramType Is Nothing Then PopulateAnalogTriggerglabel() : Exit Sub
             If hardware.BoardProgramType(iCurrentDPM) = BoardProgrammingEnumeration.TCF Then
                 FinishBoardInfo()
             End If
@@ -605,7 +605,7 @@ Partial Public Class EditAnalogTriggerInfoUserCtl
             ' The count starts at -1 so that the first matching channel is row 0.
             Dim count_of_triggers As Short = -1
             Dim i As Short
-            If Boundary = 0 Then Exit Try
+            If Boundary = 0 Then Return -1
             ' Boards above index 3 never map to a channel.
             If iCurrentDPM > 3 Then Return -1
 
