@@ -159,6 +159,24 @@ Partial Public Class EditAnalogTriggerInfoUserCtl
                         TriggerOffLoseBlockingRadioBtn.Checked = FALSE
                         VOLTS1RadioBtn.Checked = FALSE
 
+                    ElseIf m_CurrentRadioButton = 0 Then
+                        VOLTS1RadioBtn.Checked = True
+                    ElseIf m_CurrentRadioButton = 1 Then
+                        VOLTS1XRadioBtn.Checked = True
+                    ElseIf m_CurrentRadioButton = 2 Then
+                        VOLTS3RadioBtn.Checked = True
+                    ElseIf m_CurrentRadioButton = 3 Then
+                        VOLTS3XRadioBtn.Checked = True
+                    ElseIf m_CurrentRadioButton = 4 Then
+                        DCVOLTSXRadioBtn.Checked = True
+                    ElseIf m_CurrentRadioButton = 5 Then
+                        AMPS1RadioBtn.Checked = True
+                    ElseIf m_CurrentRadioButton = 6 Then
+                        AMPS3RadioBtn.Checked = True
+                    ElseIf m_CurrentRadioButton = 7 Then
+                        TriggerOffSaveSettingsRadioBtn.Checked = True
+                    ElseIf m_CurrentRadioButton = 8 Then
+                        TriggerOffLoseBlockingRadioBtn.Checked = True
                     End If
 
                     Return Nothing
