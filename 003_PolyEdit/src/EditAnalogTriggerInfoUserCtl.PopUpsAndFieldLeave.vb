@@ -48,29 +48,28 @@ Partial Public Class EditAnalogTriggerInfoUserCtl
 
 
             'Save the group index#...
-            If GroupTextBox.Text = "" Then Exit Function
+            If GroupTextBox.Text <> "" Then
+                ' Text above the Long maximum would overflow the conversion, so the last accepted
+                ' group number is kept instead.
+                If (GroupTextBox.Text > 9223372036854775807) Then
+                    temp_int = old_temp_int
+                Else
+                    ' The group has only four bits, so it wraps modulo 16; for example 21 becomes 5
+                    ' and is stored as &H50.
+                    temp_int = Long2UShort(GroupTextBox.Text) Mod 16
+                End If
+                ' The box is rewritten with the stored value so the user sees what was actually saved.
+                GroupTextBox.Text = temp_int
+                old_temp_int = GroupTextBox.Text
 
-            ' Text above the Long maximum would overflow the conversion, so the last accepted
-            ' group number is kept instead.
-            If (GroupTextBox.Text > 9223372036854775807) Then
-                temp_int = old_temp_int
-            Else
-                ' The group has only four bits, so it wraps modulo 16; for example 21 becomes 5
-                ' and is stored as &H50.
-                temp_int = Long2UShort(GroupTextBox.Text) Mod 16
+                ' Bits 4 to 7 of pwr_flags hold the group. The &HF mask clears the old group and keeps
+                ' the low nibble, which holds the OFF bit and the phase.
+                temp_int = (temp_int << 4)
+                dataDescriptor.sigrec(sig_index).pwr_flags = _
+                   (dataDescriptor.sigrec(sig_index).pwr_flags And &HF)
+                dataDescriptor.sigrec(sig_index).pwr_flags = _
+                   (dataDescriptor.sigrec(sig_index).pwr_flags Or temp_int)
             End If
-            ' The box is rewritten with the stored value so the user sees what was actually saved.
-            GroupTextBox.Text = temp_int
-            old_temp_int = GroupTextBox.Text
-
-            ' Bits 4 to 7 of pwr_flags hold the group. The &HF mask clears the old group and keeps
-            ' the low nibble, which holds the OFF bit and the phase.
-            temp_int = (temp_int << 4)
-            dataDescriptor.sigrec(sig_index).pwr_flags = _
-               (dataDescriptor.sigrec(sig_index).pwr_flags And &HF)
-            dataDescriptor.sigrec(sig_index).pwr_flags = _
-               (dataDescriptor.sigrec(sig_index).pwr_flags Or temp_int)
-
 
             'Save the phase index#...
             temp_int = PhaseComboBox.SelectedIndex
@@ -121,6 +120,8 @@ Partial Public Class EditAnalogTriggerInfoUserCtl
             ' The flags are saved first so the group box already holds the wrapped value copied
             ' into the row below.
             ProcessUserInputs()
+            'saves global var
+            saveflag = True
 
 
             ' With nothing selected, SelectedIndices(0) throws and the row is left unchanged; the
@@ -134,9 +135,6 @@ Partial Public Class EditAnalogTriggerInfoUserCtl
             lvi.SubItems(7).Text = PhaseComboBox.Text
 
             PolyEditMainFrm.UpdataHomeListview()
-
-            'saves global var
-            saveflag = True
 
         Catch ex As Exception
             sw.WriteLine(Now.ToString & " EdiTypeGroupApplybtn_Click :: " & ex.Message)
@@ -176,9 +174,10 @@ Partial Public Class EditAnalogTriggerInfoUserCtl
     Private Sub OperationLimiterTextBox_Leave(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OperationLimiterTextBox.Leave
         Try
             Dim old_val As UInt16
+            Dim old_lim As UInt16 = flt_freq_ops.OpLim
             Dim MyResp As Int16
 
-            ' The value is kept before InputOpLimiter so that a No answer can put it back.
+            ' The values are kept before InputOpLimiter so that a No answer can put them back.
             old_val = flt_freq_ops.OpLim0
 
             ' A True result means the entry would set the OpLimit to zero, which disables the
@@ -189,6 +188,7 @@ Partial Public Class EditAnalogTriggerInfoUserCtl
                 ' MsgBoxResult.Yes and No, so these comparisons hold.
                 If MyResp = MsgBoxResult.No Then
                     flt_freq_ops.OpLim0 = old_val
+                    flt_freq_ops.OpLim = old_lim
                 ElseIf MyResp = MsgBoxResult.Yes Then
                     EnableZeroOpLimMessage()
                 End If
@@ -213,6 +213,7 @@ Partial Public Class EditAnalogTriggerInfoUserCtl
             If AnalogTriggerLV.InvokeRequired Then
                 Dim d As New SetSelectedAnalogItemIndexCallBack(AddressOf SetSelectedAnalogItemIndex)
                 Invoke(d, New Object() {ind})
+                Return Nothing
             End If
 
             AnalogTriggerLV.SelectedIndices.Clear()
@@ -351,24 +352,31 @@ Partial Public Class EditAnalogTriggerInfoUserCtl
             If v1 = 5 Then
                 Dim Amps1XDialog1 As New Volts1Dialog
                 Amps1XDialog1.ShowDialog(Me)
+                Amps1XDialog1.Dispose()
             ElseIf v1 = 13 Then
                 Dim Amps3XDialog1 As New Volts1xDialog
                 Amps3XDialog1.ShowDialog(Me)
+                Amps3XDialog1.Dispose()
             ElseIf v1 = 8 Then
                 Dim Volts3DBDialog = New VOLTS3Dialog
                 Volts3DBDialog.ShowDialog(Me)
+                Volts3DBDialog.Dispose()
             ElseIf v1 = 14 Then
                 Dim Volts3xDbdialog = New VOLTS3XDialog
                 Volts3xDbdialog.ShowDialog(Me)
+                Volts3xDbdialog.Dispose()
             ElseIf v1 = 9 Then
                 Dim dcvolts = New DcVoltsx
                 dcvolts.ShowDialog(Me)
+                dcvolts.Dispose()
             ElseIf v1 = 4 Then
                 Dim amps1DB As New AmpsDialog
                 amps1DB.ShowDialog(Me)
+                amps1DB.Dispose()
             ElseIf v1 = 7 Then
                 Dim amps3DB As New Amps3Dialog
                 amps3DB.ShowDialog(Me)
+                amps3DB.Dispose()
             ElseIf v1 = 6 Then
                 MsgBox("Selected channel is set to ALINE trigger action. Such channels can not be opened for editing.", MsgBoxStyle.Exclamation, "ALINE Trigger Type")
                 Return Nothing

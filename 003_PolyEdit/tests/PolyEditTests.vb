@@ -428,12 +428,23 @@ Public Class PolyEditTests
                                              a.AnalogTriggerLV.SelectedIndices.Clear()
                                              a.AnalogTriggerLV.Items(0).Selected = True                ' VC, phase C
                                              seen.AddRange(Answering(Sub(d) d.Close(), Sub() a.VOLTS3RadioBtn.PerformClick()))
+                                             Assert.True(a.TriggerOffLoseBlockingRadioBtn.Checked)      ' refused: VC shows OFF/LOSE B&O again
                                          End Sub)
                 Assert.Equal({"Three phase Triggers must be set on the C phase channel of this group", "You need to give phases A, B and C the same GROUP NUMBER"},
                              seen.Select(Function(t) t.Split({": "}, StringSplitOptions.None)(1)).ToArray())
                 Assert.Equal(&H32, File.ReadAllBytes(scf)(4 * 66 + 3))                    ' IA: type I, group 3, phase B
                 MainForm().EditAnalogInfoBtn.PerformClick()
                 Assert.Equal({"VC|OFF/LOSE B&O||||V|1|C", "VA|VOLTS1|0|0|10.00|V|1|A", "IA|AMPS1|0|0|10.00|I|3|B"}, Rows(MainForm().EditAnalogTriggerInfoUserCtl1.AnalogTriggerLV).ToArray())
+                ' An empty group box keeps the group; the type still applies and is saved
+                Dim va = MainForm().EditAnalogTriggerInfoUserCtl1
+                va.AnalogTriggerLV.SelectedIndices.Clear()
+                va.AnalogTriggerLV.Items(1).Selected = True                             ' VA, phase A
+                va.AnalogTriggerInfoTabCtl.SelectedIndex = 2
+                va.TypeComboBox.SelectedIndex = 1
+                va.GroupTextBox.Text = ""
+                va.EdiTypeGroupApplybtn.PerformClick()
+                MainForm().SaveSCFToolStripMenuItem.PerformClick()
+                Assert.Equal(&H11, File.ReadAllBytes(scf)(2 * 66 + 3))                   ' VA: type I, group 1, phase A
             End Sub)
     End Sub
 
