@@ -451,6 +451,7 @@ Public Class EditChannelInfoUserCtl
                 WriteData.digitalchannel(dig_index).glabel = System.Text.Encoding.ASCII.GetBytes(GraphLabelTextBox.Text)
                 dataDescriptor.digitalchannel(dig_index).glabel = GraphLabelTextBox.Text
                 ReDim Preserve WriteData.digitalchannel(dig_index).glabel(8)
+                GUnitsTxtBox.Text = ""
                 GUnitsTxtBox.Visible = False
                 GunitsLbl.Visible = False
                 index = dig_index
@@ -483,14 +484,15 @@ Public Class EditChannelInfoUserCtl
             index = ChannelInfoLV1.SelectedIndices(0)
             If Double2UShort(CTPTPrimaryTextBox.Text) > Double.MaxValue Then Return
             If Double2UShort(CTPTSecondaryTextBox.Text) > Double.MaxValue Then Return
-            dataDescriptor.sigrec(sig_index).vdata.asets.primary = CTPTPrimaryTextBox.Text
+            InputPrimaryWinding(sig_index)
             ' Assigning the text replaces the whole field, high byte included; the shift is
             ' restored below.
             dataDescriptor.sigrec(sig_index).vdata.asets.second = CTPTSecondaryTextBox.Text
 
             Dim uwcg_two As Short
-            ' An empty or non-numeric shift makes CShort throw here, after primary and second were
-            ' already written; the catch only logs.
+            ' An empty shift is taken as 0; a non-numeric shift makes CShort throw here, after
+            ' primary and second were already written; the catch only logs.
+            If MoveDecimalTextBox.Text = "" Then MoveDecimalTextBox.Text = 0
             uwcg_two = CShort(MoveDecimalTextBox.Text)
             If uwcg_two >= 0 And uwcg_two > 12 Then
                 uwcg_two = 12
@@ -531,9 +533,14 @@ Public Class EditChannelInfoUserCtl
             ' on the same split.
             If from_i < Boundary Then
                 sigrec_index = Mdpm(iCurrentDPM).SigrecIndex(from_i)
-                ' A negative record index adds no row, so every later row sits one place earlier
-                ' than its channel number.
-                If sigrec_index < 0 Then Exit Function
+                ' A negative record index adds an empty row, so every later row keeps its channel
+                ' number.
+                If sigrec_index < 0 Then
+                    item.SubItems.Add("")
+                    item.SubItems.Add("")
+                    ChannelInfoLV.Items.Add(item)
+                    Exit Function
+                End If
                 ' A record whose first character is NUL is shown as an empty name.
                 If dataDescriptor.sigrec(sigrec_index).ident(0) = ChrW(0) Then
                     item.Text = ""
@@ -816,7 +823,7 @@ Public Class EditChannelInfoUserCtl
             If value >= 0 And value > 12 Then
                 value = 12
             End If
-            If value >= 0 And value < -12 Then
+            If value < -12 Then
                 value = -12
             End If
             ' The shift moves into the high byte of second. Example: 3 becomes &H0300, and with a

@@ -541,8 +541,11 @@ Public Class PolyEditMainFrm
                     'group is empty, then it will begin for the 3rd digital board
 
                     index = Mdpm(iCurrentDPM).SigrecIndex(i)
-                    lvi.Text = dataDescriptor.sigrec(index).ident
-                    lvi.SubItems.Add(dataDescriptor.sigrec(index).glable)
+                    ' An empty slot (-1) gets an empty row, so later rows keep their channel number.
+                    If index >= 0 Then
+                        lvi.Text = dataDescriptor.sigrec(index).ident
+                        lvi.SubItems.Add(dataDescriptor.sigrec(index).glable)
+                    End If
                 ElseIf i >= Boundary And i < 19 Then
                     index = -1
                     lvi.Text = " "
@@ -559,7 +562,7 @@ Public Class PolyEditMainFrm
 
                 ' Analog triggers other than type 6 show DISABLED when their operating limit is
                 ' within 0.000001 of zero. Filler rows get no trigger column.
-                If i < Boundary Then
+                If i < Boundary And index >= 0 Then
                     If Mdpm(iCurrentDPM).TriggerType(i) <> 6 Then
                         UndoDspStruct()
                         ' TempDispatX is read on the next line, after UndoDspStruct and TdispatX

@@ -181,6 +181,9 @@ Public Class PolyEditTests
     Public Sub ChannelNamesAndCalibrationApplyAndSave()
         Run(Sub()
                 Dim scf = EditSaveReopen(Sub(f)
+                                             f.EditAnalogInfoBtn.PerformClick()
+                                             f.EditAnalogTriggerInfoUserCtl1.AnalogTriggerLV.Items(1).Selected = True
+                                             Answering(Sub(m) m.Close(), Sub() f.EditAnalogTriggerInfoUserCtl1.DCVOLTSXRadioBtn.PerformClick())   ' sets VA's primary flag bit 15
                                              f.EditChannelInfoBtn.PerformClick()
                                              Dim ch = f.EditChannelInfoUserCtl1
                                              For Each row In {2, 20}
@@ -205,12 +208,12 @@ Public Class PolyEditTests
                 Assert.Equal("Renamed 2", Ascii(b, 132 + 36, 30))
                 Assert.Equal("R2", Ascii(b, 132 + 4, 9))
                 Assert.Equal("kV", Ascii(b, 132 + 26, 10))
-                Assert.Equal(2000, BitConverter.ToUInt16(b, 132 + 20))
+                Assert.Equal(&H8000 Or 2000, BitConverter.ToUInt16(b, 132 + 20))     ' the DC flag bit is kept
                 Assert.Equal(&HC01, BitConverter.ToUInt16(b, 132 + 18))       ' winding 1, decimal shift held at 12
                 Dim d = 128 * 66 + 264 + 10608 + 33 + 50
                 Assert.Equal("Renamed 20", Ascii(b, d + 20, 30))
                 Assert.Equal("R20", Ascii(b, d + 10, 9))
-                Assert.Equal("Renamed 2|R2|VOLTS1", Rows(MainForm().HomeListView)(2))
+                Assert.Equal("Renamed 2|R2|DCVOLTSX", Rows(MainForm().HomeListView)(2))
             End Sub)
     End Sub
 
