@@ -240,9 +240,11 @@ Partial Public Class EditDigitalTriggerInfoUserCtl
             's/b getting last selected item from indv listbox
             indv_list_box_index = 0
             my_indv_dpm_index = IndListBoxIndexToMyDpmIndex(indv_list_box_index)
-            ' my_indv_dpm_index is -1 when no slot from 19 to 50 matches, and it is used as an
-            ' index here without a check.
-            indv_dig_index = Mdpm(iCurrentDPM).DigrecIndex(my_indv_dpm_index)
+            ' my_indv_dpm_index is -1 when no slot from 19 to 50 matches, and the lookup is then
+            ' skipped.
+            If my_indv_dpm_index <> -1 Then
+                indv_dig_index = Mdpm(iCurrentDPM).DigrecIndex(my_indv_dpm_index)
+            End If
 
             ' Resets the stored previous radio button so the next selection is not compared
             ' against another board's setting.
@@ -294,7 +296,7 @@ Partial Public Class EditDigitalTriggerInfoUserCtl
             '       MY_D... inputs are in group order in list box
             Dim my_index As Short
             If Boundary = 0 Then
-                Exit Function
+                Return (-1)
             End If
             'will not set trigger level if dpm type is oscillator
             If iCurrentDPM > 3 Then
@@ -309,6 +311,7 @@ Partial Public Class EditDigitalTriggerInfoUserCtl
                     End If
                 End If
             Next my_index
+            Return (-1)
         Catch ex As Exception
             sw.WriteLine(Now.ToString & " GroupListBoxIndexToMyDpmIndex Exception: " & ex.Message)
 
