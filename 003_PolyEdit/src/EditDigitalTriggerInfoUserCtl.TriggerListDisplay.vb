@@ -282,6 +282,7 @@ Partial Public Class EditDigitalTriggerInfoUserCtl
 			If DigitalLV.InvokeRequired Then
 				Dim h As New SetSelectedDigitalGroupIndexCallBack(AddressOf SetSelectedDigitalGroupIndex)
 				Invoke(h, New Object() {ind})
+				Exit Function
 			End If
 			DigitalLV.SelectedIndices.Clear()
 			For i As Integer = 0 To DigitalLV.Items.Count - 1
@@ -301,6 +302,7 @@ Partial Public Class EditDigitalTriggerInfoUserCtl
 			If DigitalLV1.InvokeRequired Then
 				Dim h As New SetSelectedDigitalIndexCallBack(AddressOf SetSelectedDigitalIndex)
 				Invoke(h, New Object() {ind})
+				Exit Function
 			End If
 			DigitalLV1.SelectedIndices.Clear()
 			' Here ind is a row index in DigitalLV1.
@@ -554,7 +556,7 @@ Partial Public Class EditDigitalTriggerInfoUserCtl
             ' This wraps from the first board to the last one: 0 becomes -1, which becomes
             ' ToatalBoardCount - 1.
             If iCurrentDPM = -1 Then : iCurrentDPM = ToatalBoardCount - 1 : End If
-            If hardware.BoardProgramType Is Nothing Then : Exit Sub : End If
+            If hardware.BoardProgramType Is Nothing Then : PopulateDigitalTriggerglabel() : Exit Sub : End If
             ' Only boards with program type 1 go through FinishBoardInfo before the list is
             ' rebuilt.
             If hardware.BoardProgramType(iCurrentDPM) = BoardProgrammingEnumeration.TCF Then

@@ -176,6 +176,7 @@ Public Class PolyEditMainFrm
             If Me.PrevDPMBtn.InvokeRequired Then
                 Dim IvkDPMBtn As New SetDPMBtnVisibilityDelegate(AddressOf SetDPMBtnVisibility)
                 Me.Invoke(IvkDPMBtn, New Object() {isVisible})
+                Exit Function
             End If
             Me.PrevDPMBtn.Visible = isVisible
             Me.NextDPMBtn.Visible = isVisible
