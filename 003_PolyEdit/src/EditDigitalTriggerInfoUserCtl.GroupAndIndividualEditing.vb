@@ -12,9 +12,10 @@ Partial Public Class EditDigitalTriggerInfoUserCtl
                 iCurrentDPM = 0s
             End If
 
-            ' The board index has already advanced here, so an early return leaves it moved while
-            ' the display still shows the old board.
+            ' The board index has already advanced here, so the labels are rebuilt before an early
+            ' return.
             If hardware.BoardProgramType Is Nothing Then
+                PopulateDigitalTriggerglabel()
                 Return
             End If
 
@@ -178,8 +179,9 @@ Partial Public Class EditDigitalTriggerInfoUserCtl
     Public Function EditGroupTriggerKeyOpLimiter()
         Try
             ' Captured before EditGroupInputOpLimiter runs. A No answer writes it back into
-            ' flt_freq_ops.OpLim0.
-            Dim original As UShort = flt_freq_ops.OpLim0
+            ' TempDispatX.OpLim0 and TempDispatX.OpLim.
+            Dim original As UShort = TempDispatX.OpLim0
+            Dim originalLim As UShort = TempDispatX.OpLim
             If (EditGroupInputOpLimiter()) Then
 
                 Dim result As Short
@@ -187,7 +189,8 @@ Partial Public Class EditDigitalTriggerInfoUserCtl
                 result = CShort(MsgBox("Yes or No", MsgBoxStyle.YesNo))
 
                 If result = CShort(MsgBoxResult.No) Then
-                    flt_freq_ops.OpLim0 = original
+                    TempDispatX.OpLim0 = original
+                    TempDispatX.OpLim = originalLim
                 ElseIf result = CShort(MsgBoxResult.Yes) Then
                     EnableZeroOpLimMessage()
                 End If
