@@ -312,9 +312,11 @@ Partial Public Class EditDigitalTriggerInfoUserCtl
     Private Sub OpLimitTextBox_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles OpLimitTextBox.Leave
 
         Try
-            ' The limit is kept before OplimitOnchange overwrites it, so that No can restore
-            ' OpLim0.
+            ' The selected group's limits are loaded and kept before OplimitOnchange overwrites
+            ' them, so that No can restore OpLim0 and OpLim.
+            If DigitalLV.SelectedItems.Count > 0 Then TdispatX(CShort(DigitalLV.SelectedItems(0).Tag(1)), 0)
             Dim temp_opLim As UInt16 = TempDispatX.OpLim0
+            Dim temp_opLimCount As UInt16 = TempDispatX.OpLim
             Dim result As Short
 
             If OplimitOnchange() Then
@@ -324,6 +326,7 @@ Partial Public Class EditDigitalTriggerInfoUserCtl
 
                 If result = DialogResult.No Then
                     TempDispatX.OpLim0 = temp_opLim
+                    TempDispatX.OpLim = temp_opLimCount
                 ElseIf result = DialogResult.Yes Then
                     EnableZeroOpLimMessage()
                 End If
@@ -498,11 +501,11 @@ Partial Public Class EditDigitalTriggerInfoUserCtl
             If DigitalLV.Items.Count <> 0 Then
                 ' If items exist but none is selected, SelectedItems(0) throws and the exception
                 ' is only logged.
-                group_list_box_index = DigitalLV.SelectedItems(0).Tag(0)
+                group_list_box_index = DigitalLV.SelectedItems(0).Index
 
                 my_group_dpm_index = GroupListBoxIndexToMyDpmIndex(group_list_box_index)
                 group_sig_index = Mdpm(iCurrentDPM).SigrecIndex(my_group_dpm_index)
-                m_CurrRadioButton = EdTriggerActionToRadioButton(Mdpm(iCurrentDPM).TriggerType(group_list_box_index))
+                m_CurrRadioButton = EdTriggerActionToRadioButton(Mdpm(iCurrentDPM).TriggerType(my_group_dpm_index))
             End If
         Catch ex As Exception
             sw.WriteLine(Now.ToString() & " Selection Exception: : " & ex.Message)
@@ -513,9 +516,9 @@ Partial Public Class EditDigitalTriggerInfoUserCtl
 
         Try
             If DigitalLV.Items.Count <> 0 Then
-                ' Tag(1) holds the trigger table index, the same value that
-                ' EditGroupInputWhileAbnormalOnChange passes to ReverseStructureFolder.
-                group_list_box_index = DigitalLV.SelectedItems(0).Tag(1)
+                ' Tag(0) holds the DPM position and Tag(1) the trigger table index, so the list box
+                ' index is the row's own index.
+                group_list_box_index = DigitalLV.SelectedItems(0).Index
 
                 my_group_dpm_index = GroupListBoxIndexToMyDpmIndex(group_list_box_index)
 
@@ -574,6 +577,7 @@ Partial Public Class EditDigitalTriggerInfoUserCtl
     Private Sub EditDigitalBlockingButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles EditDigitalBlockingButton.Click
         x = New DigitalBlockingDialog()
         x.ShowDialog(Me)
+        x.Dispose()
     End Sub
 
     Private Sub ToEditBlockingBtn_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToEditBlockingBtn.Click

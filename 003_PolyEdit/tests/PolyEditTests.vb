@@ -459,6 +459,8 @@ Public Class PolyEditTests
                                              DoubleClick(f.HomeListView)
                                              Dim dg = f.EditDigitalTriggerInfoUserCtl1
                                              Enter(dg.WhileAbnormalTextBox, "20")
+                                             Assert.Single(Answering(Sub(d) Press(d, "No"), Sub() Enter(dg.OpLimitTextBox, "0")))
+                                             Assert.Equal("10.00", dg.OpLimitTextBox.Text)  ' No keeps the limit
                                              Enter(dg.OpLimitTextBox, "30")
                                              dg.EditGroupTriggerApplyBtn.PerformClick()
                                              Answering(Sub(d)
