@@ -719,8 +719,8 @@ Partial Class EditDigitalTriggerInfoUserCtl
         '
         'HelpProvider1
         '
-        Me.HelpProvider1.HelpNamespace = "C:\Users\Developer\Desktop\PolyEdit(14-12-2011)Final V Send to Client after modify" & _
-            "(5.52pm)\PEdit Project\POLYEDIT Help.chm"
+        Me.HelpProvider1.HelpNamespace = System.IO.Path.Combine(System.Windows.Forms.Application.StartupPath, _
+            "POLYEDIT Help.chm")
         '
         'EditDigitalTriggerInfoUserCtl
         '
