@@ -197,8 +197,8 @@ Public Class EditDpmInfoUserCtl
         Try
             If sender Is Nothing Then Exit Sub
             ' Only digits, '.' (46) and backspace (8) reach the box, and the other KeyPress
-            ' handlers apply the same rule. Pasted text does not pass through KeyPress, so Apply
-            ' can still meet text that fails to convert.
+            ' handlers apply the same rule, with the hex boxes also taking A-F. Pasted text does
+            ' not pass through KeyPress, so Apply can still meet text that fails to convert.
             If Char.IsDigit(e.KeyChar) Or Asc(e.KeyChar) = 46 Or Asc(e.KeyChar) = 8 Then
                 e.Handled = False
             Else
@@ -227,7 +227,7 @@ Public Class EditDpmInfoUserCtl
     Private Sub VUPTextBox_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles VUPTextBox.KeyPress
         Try
             If sender Is Nothing Then Exit Sub
-            If Char.IsDigit(e.KeyChar) Or Asc(e.KeyChar) = 46 Or Asc(e.KeyChar) = 8 Then
+            If Uri.IsHexDigit(e.KeyChar) Or Asc(e.KeyChar) = 46 Or Asc(e.KeyChar) = 8 Then
                 e.Handled = False
             Else
                 e.Handled = True
@@ -241,7 +241,7 @@ Public Class EditDpmInfoUserCtl
     Private Sub VDNTextBox_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles VDNTextBox.KeyPress
         Try
             If sender Is Nothing Then Exit Sub
-            If Char.IsDigit(e.KeyChar) Or Asc(e.KeyChar) = 46 Or Asc(e.KeyChar) = 8 Then
+            If Uri.IsHexDigit(e.KeyChar) Or Asc(e.KeyChar) = 46 Or Asc(e.KeyChar) = 8 Then
                 e.Handled = False
             Else
                 e.Handled = True
@@ -283,7 +283,7 @@ Public Class EditDpmInfoUserCtl
     Private Sub FreqLeftShiftTextBox_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles FreqLeftShiftTextBox.KeyPress
         Try
             If sender Is Nothing Then Exit Sub
-            If Char.IsDigit(e.KeyChar) Or Asc(e.KeyChar) = 46 Or Asc(e.KeyChar) = 8 Then
+            If Uri.IsHexDigit(e.KeyChar) Or Asc(e.KeyChar) = 46 Or Asc(e.KeyChar) = 8 Then
                 e.Handled = False
             Else
                 e.Handled = True
@@ -371,7 +371,7 @@ Public Class EditDpmInfoUserCtl
             FltDegLocs.Fshift = CInt("&H" & FreqLeftShiftTextBox.Text)
 
             InputBaseFrequency()
-            MakeFltFreq12(BaseFreqTextBox.Text)
+            If (BaseFreqTextBox.Text <> "") Then MakeFltFreq12(BaseFreqTextBox.Text)
             FltSequence()
 
             ' This runs after every FltDegLocs field above has been set, since it copies all of

@@ -167,13 +167,14 @@ Public Class PolyEditTests
                                    dpm.VDNTextBox.Text = "C"
                                    dpm.ADOffsetTextBox.Text = "-12"
                                    dpm.FreqLeftShiftTextBox.Text = "3"
+                                   dpm.BaseFreqTextBox.Text = ""              ' an empty base frequency keeps the stored one
                                    DeclarationsModule.DpmFlag = True          ' as a keystroke in a box sets it
                                    dpm.EditDpmApplyBtn.PerformClick()
                                End Sub)
                 Dim f2 = MainForm()
                 f2.EditDpmInfoBtn.PerformClick()
                 Dim d2 = f2.EditDpmInfoUserCtl1
-                Assert.Equal({"0.600", "1A", "C", "-12", "3"}, {d2.BandPassFilterTextBox.Text, d2.VUPTextBox.Text, d2.VDNTextBox.Text, d2.ADOffsetTextBox.Text, d2.FreqLeftShiftTextBox.Text})
+                Assert.Equal({"0.600", "1A", "C", "-12", "3", "60"}, {d2.BandPassFilterTextBox.Text, d2.VUPTextBox.Text, d2.VDNTextBox.Text, d2.ADOffsetTextBox.Text, d2.FreqLeftShiftTextBox.Text, d2.BaseFreqTextBox.Text})
             End Sub)
     End Sub
 
