@@ -176,7 +176,7 @@ Partial Public Class EditRecordInfoUserCtl
             MinFault = TCF.dsp(0).minfault
             MaxFault = TCF.dsp(0).maxfault
 
-            MemLimit = CType(TCF.recorder.memory_limit, Int16)
+            MemLimit = TCF.recorder.memory_limit
 
             PackFactor = TCF.dsp(0).info.one.packFactor
 

@@ -87,15 +87,15 @@ Partial Public Class EditRecordInfoUserCtl
     Friend WithEvents ByteoffsetinscanLbl As System.Windows.Forms.Label
     Friend WithEvents HelpProvider1 As System.Windows.Forms.HelpProvider
     ''' <summary>
-    ''' These public fields are declared Short, so each holds -32768 to 32767. Converting a larger
-    ''' number with CShort, for example 40000 typed into a text box, throws an OverflowException
-    ''' instead of wrapping.
+    ''' These public fields are declared Short, so each holds -32768 to 32767, except MemLimit,
+    ''' which is UShort like memory_limit. Converting a larger number with CShort, for example
+    ''' 40000 typed into a text box, throws an OverflowException instead of wrapping.
     ''' </summary>
     Public Prefault As Short
     Public PostFault As Short
     Public MinFault As Short
     Public MaxFault As Short
-    Public MemLimit As Short
+    Public MemLimit As UShort
     Public PackFactor As Short
 
     ''' <summary>
