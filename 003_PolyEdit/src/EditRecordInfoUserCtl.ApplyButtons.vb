@@ -510,13 +510,13 @@ Partial Public Class EditRecordInfoUserCtl
 
     Private Sub HostSpeedTextBox_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles HostSpeedTextBox.Leave
         Try
-            Dim new_host_speed As Integer
+            Dim new_host_speed As Long
             old_host_speed = HostSpeed
             ' An empty box or 0 keeps the previous host speed.
             If HostSpeedTextBox.Text = "" Then
                 new_host_speed = old_host_speed
             Else
-                new_host_speed = CInt(HostSpeedTextBox.Text)
+                new_host_speed = CLng(HostSpeedTextBox.Text)
             End If
             If new_host_speed > Int32.MaxValue Then
                 MsgBox("Please enter a reasonable number for Host Speed.")
