@@ -116,6 +116,12 @@ Public Class EditFreqBlockingDialog
                 BlockValueToSelectionList()
 
                 SelectionListToBarCursor()
+                ' Selection handling rebuilds the words from the rows shown, so the stored words are
+                ' put back before the snapshot.
+                TempDispatX.BlockX = flt_freq_ops.BlockX
+                TempDispatX.BlockY = flt_freq_ops.BlockY
+                DIG1TextBox.Text = Hex$(TempDispatX.BlockX)
+                DIG2TextBox.Text = Hex$(TempDispatX.BlockY)
 
                 ' The snapshot is taken after loading, so Cancel returns to the values the dialog
                 ' opened with.
@@ -184,7 +190,7 @@ Public Class EditFreqBlockingDialog
             Dim index As Short
 
             For index = 0 To 31
-                If (selected_index_buffer1(index)) = True Then
+                If (selected_index_buffer1(index)) = True AndAlso index < Me.EditBlockLV.Items.Count Then
                     Me.EditBlockLV.SelectedIndices.Add(index)
                 End If
             Next
@@ -368,12 +374,11 @@ Public Class EditFreqBlockingDialog
     Private Sub EditBlockCancelBtn_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles EditBlockCancelBtn.Click
         Try
 
-            ' The values saved when the dialog loaded are put back before closing.
-            FreqRestoreOriginalDataValues()
-            ' If nothing is selected, the block values and text boxes are also zeroed.
             If Me.EditBlockLV.SelectedIndices.Count = 0 Then
                 OnSelectClearListBox()
             End If
+            ' The values saved when the dialog loaded are put back before closing.
+            FreqRestoreOriginalDataValues()
             Me.Close()
             Me.Dispose()
 

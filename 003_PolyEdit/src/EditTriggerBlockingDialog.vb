@@ -97,8 +97,16 @@ Public Class EditTriggerBlockingDialog
 
             TriggerBlockValueToSelectionList()
             TriggerSelectionListToBarCursor()
-            ' Runs after the rows are selected, so Cancel restores the words as they stand once
-            ' selection handling has run.
+            ' Selection handling rebuilds the words from the rows shown, so the stored words are
+            ' put back before the snapshot.
+            block1_16 = SmallFolder(dispatch_table_index, 2)
+            block17_32 = SmallFolder(dispatch_table_index, 3)
+            TempDispatX.BlockX = block1_16
+            TempDispatX.BlockY = block17_32
+            DIG1TxtBox.Text = Hex(TempDispatX.BlockX)
+            Dig2TxtBox.Text = Hex(TempDispatX.BlockY)
+            ' Runs after the rows are selected and the stored words put back, so Cancel restores
+            ' the stored words.
             TriggerStoreOriginalDataValues()
         Catch ex As Exception
             sw.WriteLine(Now.ToString + " ToEditBlockBtn exception: " + ex.Message)
@@ -253,7 +261,7 @@ Public Class EditTriggerBlockingDialog
         Try
             Dim index As Int16
             For index = 0 To 31
-                If Triggerselected_index_buffer(index) = True Then
+                If Triggerselected_index_buffer(index) = True AndAlso index < EditBlockingLV.Items.Count Then
                     EditBlockingLV.SelectedIndices.Add(index)
                 End If
             Next
@@ -267,11 +275,10 @@ Public Class EditTriggerBlockingDialog
     Private Sub EditBlockingCancelBtn_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles EditBlockingCancelBtn.Click
         Try
 
-            TriggerRestoreOriginalDataValues()
-            ' With no rows selected, the restored words are then zeroed.
             If EditBlockingLV.SelectedIndices.Count = 0 Then
                 OnSelectClearListview1()
             End If
+            TriggerRestoreOriginalDataValues()
             Close()
             Dispose()
         Catch ex As Exception
@@ -503,6 +510,7 @@ Public Class EditTriggerBlockingDialog
     End Function
     Private Sub ToEditTypeGroupBtn_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToEditTypeGroupBtn.Click
         Dim index As Integer
+        If PolyEditMainFrm.EditAnalogTriggerInfoUserCtl1.AnalogTriggerLV.SelectedIndices.Count = 0 Then Exit Sub
         ' SecIndex 0 targets columns 2 and 3, the same columns EditAnalogBlock read.
         ReverseTdispatX(dispatch_table_index, 0)
         RedoDspStruct()

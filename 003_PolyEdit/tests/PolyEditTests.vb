@@ -248,6 +248,22 @@ Public Class PolyEditTests
                 MainForm().CalibMenuItem.PerformClick()
                 ' full scale 5 over the secondary calibration (120), then over the primary one (1)
                 Assert.Equal({"20.00 8.0 0.042", "20.00 8.0 5.000"}, shown.ToArray())
+                ' VOLTS1 blocked by input rows 0 and 31, past the 16 listed: Apply unchanged keeps both
+                Dim scf = WriteFiles()
+                Dim tcf = File.ReadAllBytes(Path.ChangeExtension(scf, ".tcf"))
+                tcf(32 + 2 * 53 + 1) = &H80 : tcf(32 + 2 * 54) = 1
+                Dim crc = TestFiles.Crc(tcf) : tcf(8190) = CByte(crc And 255) : tcf(8191) = CByte(crc >> 8)
+                File.WriteAllBytes(Path.ChangeExtension(scf, ".tcf"), tcf)
+                Open(scf)
+                MainForm().HomeListView.Items(2).Selected = True
+                Answering(Sub(d)
+                              If TypeOf d Is EditTriggerBlockingDialog Then Press(d, "Apply") : Return
+                              CType(d, Volts1Dialog).Volts1Edit.PerformClick()
+                              CType(d, Volts1Dialog).Volts1ApplyBtn.PerformClick()
+                          End Sub, Sub() DoubleClick(MainForm().HomeListView))
+                MainForm().SaveSCFToolStripMenuItem.PerformClick()
+                tcf = File.ReadAllBytes(Path.ChangeExtension(scf, ".tcf"))
+                Assert.Equal({&H8000, 1}, {BitConverter.ToUInt16(tcf, 32 + 2 * 53), BitConverter.ToUInt16(tcf, 32 + 2 * 54)})
             End Sub)
     End Sub
 
