@@ -5,14 +5,16 @@ Module ScfWriteModule
     ''' False.
     ''' </summary>
     Function WriteScf(ByVal scfName As String) As Boolean
+        Dim ss As IO.FileStream = Nothing
+        Dim opf As IO.BinaryWriter = Nothing
         Try
             ' An empty name skips to the end without creating a file or logging anything, so the
             ' function returns its default False.
             If scfName = "" Then GoTo leave
             ' FileMode.Create replaces any existing file of this name, so the old contents are
             ' gone once it opens.
-            Dim ss As New IO.FileStream(scfName, IO.FileMode.Create, IO.FileAccess.Write)
-            Dim opf As New IO.BinaryWriter(CType(ss, System.IO.Stream))
+            ss = New IO.FileStream(scfName, IO.FileMode.Create, IO.FileAccess.Write)
+            opf = New IO.BinaryWriter(CType(ss, System.IO.Stream))
             Dim i As Integer
             ' The write order and each field's declared type fix the file layout. Reordering,
             ' skipping or retyping a field shifts every later byte for anything reading the file.
@@ -106,6 +108,10 @@ Module ScfWriteModule
             Return True
         Catch ex As Exception
             sw.WriteLine(Now.ToString & " Write SCF : " & ex.Message)
+            Try
+                If ss IsNot Nothing Then ss.Close()
+            Catch
+            End Try
             Return False
         End Try
 leave:
