@@ -8,6 +8,8 @@ Module TcfWriteModule
     'this function will write the TCF data to a TCF file for A2D (AUX) IRIG-B
     '********************************************************************************
     Public Function WriteTcf(ByVal tcfName As String) As Boolean
+        Dim TcfStream As System.IO.FileStream = Nothing
+        Dim TesStream As System.IO.FileStream = Nothing
         Try
 
             ' An empty name returns False without logging anything.
@@ -16,15 +18,19 @@ Module TcfWriteModule
             End If
             'open the file to write to
             'open the disk file
-            Dim TcfStream As System.IO.FileStream = New System.IO.FileStream(tcfName, IO.FileMode.OpenOrCreate, IO.FileAccess.Write)
+            TcfStream = New System.IO.FileStream(tcfName, IO.FileMode.OpenOrCreate, IO.FileAccess.Write)
             'create a binary writer on the file stream
             Dim TesWriter As New System.IO.BinaryWriter(TcfStream)
             Dim count, count1 As Integer
             ' The five boards are written in index order, and each record's layout is fixed by the
             ' order of these writes.
             For count = 0 To 4
-                ' The stored value is one more than the edited value. TCF itself is updated, so
-                ' each call adds one again.
+                ' The stored value is one more than the edited value. TCF is restored after the
+                ' write, so each call adds one only once.
+                Dim savedPre = TCF.dsp(count).prefault
+                Dim savedPost = TCF.dsp(count).postfault
+                Dim savedMin = TCF.dsp(count).minfault
+                Dim savedMax = TCF.dsp(count).maxfault
                 If (TCF.dsp(count).prefault + 1 > 255) Then
                     TCF.dsp(count).prefault = Short2Byte(TCF.dsp(count).prefault + 1)
                 Else
@@ -56,6 +62,11 @@ Module TcfWriteModule
                 TesWriter.Write(TCF.dsp(count).minfault)
 
                 TesWriter.Write(TCF.dsp(count).maxfault)
+
+                TCF.dsp(count).prefault = savedPre
+                TCF.dsp(count).postfault = savedPost
+                TCF.dsp(count).minfault = savedMin
+                TCF.dsp(count).maxfault = savedMax
 
                 TesWriter.Write(TCF.dsp(count).boards)
 
@@ -141,7 +152,7 @@ Module TcfWriteModule
 
             'refigure checksum
 
-            Dim TesStream As New System.IO.FileStream(tcfName, IO.FileMode.Open)
+            TesStream = New System.IO.FileStream(tcfName, IO.FileMode.Open)
             Dim TesReader As New System.IO.BinaryReader(TesStream)
             Dim disk As UShort = 0 'checksum value
             Dim dataWord, temp As UShort
@@ -192,6 +203,8 @@ Module TcfWriteModule
             ' Any exception, including a failed open or a short read, is logged here and reported
             ' as failure.
             sw.WriteLine(Now.ToString & " Write TCF : : " & e.Message)
+            If TesStream IsNot Nothing Then TesStream.Close()
+            If TcfStream IsNot Nothing Then TcfStream.Close()
             WriteTcf = False
         End Try
 

@@ -590,6 +590,12 @@ Public Class PolyEditTests
                 Assert.Equal(4, BitConverter.ToUInt16(File.ReadAllBytes(scf), 128 * 66 + 264 + 10608))
                 MainForm().EditRecorderInfoBtn.PerformClick()
                 Assert.Equal("15", MainForm().EditRecordInfoUserCtl1.PrefaultTextBox.Text)
+                ' saved on Open's question, the file choice cancelled: the data stays as edited, and Save writes it again unchanged
+                Dim f2 = MainForm()
+                f2.EditRecordInfoUserCtl1.RecorderAppBtn.PerformClick()
+                Answering(Sub(d) If d.GetType().Name = "DialogForm" Then d.Close() Else Press(d, "Yes"), Sub() f2.OpenSCFToolStripMenuItem.PerformClick())
+                f2.SaveSCFToolStripMenuItem.PerformClick()
+                Assert.Equal(16, File.ReadAllBytes(Path.ChangeExtension(scf, ".tcf"))(0))
             End Sub)
     End Sub
 
