@@ -409,7 +409,7 @@ Partial Class VOLTS3Dialog
         '
         'HelpProvider1
         '
-        Me.HelpProvider1.HelpNamespace = "C:\Users\Developer\Desktop\PolyEdit(14-12-2011)Final V Send to Client after modify(5.52pm)\PEdit Project\POLYEDIT Help.chm"
+        Me.HelpProvider1.HelpNamespace = System.IO.Path.Combine(System.Windows.Forms.Application.StartupPath, "POLYEDIT Help.chm")
         '
         'VOLTS3Dialog
         '
