@@ -677,6 +677,11 @@ Public Class VOLTS3Dialog
                 exp -= 1
             End While
 
+            ' Above the largest representable level, store the largest encoding.
+            If exp = 0 Then
+                Return &H7FFF
+            End If
+
             ' The exponent is stored as 16 minus exp in four bits, matching the decoder in
             ' FunnyFloat2TriggerVolts3.
             mant = CUInt(16 - exp)
