@@ -347,8 +347,7 @@ Partial Class VOLTS3XDialog
         '
         'HelpProvider1
         '
-        Me.HelpProvider1.HelpNamespace = "C:\Users\WorkUser\Desktop\PolyEdit(14-12-2011)Final V Send to Client after modif" & _
-            "y(5.52pm)\PEdit Project\POLYEDIT Help.chm"
+        Me.HelpProvider1.HelpNamespace = System.IO.Path.Combine(System.Windows.Forms.Application.StartupPath, "POLYEDIT Help.chm")
         '
         'VOLTS3XDialog
         '
