@@ -495,6 +495,9 @@ Public Class VOLTS3XDialog
                 shift -= 1
             End While
 
+            ' No shift covers the entry, so it saturates like an entry above max_volts.
+            If shift <= 0 Then Trigger2FunnyFloatVolts3x = &H7FFF : Exit Function
+
             ' 16 − shift goes in the low four bits. Shift 16 gives 16 And 15 = 0, which the
             ' decoder turns back into shift 16. In the example, shift 6 stores 10.
             Dim mantissa As UInteger = 16 - CInt(shift)

@@ -311,7 +311,8 @@ Public Class PolyEditTests
     ''' <summary>
     ''' On the C phase of group 1 each type opens its own dialog from Edit Analog Trigger (the
     ''' three-phase ones turn phases A and B to ALINE); Edit Blocking and every level and time
-    ''' apply, save and show again.
+    ''' apply, save and show again. A packed level of 4 (over 0.71 of full scale 5) keeps the
+    ''' largest packed value, and DC levels may be negative.
     ''' </summary>
     <Theory>
     <InlineData("VOLTS3", "NegativeSeqTrigTxtbox NegSeqTrigMinDurTxtBox ZeroseqTrigTxtBox ZeroSeqTrigMinDurTxtBox TimeConstVoltageSmoothingTxtBox DeadBanUpperLimitTxtBox RecloseHoldTxtBox RateOfChangeTrigTxtBox RateOfChangeTrigMinDurTxtBox HysteresisTxtBox UnderTrigTxtBox UnderTrigMinDurTxtBox OverTriggerTxtBox OperationLimiterTxtBox",
@@ -321,8 +322,14 @@ Public Class PolyEditTests
     <InlineData("AMPS3", "Amps3NegSeqTxtBox Amps3NegSeqMinDurTxtBox Amps3ZSTrigTxtBox Amps3ZSTrigMinDurTxtBox Amps3OverTrigTxtBox Amps3OverTrigMinDurTxtBox Amps3opLimiterTxtBox",
                 "0.6 10 2.1 60 1.5 40 30")>
     <InlineData("AMPS1", "OverTriggerAmpsTextbox OverTriggerMindurationmsTxtBox OperationLimiterMsTextBox", "2.5 40 20")>
+    <InlineData("AMPS1", "OverTriggerAmpsTextbox OverTriggerMindurationmsTxtBox OperationLimiterMsTextBox", "4 40 20")>
+    <InlineData("VOLTS3", "ZeroseqTrigTxtBox OperationLimiterTxtBox", "4 50")>
+    <InlineData("VOLTS3X", "ZeroseqTrigTxtBox OperationLimiterTxtBox", "4 40")>
+    <InlineData("AMPS3", "Amps3ZSTrigTxtBox Amps3opLimiterTxtBox", "4 30")>
     <InlineData("DCVOLTSX", "VoltsxTimeConstDcSmoothingTxtBox VoltsxOverTrigTxtBox VoltsxOverTrigMinDurTxtBox VoltsxUnderTrigTxtBox VoltsxUnderTrigMinDurTxtBox VoltsxOpLimiterTxtBox",
                 "0.5 3.5 40 1.5 30 25")>
+    <InlineData("DCVOLTSX", "VoltsxTimeConstDcSmoothingTxtBox VoltsxUnderTrigTxtBox VoltsxUnderTrigMinDurTxtBox VoltsxOverTrigTxtBox VoltsxOverTrigMinDurTxtBox VoltsxOpLimiterTxtBox",
+                "0.5 -1.5 30 -0.5 40 25")>
     Public Sub TriggerDialogsWithBlockingApplyAndSave(kind As String, names As String, typed As String)
         Run(Sub()
                 Dim boxes = names.Split(" "c)
