@@ -322,8 +322,8 @@ Partial Class Volts1Dialog
         '
         'HelpProvider1
         '
-        Me.HelpProvider1.HelpNamespace = "C:\Users\Developer\Desktop\PolyEdit(14-12-2011)Final V Send to Client after modif" & _
-            "y(5.52pm)\PEdit Project\POLYEDIT Help.chm"
+        Me.HelpProvider1.HelpNamespace = System.IO.Path.Combine(System.Windows.Forms.Application.StartupPath, _
+            "POLYEDIT Help.chm")
         '
         'Volts1Dialog
         '
