@@ -679,9 +679,10 @@ Public Class Volts1Dialog
         Try
 
             Dim show_time As Double
+            Dim sig_index As Short = CShort(PolyEditMainFrm.EditAnalogTriggerInfoUserCtl1.AnalogTriggerLV.SelectedItems(0).Tag)
             ' Empty or non-numeric text throws here, and hi_volt keeps its value.
             show_time = CSng(Volts1OverTriggerVoltsTxtBox.Text)
-            avolts_1.v1test.hi_volt = CShort(eunits2hex(show_time, Mdpm(iCurrentDPM).ChannelId(my_dpm_index)))
+            avolts_1.v1test.hi_volt = CShort(eunits2hexVolts1(show_time, CType(sig_index, UShort)))
 
             ' Same rule as in Volts1InputUnderTrigger: the over count is raised to the under count
             ' at least, so the difference below cannot go negative.
@@ -738,7 +739,7 @@ Public Class Volts1Dialog
             StructureFolder(trigger_table_index, 1) = CUShort(avolts_1.volts_one.Value.real)
             StructureFolder(trigger_table_index, 2) = CUShort(avolts_1.volts_one.Value.imag)
             StructureFolder(trigger_table_index, 3) = CUShort(avolts_1.v1test.dv_factor)
-            StructureFolder(trigger_table_index, 4) = CUShort(avolts_1.v1test.deadvolts)
+            StructureFolder(trigger_table_index, 4) = Short2UShort(avolts_1.v1test.deadvolts)
             StructureFolder(trigger_table_index, 5) = avolts_1.v1test.dv_accum11
             StructureFolder(trigger_table_index, 6) = avolts_1.v1test.dv_accum12
             StructureFolder(trigger_table_index, 7) = avolts_1.v1test.dv_accum21
