@@ -256,8 +256,7 @@ Partial Class Volts1xDialog
         '
         'HelpProvider1
         '
-        Me.HelpProvider1.HelpNamespace = "C:\Users\Developer\Desktop\PolyEdit(14-12-2011)Final V Send to Client after modi" & _
-            "fy(5.52pm)\PEdit Project\POLYEDIT Help.chm"
+        Me.HelpProvider1.HelpNamespace = System.IO.Path.Combine(System.Windows.Forms.Application.StartupPath, "POLYEDIT Help.chm")
         '
         'Volts1xDialog
         '
