@@ -307,7 +307,7 @@ Public Class Volts1xDialog
             volts1xtemp_value(1) = CType(avolts_1x.volts_one.Value.real, UShort)
             volts1xtemp_value(2) = CType(avolts_1x.volts_one.Value.imag, UShort)
             volts1xtemp_value(3) = CType(avolts_1x.v1test.dv_factor, UShort)
-            volts1xtemp_value(4) = CType(avolts_1x.v1test.deadvolts, UShort)
+            volts1xtemp_value(4) = Short2UShort(avolts_1x.v1test.deadvolts)
             volts1xtemp_value(5) = avolts_1x.v1test.dv_accum11
             volts1xtemp_value(6) = avolts_1x.v1test.dv_accum12
             volts1xtemp_value(7) = avolts_1x.v1test.Vact.Fbase
@@ -350,7 +350,7 @@ Public Class Volts1xDialog
             avolts_1x.volts_one.Value.real = CType(volts1xtemp_value(1), Short)
             avolts_1x.volts_one.Value.imag = CType(volts1xtemp_value(2), Short)
             avolts_1x.v1test.dv_factor = CType(volts1xtemp_value(3), Short)
-            avolts_1x.v1test.deadvolts = CType(volts1xtemp_value(4), Short)
+            avolts_1x.v1test.deadvolts = UShort2Short(volts1xtemp_value(4))
             avolts_1x.v1test.dv_accum11 = volts1xtemp_value(5)
             avolts_1x.v1test.dv_accum12 = volts1xtemp_value(6)
             avolts_1x.v1test.Vact.Fbase = volts1xtemp_value(7)
@@ -364,6 +364,8 @@ Public Class Volts1xDialog
             If dataDescriptor.sigrec Is Nothing Then Exit Function
             ' Uses the same outer sig_index as the snapshot.
             dataDescriptor.sigrec(sig_index).ident = volts1xtemp_string
+            WriteData.sigrec(sig_index).ident = ASCIIEncoding.ASCII.GetBytes(volts1xtemp_string)
+            ReDim Preserve WriteData.sigrec(sig_index).ident(29)
         Catch Excp As Exception
             sw.WriteLine(Now.ToString & " Volts1xRestoreOriginalDataValues   exception: " & Excp.Message)
         End Try
@@ -678,7 +680,7 @@ Public Class Volts1xDialog
             StructureFolder(WtLn, secindx + 1) = CType(avolts_1x.volts_one.Value.real, UShort)
             StructureFolder(WtLn, secindx + 2) = CType(avolts_1x.volts_one.Value.imag, UShort)
             StructureFolder(WtLn, secindx + 3) = CType(avolts_1x.v1test.dv_factor, UShort)
-            StructureFolder(WtLn, secindx + 4) = CType(avolts_1x.v1test.deadvolts, UShort)
+            StructureFolder(WtLn, secindx + 4) = Short2UShort(avolts_1x.v1test.deadvolts)
             StructureFolder(WtLn, secindx + 5) = avolts_1x.v1test.dv_accum11
             StructureFolder(WtLn, secindx + 6) = avolts_1x.v1test.dv_accum12
             StructureFolder(WtLn, secindx + 7) = avolts_1x.v1test.Vact.Fbase

@@ -271,18 +271,18 @@ Public Class PolyEditTests
     Public Sub AnalogTriggerTypeChangesByRadioButton()
         Run(Sub()
                 Dim seen As New List(Of String)
-                EditSaveReopen(Sub(f)
-                                   f.EditAnalogInfoBtn.PerformClick()
-                                   Dim a = f.EditAnalogTriggerInfoUserCtl1
-                                   a.AnalogTriggerLV.Items(1).Selected = True
-                                   seen.AddRange(Answering(Sub(d) If TypeOf d Is DcVoltsx Then Press(d, "Apply") Else d.Close(),
-                                                           Sub()
-                                                               a.DCVOLTSXRadioBtn.PerformClick()
-                                                               a.EditAnalog.PerformClick()
-                                                               a.AnalogTriggerInfoTabCtl.SelectedIndex = 1
-                                                               a.EditFreqBlockingButton.PerformClick()
-                                                           End Sub))
-                               End Sub)
+                Dim scf = EditSaveReopen(Sub(f)
+                                             f.EditAnalogInfoBtn.PerformClick()
+                                             Dim a = f.EditAnalogTriggerInfoUserCtl1
+                                             a.AnalogTriggerLV.Items(1).Selected = True
+                                             seen.AddRange(Answering(Sub(d) If TypeOf d Is DcVoltsx Then Press(d, "Apply") Else d.Close(),
+                                                                     Sub()
+                                                                         a.DCVOLTSXRadioBtn.PerformClick()
+                                                                         a.EditAnalog.PerformClick()
+                                                                         a.AnalogTriggerInfoTabCtl.SelectedIndex = 1
+                                                                         a.EditFreqBlockingButton.PerformClick()
+                                                                     End Sub))
+                                         End Sub)
                 Assert.Equal(2, seen.Count)
                 Assert.StartsWith("DCVOLTSX: ", seen(0))
                 Assert.Contains("Over Trigger Min Duration (ms)", seen(0))
@@ -295,6 +295,20 @@ Public Class PolyEditTests
                               d.Close()
                           End Sub, Sub() DoubleClick(MainForm().HomeListView))
                 Assert.Equal("DcVoltsx", dialog)
+                ' a description typed in VOLTS1X and then closed is not saved
+                MainForm().EditAnalogInfoBtn.PerformClick()
+                Dim a2 = MainForm().EditAnalogTriggerInfoUserCtl1
+                a2.AnalogTriggerLV.Items(1).Selected = True
+                a2.VOLTS1XRadioBtn.PerformClick()
+                seen = Answering(Sub(d)
+                                     Dim v = CType(d, Volts1xDialog)
+                                     v.InputDescTxt.Text = "Typed then closed"
+                                     GetType(Control).GetMethod("OnKeyUp", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(v.InputDescTxt, {New KeyEventArgs(Keys.D)})
+                                     Press(d, "Close")
+                                 End Sub, Sub() a2.EditAnalog.PerformClick())
+                Assert.Equal("VOLTS1X", Assert.Single(seen).Split(":"c)(0))
+                MainForm().SaveSCFToolStripMenuItem.PerformClick()
+                Assert.Equal(MakeScf().Skip(2 * 66 + 36).Take(30), File.ReadAllBytes(scf).Skip(2 * 66 + 36).Take(30))   ' VA's description
             End Sub)
     End Sub
 
