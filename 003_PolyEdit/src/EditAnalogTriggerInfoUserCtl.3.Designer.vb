@@ -1,4 +1,0 @@
-Partial Class EditAnalogTriggerInfoUserCtl
-    Inherits System.Windows.Forms.UserControl
-
-End Class
