@@ -468,34 +468,7 @@ Partial Public Class EditAnalogTriggerInfoUserCtl
             m_CurrentRadioButton = TriggerActionToRadioButton(Mdpm(iCurrentDPM).TriggerType(my_dpm_index))
 
             ' These indexes follow the order returned by TriggerActionToRadioButton.
-            If m_CurrentRadioButton = 0 Then
-                VOLTS1RadioBtn.Checked = True
-
-            ElseIf m_CurrentRadioButton = 1 Then
-                VOLTS1XRadioBtn.Checked = True
-
-            ElseIf m_CurrentRadioButton = 2 Then
-                VOLTS3RadioBtn.Checked = True
-
-            ElseIf m_CurrentRadioButton = 3 Then
-                VOLTS3XRadioBtn.Checked = True
-
-            ElseIf m_CurrentRadioButton = 4 Then
-                DCVOLTSXRadioBtn.Checked = True
-
-            ElseIf m_CurrentRadioButton = 5 Then
-                AMPS1RadioBtn.Checked = True
-
-            ElseIf m_CurrentRadioButton = 6 Then
-                AMPS3RadioBtn.Checked = True
-
-            ElseIf m_CurrentRadioButton = 7 Then
-                TriggerOffSaveSettingsRadioBtn.Checked = True
-
-            ElseIf m_CurrentRadioButton = 8 Then
-                TriggerOffLoseBlockingRadioBtn.Checked = True
-
-            End If
+            ShowCurrentRadioButton()
 
             UndoDspStruct()
 
@@ -551,34 +524,7 @@ Partial Public Class EditAnalogTriggerInfoUserCtl
             sig_index = Mdpm(iCurrentDPM).SigrecIndex(my_dpm_index)
             m_CurrentRadioButton = TriggerActionToRadioButton(Mdpm(iCurrentDPM).TriggerType(my_dpm_index))
 
-            If m_CurrentRadioButton = 1 Then
-                VOLTS1XRadioBtn.Checked = True
-
-            ElseIf m_CurrentRadioButton = 2 Then
-                VOLTS3RadioBtn.Checked = True
-
-            ElseIf m_CurrentRadioButton = 3 Then
-                VOLTS3XRadioBtn.Checked = True
-
-            ElseIf m_CurrentRadioButton = 4 Then
-                DCVOLTSXRadioBtn.Checked = True
-
-            ElseIf m_CurrentRadioButton = 5 Then
-                AMPS1RadioBtn.Checked = True
-
-            ElseIf m_CurrentRadioButton = 6 Then
-                AMPS3RadioBtn.Checked = True
-
-            ElseIf m_CurrentRadioButton = 7 Then
-                TriggerOffSaveSettingsRadioBtn.Checked = True
-
-            ElseIf m_CurrentRadioButton = 8 Then
-                TriggerOffLoseBlockingRadioBtn.Checked = True
-
-            ElseIf m_CurrentRadioButton = 0 Then
-                VOLTS1RadioBtn.Checked = True
-
-            ElseIf m_CurrentRadioButton = -1 Then
+            If m_CurrentRadioButton = -1 Then
 
                 VOLTS1XRadioBtn.Checked = False
                 VOLTS3RadioBtn.Checked = False
@@ -590,7 +536,8 @@ Partial Public Class EditAnalogTriggerInfoUserCtl
                 TriggerOffLoseBlockingRadioBtn.Checked = False
                 VOLTS1RadioBtn.Checked = False
 
-
+            Else
+                ShowCurrentRadioButton()
             End If
         Catch ex As Exception
             sw.WriteLine(Now.ToString + " SelectListView exception: " + ex.Message)

@@ -122,25 +122,7 @@ Partial Public Class EditAnalogTriggerInfoUserCtl
             'Check for the existence of the third phase before letting the user put a 3 phase trigger on
             If TestForNo3PhaseOnAB() = False Then
                 m_CurrentRadioButton = OldRadioButton
-                If m_CurrentRadioButton = 0 Then
-                    VOLTS1RadioBtn.Checked = True
-                ElseIf m_CurrentRadioButton = 1 Then
-                    VOLTS1XRadioBtn.Checked = True
-                ElseIf m_CurrentRadioButton = 2 Then
-                    VOLTS3RadioBtn.Checked = True
-                ElseIf m_CurrentRadioButton = 3 Then
-                    VOLTS3XRadioBtn.Checked = True
-                ElseIf m_CurrentRadioButton = 4 Then
-                    DCVOLTSXRadioBtn.Checked = True
-                ElseIf m_CurrentRadioButton = 5 Then
-                    AMPS1RadioBtn.Checked = True
-                ElseIf m_CurrentRadioButton = 6 Then
-                    AMPS3RadioBtn.Checked = True
-                ElseIf m_CurrentRadioButton = 7 Then
-                    TriggerOffSaveSettingsRadioBtn.Checked = True
-                ElseIf m_CurrentRadioButton = 8 Then
-                    TriggerOffLoseBlockingRadioBtn.Checked = True
-                End If
+                ShowCurrentRadioButton()
                 Return Nothing
             End If
             'If you are setting a PowerPhace Fault make sure you have phases
@@ -159,24 +141,8 @@ Partial Public Class EditAnalogTriggerInfoUserCtl
                         TriggerOffLoseBlockingRadioBtn.Checked = FALSE
                         VOLTS1RadioBtn.Checked = FALSE
 
-                    ElseIf m_CurrentRadioButton = 0 Then
-                        VOLTS1RadioBtn.Checked = True
-                    ElseIf m_CurrentRadioButton = 1 Then
-                        VOLTS1XRadioBtn.Checked = True
-                    ElseIf m_CurrentRadioButton = 2 Then
-                        VOLTS3RadioBtn.Checked = True
-                    ElseIf m_CurrentRadioButton = 3 Then
-                        VOLTS3XRadioBtn.Checked = True
-                    ElseIf m_CurrentRadioButton = 4 Then
-                        DCVOLTSXRadioBtn.Checked = True
-                    ElseIf m_CurrentRadioButton = 5 Then
-                        AMPS1RadioBtn.Checked = True
-                    ElseIf m_CurrentRadioButton = 6 Then
-                        AMPS3RadioBtn.Checked = True
-                    ElseIf m_CurrentRadioButton = 7 Then
-                        TriggerOffSaveSettingsRadioBtn.Checked = True
-                    ElseIf m_CurrentRadioButton = 8 Then
-                        TriggerOffLoseBlockingRadioBtn.Checked = True
+                    Else
+                        ShowCurrentRadioButton()
                     End If
 
                     Return Nothing
@@ -363,6 +329,32 @@ Partial Public Class EditAnalogTriggerInfoUserCtl
 
         End Try
     End Function
+
+    ''' <summary>
+    ''' Checks the button at position m_CurrentRadioButton (0 VOLTS1 to 8 OFF/LOSE B&amp;O); any other
+    ''' value changes nothing.
+    ''' </summary>
+    Private Sub ShowCurrentRadioButton()
+        If m_CurrentRadioButton = 0 Then
+            VOLTS1RadioBtn.Checked = True
+        ElseIf m_CurrentRadioButton = 1 Then
+            VOLTS1XRadioBtn.Checked = True
+        ElseIf m_CurrentRadioButton = 2 Then
+            VOLTS3RadioBtn.Checked = True
+        ElseIf m_CurrentRadioButton = 3 Then
+            VOLTS3XRadioBtn.Checked = True
+        ElseIf m_CurrentRadioButton = 4 Then
+            DCVOLTSXRadioBtn.Checked = True
+        ElseIf m_CurrentRadioButton = 5 Then
+            AMPS1RadioBtn.Checked = True
+        ElseIf m_CurrentRadioButton = 6 Then
+            AMPS3RadioBtn.Checked = True
+        ElseIf m_CurrentRadioButton = 7 Then
+            TriggerOffSaveSettingsRadioBtn.Checked = True
+        ElseIf m_CurrentRadioButton = 8 Then
+            TriggerOffLoseBlockingRadioBtn.Checked = True
+        End If
+    End Sub
 
     ''' <summary>
     ''' Maps the button position to a trigger type: 0 to 5, 1 to 13, 2 to 8, 3 to 14, 4 to 9, 5 to
