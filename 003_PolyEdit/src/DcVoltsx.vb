@@ -378,18 +378,8 @@ Public Class DcVoltsx
             If result_over_txt < result_under Then
                 Exit Function
             End If
-            Dim ResultsOver As UInt16
-            If Value2CountsVoltsx(result_over_txt, iSigi_index) < 0 Then
-                ResultsOver = Short2UShort(Value2CountsVoltsx(result_over_txt, iSigi_index))
-            Else
-                ResultsOver = CType(Value2CountsVoltsx(result_over_txt, iSigi_index), UInt16)
-            End If
-            Dim ResultsUnder As UInt16
-            If Value2CountsVoltsx(result_under, iSigi_index) < 0 Then
-                ResultsUnder = Short2UShort(Value2CountsVoltsx(result_under, iSigi_index))
-            Else
-                ResultsUnder = CType(Value2CountsVoltsx(result_under, iSigi_index), UInt16)
-            End If
+            Dim ResultsOver As UInt16 = Short2UShort(Value2CountsVoltsx(result_over_txt, iSigi_index))
+            Dim ResultsUnder As UInt16 = Short2UShort(Value2CountsVoltsx(result_under, iSigi_index))
             Dim intResults As UInt16
             If CInt(ResultsOver) - ResultsUnder < 0 Then
                 intResults = Integer2UShort(CInt(ResultsOver) - ResultsUnder)
