@@ -155,7 +155,7 @@ namespace DFR_Configuration_Editor.View
                         // These header strings must match the column headers exactly, embedded
                         // "\n" included. For any other column the clipboard is cleared and set to
                         // empty text.
-                        string header = lvAnalogs.CurrentColumn.Header as string;
+                        string header = lvAnalogs.CurrentColumn?.Header as string;
                         switch (header)
                         {
                             case "Description":
@@ -197,7 +197,7 @@ namespace DFR_Configuration_Editor.View
                             {
                                 break;
                             }
-                            string header = lvAnalogs.CurrentColumn.Header as string;
+                            string header = lvAnalogs.CurrentColumn?.Header as string;
                             switch (header)
                             {
                                 case "Description":

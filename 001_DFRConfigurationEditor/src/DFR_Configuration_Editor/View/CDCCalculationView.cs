@@ -218,7 +218,7 @@ namespace DFR_Configuration_Editor.View
                             StringBuilder sb = new StringBuilder();
                             // Only the Description column is copied; in any other column the
                             // clipboard is cleared and set to an empty string.
-                            if (lvCDCCalcs.CurrentColumn.Header as string == "Description")
+                            if (lvCDCCalcs.CurrentColumn?.Header as string == "Description")
                             {
                                 foreach (CDCCalculation row in lvCDCCalcs.SelectedItems)
                                 {
@@ -243,7 +243,7 @@ namespace DFR_Configuration_Editor.View
                                 // the clipboard holds only line breaks, cells is empty and
                                 // nothing is pasted.
                                 string[] cells = Clipboard.GetText().Split(new char[] { '\r', '\n' }, StringSplitOptions.RemoveEmptyEntries);
-                                if (cells.Length > 0 && lvCDCCalcs.CurrentColumn.Header as string == "Description")
+                                if (cells.Length > 0 && lvCDCCalcs.CurrentColumn?.Header as string == "Description")
                                 {
                                     if (lvCDCCalcs.SelectedItems.Count > 1)  // multiselected in the first column
                                     {
@@ -332,7 +332,7 @@ namespace DFR_Configuration_Editor.View
                         if (Keyboard.IsKeyDown(Key.LeftCtrl) || Keyboard.IsKeyDown(Key.RightCtrl))
                         {
                             StringBuilder sb = new StringBuilder();
-                            if (lvCDCEvents.CurrentColumn.Header as string == "Description")
+                            if (lvCDCEvents.CurrentColumn?.Header as string == "Description")
                             {
                                 foreach (CDCDigitalEvent row in lvCDCEvents.SelectedItems)
                                 {
@@ -352,7 +352,7 @@ namespace DFR_Configuration_Editor.View
                             {
                                 int index = 0;
                                 string[] cells = Clipboard.GetText().Split(new char[] { '\r', '\n' }, StringSplitOptions.RemoveEmptyEntries);
-                                if (cells.Length > 0 && lvCDCEvents.CurrentColumn.Header as string == "Description")
+                                if (cells.Length > 0 && lvCDCEvents.CurrentColumn?.Header as string == "Description")
                                 {
                                     if (lvCDCEvents.SelectedItems.Count > 1)  // multiselected in the first column
                                     {

@@ -126,7 +126,7 @@ namespace DFR_Configuration_Editor.View
                         StringBuilder sb = new StringBuilder();
                         // Header text includes the embedded newline, so the case labels must match
                         // the XAML header exactly, including "\n".
-                        switch (lvDigitals.CurrentColumn.Header as string)
+                        switch (lvDigitals.CurrentColumn?.Header as string)
                         {
                             case "Description":
                                 foreach (DigitalSignal item in lvDigitals.SelectedItems)
@@ -173,7 +173,7 @@ namespace DFR_Configuration_Editor.View
                             {
                                 break;
                             }
-                            switch (lvDigitals.CurrentColumn.Header as string)
+                            switch (lvDigitals.CurrentColumn?.Header as string)
                             {
                                 case "Description":
                                     // With several rows selected, the clipboard lines repeat in a

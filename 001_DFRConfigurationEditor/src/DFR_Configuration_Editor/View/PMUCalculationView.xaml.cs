@@ -146,9 +146,9 @@ namespace DFR_Configuration_Editor.View {
                     case Key.C:     // Detect Ctrl-C, copy contents to clipboard
                         if (Keyboard.IsKeyDown(Key.LeftCtrl) || Keyboard.IsKeyDown(Key.RightCtrl)) {
                             StringBuilder clipBoardContents = new StringBuilder();
-                            // CurrentColumn is read without a null check, so a selection must have
-                            // a current cell here.
-                            string columnHeader = lvPMUCalcs.CurrentColumn.Header as string;
+                            // Rows picked by their headers leave no current cell: then there is no
+                            // column, and nothing is copied, as for a column other than Description.
+                            string columnHeader = lvPMUCalcs.CurrentColumn?.Header as string;
                             switch (columnHeader) {
                                 case "Description":
                                     foreach (PMUCalculation row in lvPMUCalcs.SelectedItems) {
@@ -174,7 +174,7 @@ namespace DFR_Configuration_Editor.View {
                                 // Blank lines are dropped, so "A\r\n\r\nB" gives two lines. If the
                                 // text is only line breaks, lines is empty.
                                 string[] lines = Clipboard.GetText().Split(new[] { '\r', '\n' }, StringSplitOptions.RemoveEmptyEntries);
-                                string columnHeader = lvPMUCalcs.CurrentColumn.Header as string;
+                                string columnHeader = lvPMUCalcs.CurrentColumn?.Header as string;
                                 switch (columnHeader) {
                                     case "Description":
                                         // With several rows selected, lines are used in turn and
@@ -252,7 +252,7 @@ namespace DFR_Configuration_Editor.View {
                     case Key.C:     // Detect Ctrl-C, copy contents to clipboard
                         if (Keyboard.IsKeyDown(Key.LeftCtrl) || Keyboard.IsKeyDown(Key.RightCtrl)) {
                             StringBuilder clipBoardContents = new StringBuilder();
-                            string columnHeader = lvPMUEvents.CurrentColumn.Header as string;
+                            string columnHeader = lvPMUEvents.CurrentColumn?.Header as string;
                             switch (columnHeader) {
                                 case "Description":
                                     foreach (PMUDigitalEvent row in lvPMUEvents.SelectedItems) {
@@ -274,7 +274,7 @@ namespace DFR_Configuration_Editor.View {
                             if (Clipboard.ContainsText()) {
                                 int i = 0;
                                 string[] lines = Clipboard.GetText().Split(new[] { '\r', '\n' }, StringSplitOptions.RemoveEmptyEntries);
-                                string columnHeader = lvPMUEvents.CurrentColumn.Header as string;
+                                string columnHeader = lvPMUEvents.CurrentColumn?.Header as string;
                                 switch (columnHeader) {
                                     case "Description":
                                         if (lines.Length == 0) { break; }
