@@ -106,7 +106,8 @@ Module CalibrateChannelsModule
                 value = dataDescriptor.o_data.rate / Hertz / 2
 
                 ' This is half the samples per cycle: rate 1000 at 50 Hz gives a Max_harmonic of
-                ' 10.
+                ' 10. It is capped at 78, the last harmonic C_term and the sums hold: rate 8640 at
+                ' 50 Hz gives 86, kept as 78.
                 n = CInt(value)
 
                 ' CInt rounds halves to even; this bump makes exact halves round up. Rate 500 at
@@ -114,7 +115,7 @@ Module CalibrateChannelsModule
                 If value - n >= 0.5 Then
                     n = n + 1
                 End If
-                CC.Max_harmonic = n
+                CC.Max_harmonic = Min(n, 78)
 
                 ' Ten cycles of Hertz: rate 1000 at 50 Hz gives 200 points.
                 value = dataDescriptor.o_data.rate * 10 / Hertz
@@ -303,7 +304,7 @@ Module CalibrateChannelsModule
             Catch exc As Exception
 
                 sw.WriteLine(Now.ToString + ": GetSignalData x01 reading Exception: : " + exc.Message)
-                Return False
+                Return -1
             End Try
 
             InFile = New BinaryReader(FaultStream)
@@ -787,8 +788,9 @@ Module CalibrateChannelsModule
                     a_term = 5 / dataDescriptor.sigrec(i).vdata.asets.secondary / 2048
 
                     ' DC channels show the scaled DC bias. Others show the peak, RMS × √2, cut to
-                    ' seven characters of its text before formatting. a_term is 5 / secondary /
-                    ' 2048 per count: a secondary of 2 gives about 0.00122.
+                    ' seven characters of its text before formatting. The text has no exponent, so
+                    ' 0.0000863 is cut to 0.00008. a_term is 5 / secondary / 2048 per count: a
+                    ' secondary of 2 gives about 0.00122.
                     If dataDescriptor.sigrec(i).vdata.asets.primary And 32768 Then
 
                         a_term *= Tempdcb(j)
@@ -798,7 +800,7 @@ Module CalibrateChannelsModule
                         If a_term * Temptrms(j) * 1.414213562 = 0.0# Then
                             a_term = 0.0#
                         Else
-                            a_term = CDbl(Left((a_term * Temptrms(j) * 1.414213562).ToString, 7))
+                            a_term = CDbl(Left((a_term * Temptrms(j) * 1.414213562).ToString("0.###############"), 7))
                         End If
 
                     End If

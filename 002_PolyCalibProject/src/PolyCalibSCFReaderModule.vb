@@ -29,8 +29,7 @@ Module PolyCalibSCFReaderModule
                 FS = New FileStream(scfName, FileMode.Open, FileAccess.Read)
             Catch ex As Exception
                 sw.WriteLine(Now.ToString & ": ReadScf Exception: : " & ex.Message)
-                ReadScf = False
-                Exit Try
+                Return False
             End Try
 
             ' Now we have a reader that is aimed at the SC file and the class that consists of strutures identical to

@@ -103,6 +103,16 @@ Public Class PolyCalibTests
                    Assert.Equal(CSByte(-112), dataDescriptor.oddcrap.time_high_mark)
                    Assert.Equal({&H8001US, &HFFFFUS, &H8000US}, {dataDescriptor.oddcrap.active_digitals, dataDescriptor.oddcrap.hrd_mag, dataDescriptor.oddcrap.hard_graph})
                End Sub)
+        ' 50 Hz at scan rate 8640: half the samples a cycle, 86, is more harmonics than are held (78)
+        dir = TestFiles.Make(1728, 8640, 50)
+        Ui.Run(Sub() Open(dir))
+        Ui.Run(Sub() Assert.Equal({"VA;10.0", "DC1;4.9"}, Rows(Main.CalibrateChannelsListview)))
+        ' secondary 25 and a sine of one count: the peak 5 / 25 / 2048 = 0.0000977 shows as 0.0
+        dir = TestFiles.Make(peak:=1)
+        Dim scf = Path.Combine(dir, "test.scf"), bytes = File.ReadAllBytes(scf)
+        BitConverter.GetBytes(25.0F).CopyTo(bytes, 66 + 14) : File.WriteAllBytes(scf, bytes)
+        Ui.Run(Sub() Open(dir))
+        Ui.Run(Sub() Assert.Equal({"VA;0.0", "DC1;4.9"}, Rows(Main.CalibrateChannelsListview)))
     End Sub
 
     <Fact>
@@ -136,6 +146,8 @@ Public Class PolyCalibTests
                    Assert.Equal({"Calib Windows Application: There are no Recorder Files,Please choose a different file or choose a different folder ",
                                  "Calib Windows Application: Please Select Scf,Recorder  file"}, Ui.Messages)
                    Assert.False(Check_Flag)
+                   ' an SCF that cannot be opened reads as False
+                   Assert.False(ReadScf(Path.Combine(dir, "gone.scf")))
                End Sub)
     End Sub
 
@@ -167,6 +179,9 @@ Public Class PolyCalibTests
                    Assert.True(Main.Enabled)
                    Calibrate(0, True, "120", "V", False)
                    Assert.Equal({"DC1;50.0;0.0;50.0;204.8;A"}, Rows(Main.CalibratedChannelsListView))
+                   ' the record file gone since Open: the analysis stops rather than analysing zeros
+                   File.Delete(Path.Combine(dir, "test.x01"))
+                   Assert.Equal(-1, DoSingleFourier(4))
                End Sub)
     End Sub
 

@@ -1,14 +1,15 @@
 ''' <summary>
 ''' Builds an SCF and a record file from scratch: record 0 is inactive, record 1 (VA) is an AC
 ''' channel, record 2 (DC1) a DC channel (bit 32768 of primary); each has secondary 0.25,
-''' second 4, primary 1000 and units "kV". Rate 240, ccnt 3, channel table 1, 2, 3.
-''' The record file: 3 header scans (3 header scans, 60 Hz, 2011, day 45, 13:14:15), then
-''' scans of 3 offset-binary words: 77 * 16, a sine of 1024 * 16 peak with 4 samples a cycle
-''' (0, peak, 0, -peak), and a DC of 500 * 16. The analysis takes 240 * 10 / 60 = 40 scans.
+''' second 4, primary 1000 and units "kV". Scan rate: rate (240 unless given), ccnt 3, channel
+''' table 1, 2, 3. The record file: 3 header scans (3 header scans, hertz Hz (60 unless given),
+''' 2011, day 45, 13:14:15), then scans of 3 offset-binary words: 77 * 16, a sine of hertz Hz and
+''' peak * 16 (peak 1024 unless given), and a DC of 500 * 16. At the defaults a cycle is 4 samples
+''' (0, peak, 0, -peak), and the analysis takes 240 * 10 / 60 = 40 scans.
 ''' </summary>
 Friend Module TestFiles
 
-    Friend Function Make(Optional ByVal dataScans As Integer = 40) As String
+    Friend Function Make(Optional ByVal dataScans As Integer = 40, Optional ByVal rate As Integer = 240, Optional ByVal hertz As Integer = 60, Optional ByVal peak As Integer = 1024) As String
         Dim dir = Path.Combine(Path.GetTempPath(), "polycalib-" & Guid.NewGuid().ToString("N"))
         Directory.CreateDirectory(dir)
         Using w As New BinaryWriter(File.Create(Path.Combine(dir, "test.scf")))
@@ -18,7 +19,7 @@ Friend Module TestFiles
             For k = 3 To 127
                 w.Write(New Byte(65) {})
             Next
-            For Each v In {3, 240, 0, 0, 1, 2, 3}
+            For Each v In {3, rate, 0, 0, 1, 2, 3}
                 w.Write(CUShort(v))
             Next
             w.Write(New Byte(125 * 2 - 1) {})
@@ -40,12 +41,12 @@ Friend Module TestFiles
             w.Write(12345)
         End Using
         Using w As New BinaryWriter(File.Create(Path.Combine(dir, "test.x01")))
-            For Each v In {3, 60, 31, 45, 13, 14, 15, 0, 0}
+            For Each v In {3, hertz, 31, 45, 13, 14, 15, 0, 0}
                 w.Write(CUShort(v))
             Next
             For k = 0 To dataScans - 1
                 w.Write(CUShort(32768 + 16 * 77))
-                w.Write(CUShort(32768 + 16 * {0, 1024, 0, -1024}(k Mod 4)))
+                w.Write(CUShort(32768 + 16 * Math.Round(peak * Math.Sin(2 * Math.PI * k * hertz / rate))))
                 w.Write(CUShort(32768 + 16 * 500))
             Next
         End Using
