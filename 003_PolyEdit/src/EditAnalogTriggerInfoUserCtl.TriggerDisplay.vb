@@ -3,9 +3,10 @@ Partial Public Class EditAnalogTriggerInfoUserCtl
 
     Private Sub ToEditFreqTriggerBtn_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToEditFreqTriggerBtn.Click
         If Not sender Is Nothing Then
-            ' With nothing selected, the first row is selected so that the frequency tab has a
-            ' trigger to show. Adding the selection also raises SelectedIndexChanged on the list.
-            If AnalogTriggerLV.SelectedIndices.Count = 0 Then
+            ' With nothing selected, the first row, if there is one, is selected so that the
+            ' frequency tab has a trigger to show. Adding the selection also raises
+            ' SelectedIndexChanged on the list.
+            If AnalogTriggerLV.SelectedIndices.Count = 0 AndAlso AnalogTriggerLV.Items.Count > 0 Then
                 AnalogTriggerLV.SelectedIndices.Add(0)
             End If
 

@@ -25,12 +25,13 @@ Partial Public Class EditRecordInfoUserCtl
 
             SoftWareTextBox.Text = CStr(ssrdvalue)
 
-            ' old_m_SSRD holds the last accepted value, for use when a later entry is empty or too
-            ' large.
-            old_m_SSRD = SoftWareTextBox.Text
+            ' old_m_SSRD holds the last accepted value, for use when a later entry is empty, too
+            ' large or zero. A zero is not accepted: the last accepted value is shown and stored.
+            If ssrdvalue <> 0 Then old_m_SSRD = SoftWareTextBox.Text
 
             If (ssrdvalue = 0) Then
                 SoftWareTextBox.Text = old_m_SSRD
+                ssrdvalue = old_m_SSRD
             End If
 
             ' This must run before the next line overwrites the slowdown, or the previous value is
@@ -321,13 +322,15 @@ Partial Public Class EditRecordInfoUserCtl
             ' the handler returns before this line.
             Dim index As Integer = IrigbIndDigLvItem.SelectedItems(0).Index
             IRIGMaskTextBox.Text = m_wordmask(index)
+            ' The offset is set before the combo, so the lookup in the combo's handler finds this
+            ' item and does not select another one.
+            IRIGOffsetTextBox.Text = m_scanoffset(index)
             ' Setting the combo index also fires IrigMaskComboBox_SelectedIndexChanged, which
             ' rewrites IRIGMaskTextBox from its own table, so the mask shown ends up coming from
             ' the combo. List item 0 gives combo index 8, which maps to mask 128, and item 7 gives
-            ' index 1, which maps to mask 1.
+            ' index 1, which maps to mask 1: input n of a group has mask &H8000 >> n, as
+            ' DisplayOneAllChannelListBoxLine takes it, so this is m_wordmask(index).
             IrigMaskComboBox.SelectedIndex = 8 - (index Mod 8)
-
-            IRIGOffsetTextBox.Text = m_scanoffset(index)
 
         Catch ex As Exception
             sw.WriteLine(Now.ToString + " IrigbIndDigLvItem_SelectedIndexChanged Exception: " + ex.Message)
@@ -384,9 +387,9 @@ Partial Public Class EditRecordInfoUserCtl
 
     Private Sub RTCIrigbOut_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles RTCIrigbOut.KeyPress
         Try
-            ' This uses the same key filter as the cable delay box, so a minus sign cannot be
-            ' typed even though the value may be negative.
-            If ((Char.IsDigit(e.KeyChar)) Or (Asc(e.KeyChar) = 46) Or (Asc(e.KeyChar) = 8)) Then    '8 is for backspace
+            ' This uses the cable delay box's key filter and also lets '-' (45) through, as the
+            ' value may be negative.
+            If ((Char.IsDigit(e.KeyChar)) Or (Asc(e.KeyChar) = 46) Or (Asc(e.KeyChar) = 8) Or (Asc(e.KeyChar) = 45)) Then    '8 is for backspace
                 e.Handled = False
             Else
                 e.Handled = True

@@ -297,6 +297,7 @@ Public Class PolyEditMainFrm
                     ' the user cancels the dialog, the loaded data stays.
                     ClearStructs()
                     ClearAll()
+                    Check_Flag = False
                     SCFOpen_Flag = True
                     scfFileName = SCFOpenFileDialog.FileName
                 Else
@@ -344,7 +345,7 @@ Public Class PolyEditMainFrm
     End Function
 
     Private Sub SaveSCFToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SaveSCFToolStripMenuItem.Click
-        SaveSCF(False)
+        If Not SaveSCF(False) Then Exit Sub
         saveflag = False
         ' The file is read back from disk so the display matches what was written. saveflag was
         ' cleared first, so OpenFile does not prompt again.
@@ -353,12 +354,12 @@ Public Class PolyEditMainFrm
     End Sub
 
     Private Sub SaveAsToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SaveAsToolStripMenuItem.Click
-        SaveSCF(True)
+        If Not SaveSCF(True) Then Exit Sub
         saveflag = False
         OpenFile(True)
     End Sub
 
-    Function SaveSCF(ByVal askUser As Boolean)
+    Function SaveSCF(ByVal askUser As Boolean) As Boolean
         Try
 
             ' Check_Flag is set by OpenFile only after both the SCF and the TCF were read. Without
@@ -391,6 +392,7 @@ Public Class PolyEditMainFrm
                 MsgBox("Error in Writting TCF: Please try again.")
                 Exit Function
             End If
+            Return True
 
         Catch ex As Exception
             sw.WriteLine(Now.ToString & " SaveSCFToolStripMenuItem: : " & ex.Message)
@@ -407,7 +409,7 @@ Public Class PolyEditMainFrm
             TCF.dsp(0).minfault = TCF.dsp(0).minfault
             TCF.dsp(0).maxfault = TCF.dsp(0).maxfault
 
-            For i As Int16 = 0 To TCF.recorder.phone.Length
+            For i As Int16 = 0 To TCF.recorder.phone.Length - 1
                 If (TCF.recorder.phone(i) = "_") Then
                     TCF.recorder.phone(i) = Chr(13)
                 End If
@@ -825,21 +827,18 @@ Public Class PolyEditMainFrm
                     StationNameTxt.Text = New String(TCF.recorder.station_name)
                     StationNameTxt.Text = StationNameTxt.Text & " " & (iCurrentDPM + 1).ToString
                     StationNameTxt.Text &= " - FREQUENCY  DPM"
-                    DisplayAllChannelsPerDPM()
                 Case 5
                     Me.HomeListView.Items.Clear()
                     StationNameTxt.Text = ""
                     StationNameTxt.Text = New String(TCF.recorder.station_name)
                     StationNameTxt.Text = StationNameTxt.Text & " " & (iCurrentDPM + 1).ToString
                     StationNameTxt.Text &= " - CDC DPM"
-                    DisplayAllChannelsPerDPM()
                 Case 255
                     Me.HomeListView.Items.Clear()
                     StationNameTxt.Text = ""
                     StationNameTxt.Text = New String(TCF.recorder.station_name)
                     StationNameTxt.Text = StationNameTxt.Text & " " & (iCurrentDPM + 1).ToString
                     StationNameTxt.Text &= " - OSCILLATOR DPM"
-                    DisplayAllChannelsPerDPM()
             End Select
             EditChannelInfoUserCtl1.PopulateAnalogDigitalChannelNames()
             EditAnalogTriggerInfoUserCtl1.PopulateAnalogTriggerglabel()

@@ -54,17 +54,26 @@ Public Class PolyEditTests
                 Assert.Empty(f.HomeListView.Items)
                 f.PrevDPMBtn.PerformClick()
                 Assert.Equal(35, f.HomeListView.Items.Count)
+                ' Prev onto the CDC board lists no channels either
+                f.PrevDPMBtn.PerformClick()
+                Assert.Equal("SUBSTATION ONE 2 - CDC DPM", f.StationNameTxt.Text.Replace(ChrW(0), ""))
+                Assert.Empty(f.HomeListView.Items)
             End Sub)
     End Sub
 
     <Fact>
     Public Sub OpenWithoutTcfSaysSoAndLoadsNothing()
         Run(Sub()
-                Dim seen = Open(WriteFiles(withTcf:=False))
+                Open(WriteFiles())
+                Dim scf = WriteFiles(withTcf:=False)
+                Dim seen = Open(scf)
                 Assert.Contains(seen, Function(s) s.Contains("Could not find site.tcf"))
                 Dim f = MainForm()
                 Assert.DoesNotContain("site.scf", f.Text)
                 Assert.Empty(f.HomeListView.Items)
+                ' with no TCF read, Save writes nothing, after a file that had one
+                Answering(Sub(d) d.Close(), Sub() f.SaveSCFToolStripMenuItem.PerformClick())
+                Assert.False(File.Exists(Path.ChangeExtension(scf, ".tcf")))
             End Sub)
     End Sub
 
@@ -114,6 +123,9 @@ Public Class PolyEditTests
                                              rec.SoftWareTextBox.Text = "8"
                                              rec.RecalcBtn.PerformClick()
                                              Assert.Equal("3000", rec.ScanRateTextBox.Text)
+                                             Enter(rec.SoftWareTextBox, "8")
+                                             Enter(rec.SoftWareTextBox, "0")               ' a zero divisor is refused: 8 stays
+                                             Assert.Equal({"8", "3000", "16"}, {rec.SoftWareTextBox.Text, rec.ScanRateTextBox.Text, CStr(DeclarationsModule.TCF.dsp(0).slowdown)})
                                              rec.RatesandSpeedApplyBtn.PerformClick()
                                          End Sub)
                 Dim tcf = File.ReadAllBytes(Path.ChangeExtension(scf, ".tcf"))
@@ -565,6 +577,9 @@ Public Class PolyEditTests
                 rec.RecordLabelTextBox.Text = "NY2"
                 rec.RecorderAppBtn.PerformClick()
                 Assert.True(DeclarationsModule.saveflag)
+                ' Save As cancelled keeps the edits, still unsaved
+                Answering(Sub(d) d.Close(), Sub() f.SaveAsToolStripMenuItem.PerformClick())
+                Assert.True(DeclarationsModule.saveflag)
                 f.SaveSCFToolStripMenuItem.PerformClick()
                 Dim tcf = File.ReadAllBytes(Path.ChangeExtension(scf, ".tcf"))
                 Assert.Equal("NORTH YARD", Ascii(tcf, StationAt, 32))
@@ -617,6 +632,18 @@ Public Class PolyEditTests
                 Answering(Sub(d) If d.GetType().Name = "DialogForm" Then d.Close() Else Press(d, "Yes"), Sub() f2.OpenSCFToolStripMenuItem.PerformClick())
                 f2.SaveSCFToolStripMenuItem.PerformClick()
                 Assert.Equal(16, File.ReadAllBytes(Path.ChangeExtension(scf, ".tcf"))(0))
+                ' input 1 chosen after input 8: its own offset (the group's high byte) and mask, and it alone selected
+                f2.EditRecorderInfoBtn.PerformClick()
+                Dim rec2 = f2.EditRecordInfoUserCtl1
+                rec2.RecordInfoTabCtl.SelectedIndex = 4
+                For Each item In {8, 1}
+                    rec2.IrigbIndDigLvItem.SelectedIndices.Clear()
+                    rec2.IrigbIndDigLvItem.Items(item).Selected = True
+                Next
+                Assert.Equal({"7", "64", "7", "1"}, {rec2.IRIGOffsetTextBox.Text, rec2.IRIGMaskTextBox.Text, CStr(rec2.IrigMaskComboBox.SelectedIndex), String.Join(",", rec2.IrigbIndDigLvItem.SelectedIndices.Cast(Of Integer))})
+                rec2.IrigBApplyBtn.PerformClick()
+                f2.SaveSCFToolStripMenuItem.PerformClick()
+                Assert.Equal({7, 64}, File.ReadAllBytes(Path.ChangeExtension(scf, ".tcf")).Skip(8186).Take(2).Select(Function(v) CInt(v)).ToArray())
             End Sub)
     End Sub
 

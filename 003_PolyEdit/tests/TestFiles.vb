@@ -48,6 +48,7 @@ Module TestFiles
         Next
         Dim d = o + 264 + 10608 + 33
         For i = 0 To 15
+            PutU16(b, d + i * 50 + 2, &H8000 >> i)              ' mask: input 0 is the word's top bit
             PutText(b, d + i * 50 + 10, "D" & i)
             PutText(b, d + i * 50 + 20, "Input " & i)
         Next
