@@ -27,11 +27,11 @@ Partial Public Class EditRecordInfoUserCtl
 
             ' old_m_SSRD holds the last accepted value, for use when a later entry is empty, too
             ' large or zero. A zero is not accepted: the last accepted value is shown and stored.
-            If ssrdvalue <> 0 Then old_m_SSRD = SoftWareTextBox.Text
-
             If (ssrdvalue = 0) Then
                 SoftWareTextBox.Text = old_m_SSRD
                 ssrdvalue = old_m_SSRD
+            Else
+                old_m_SSRD = SoftWareTextBox.Text
             End If
 
             ' This must run before the next line overwrites the slowdown, or the previous value is
